@@ -1,0 +1,5 @@
+Module Program
+    Sub Main(args As String())
+        Console.WriteLine("ok")
+    End Sub
+End Module

@@ -1,0 +1,2 @@
+Namespace AstSTEELAUTOMATIONLib
+End Namespace
