@@ -51,6 +51,7 @@ Partial Class UltraRoofDiagonalBracesPage
         Me.AxAstStaticDBTextControl1.Location = New System.Drawing.Point(12, 32)
         Me.AxAstStaticDBTextControl1.Name = "AxAstStaticDBTextControl1"
         Me.AxAstStaticDBTextControl1.OcxState = CType(resources.GetObject("AxAstStaticDBTextControl1.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.AxAstStaticDBTextControl1.Text = "Purlin levels"
         Me.AxAstStaticDBTextControl1.Size = New System.Drawing.Size(148, 21)
         Me.AxAstStaticDBTextControl1.TabIndex = 1
         '
@@ -59,6 +60,7 @@ Partial Class UltraRoofDiagonalBracesPage
         Me.DbDesignRuleCheck.Location = New System.Drawing.Point(12, 8)
         Me.DbDesignRuleCheck.Name = "DbDesignRuleCheck"
         Me.DbDesignRuleCheck.OcxState = CType(resources.GetObject("DbDesignRuleCheck.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.DbDesignRuleCheck.Text = "Use design rule"
         Me.DbDesignRuleCheck.Size = New System.Drawing.Size(184, 21)
         Me.DbDesignRuleCheck.TabIndex = 0
         '
@@ -67,6 +69,7 @@ Partial Class UltraRoofDiagonalBracesPage
         Me.DiagonalBraceConnectionList.Location = New System.Drawing.Point(12, 56)
         Me.DiagonalBraceConnectionList.Name = "DiagonalBraceConnectionList"
         Me.DiagonalBraceConnectionList.OcxState = CType(resources.GetObject("DiagonalBraceConnectionList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.DiagonalBraceConnectionList.tableName = "UK_SPT_CR_DiagonalBraceConnection"
         Me.DiagonalBraceConnectionList.Size = New System.Drawing.Size(295, 21)
         Me.DiagonalBraceConnectionList.TabIndex = 3
         '
@@ -83,6 +86,7 @@ Partial Class UltraRoofDiagonalBracesPage
         Me.SettingOutXEdit.Location = New System.Drawing.Point(12, 80)
         Me.SettingOutXEdit.Name = "SettingOutXEdit"
         Me.SettingOutXEdit.OcxState = CType(resources.GetObject("SettingOutXEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.SettingOutXEdit.Text = "Setting out X"
         Me.SettingOutXEdit.Size = New System.Drawing.Size(275, 21)
         Me.SettingOutXEdit.TabIndex = 4
         '
@@ -91,6 +95,7 @@ Partial Class UltraRoofDiagonalBracesPage
         Me.SettingOutYEdit.Location = New System.Drawing.Point(12, 104)
         Me.SettingOutYEdit.Name = "SettingOutYEdit"
         Me.SettingOutYEdit.OcxState = CType(resources.GetObject("SettingOutYEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.SettingOutYEdit.Text = "Setting out Y"
         Me.SettingOutYEdit.Size = New System.Drawing.Size(275, 21)
         Me.SettingOutYEdit.TabIndex = 5
         '

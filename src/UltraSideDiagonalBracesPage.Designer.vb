@@ -74,6 +74,7 @@ Partial Class UltraSideDiagonalBracesPage
         Me.AxAstStaticDBTextControl1.Location = New System.Drawing.Point(12, 22)
         Me.AxAstStaticDBTextControl1.Name = "AxAstStaticDBTextControl1"
         Me.AxAstStaticDBTextControl1.OcxState = CType(resources.GetObject("AxAstStaticDBTextControl1.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.AxAstStaticDBTextControl1.Text = "Rail levels"
         Me.AxAstStaticDBTextControl1.Size = New System.Drawing.Size(148, 21)
         Me.AxAstStaticDBTextControl1.TabIndex = 45
         '
@@ -82,6 +83,7 @@ Partial Class UltraSideDiagonalBracesPage
         Me.DbDesignRuleCheck.Location = New System.Drawing.Point(12, 1)
         Me.DbDesignRuleCheck.Name = "DbDesignRuleCheck"
         Me.DbDesignRuleCheck.OcxState = CType(resources.GetObject("DbDesignRuleCheck.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.DbDesignRuleCheck.Text = "Use design rule"
         Me.DbDesignRuleCheck.Size = New System.Drawing.Size(184, 21)
         Me.DbDesignRuleCheck.TabIndex = 44
         '
@@ -100,6 +102,7 @@ Partial Class UltraSideDiagonalBracesPage
         Me.TopFixingLeftList.Location = New System.Drawing.Point(12, 43)
         Me.TopFixingLeftList.Name = "TopFixingLeftList"
         Me.TopFixingLeftList.OcxState = CType(resources.GetObject("TopFixingLeftList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.TopFixingLeftList.tableName = "UK_SPT_CR_SideDiagonalBraceTopFixing"
         Me.TopFixingLeftList.Size = New System.Drawing.Size(295, 21)
         Me.TopFixingLeftList.TabIndex = 49
         '
@@ -108,6 +111,7 @@ Partial Class UltraSideDiagonalBracesPage
         Me.SettingOutYLeftEdit.Location = New System.Drawing.Point(12, 106)
         Me.SettingOutYLeftEdit.Name = "SettingOutYLeftEdit"
         Me.SettingOutYLeftEdit.OcxState = CType(resources.GetObject("SettingOutYLeftEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.SettingOutYLeftEdit.Text = "Setting out Y left"
         Me.SettingOutYLeftEdit.Size = New System.Drawing.Size(275, 21)
         Me.SettingOutYLeftEdit.TabIndex = 51
         '
@@ -116,6 +120,7 @@ Partial Class UltraSideDiagonalBracesPage
         Me.SettingOutXLeftEdit.Location = New System.Drawing.Point(12, 85)
         Me.SettingOutXLeftEdit.Name = "SettingOutXLeftEdit"
         Me.SettingOutXLeftEdit.OcxState = CType(resources.GetObject("SettingOutXLeftEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.SettingOutXLeftEdit.Text = "Setting out X left"
         Me.SettingOutXLeftEdit.Size = New System.Drawing.Size(275, 21)
         Me.SettingOutXLeftEdit.TabIndex = 50
         '
@@ -124,6 +129,7 @@ Partial Class UltraSideDiagonalBracesPage
         Me.BoltPositionXLeftEdit.Location = New System.Drawing.Point(12, 64)
         Me.BoltPositionXLeftEdit.Name = "BoltPositionXLeftEdit"
         Me.BoltPositionXLeftEdit.OcxState = CType(resources.GetObject("BoltPositionXLeftEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.BoltPositionXLeftEdit.Text = "Bolt position X left"
         Me.BoltPositionXLeftEdit.Size = New System.Drawing.Size(275, 21)
         Me.BoltPositionXLeftEdit.TabIndex = 52
         '
@@ -132,6 +138,7 @@ Partial Class UltraSideDiagonalBracesPage
         Me.BoltPositionXRightEdit.Location = New System.Drawing.Point(12, 169)
         Me.BoltPositionXRightEdit.Name = "BoltPositionXRightEdit"
         Me.BoltPositionXRightEdit.OcxState = CType(resources.GetObject("BoltPositionXRightEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.BoltPositionXRightEdit.Text = "Bolt position X right"
         Me.BoltPositionXRightEdit.Size = New System.Drawing.Size(275, 21)
         Me.BoltPositionXRightEdit.TabIndex = 56
         '
@@ -140,6 +147,7 @@ Partial Class UltraSideDiagonalBracesPage
         Me.SettingOutYRightEdit.Location = New System.Drawing.Point(12, 211)
         Me.SettingOutYRightEdit.Name = "SettingOutYRightEdit"
         Me.SettingOutYRightEdit.OcxState = CType(resources.GetObject("SettingOutYRightEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.SettingOutYRightEdit.Text = "Setting out Y right"
         Me.SettingOutYRightEdit.Size = New System.Drawing.Size(275, 21)
         Me.SettingOutYRightEdit.TabIndex = 55
         '
@@ -148,6 +156,7 @@ Partial Class UltraSideDiagonalBracesPage
         Me.SettingOutXRightEdit.Location = New System.Drawing.Point(12, 190)
         Me.SettingOutXRightEdit.Name = "SettingOutXRightEdit"
         Me.SettingOutXRightEdit.OcxState = CType(resources.GetObject("SettingOutXRightEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.SettingOutXRightEdit.Text = "Setting out X right"
         Me.SettingOutXRightEdit.Size = New System.Drawing.Size(275, 21)
         Me.SettingOutXRightEdit.TabIndex = 54
         '
@@ -156,6 +165,7 @@ Partial Class UltraSideDiagonalBracesPage
         Me.TopFixingRightList.Location = New System.Drawing.Point(12, 148)
         Me.TopFixingRightList.Name = "TopFixingRightList"
         Me.TopFixingRightList.OcxState = CType(resources.GetObject("TopFixingRightList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.TopFixingRightList.tableName = "UK_SPT_CR_SideDiagonalBraceTopFixing"
         Me.TopFixingRightList.Size = New System.Drawing.Size(295, 21)
         Me.TopFixingRightList.TabIndex = 53
         '
@@ -164,6 +174,7 @@ Partial Class UltraSideDiagonalBracesPage
         Me.TopFixingEqualBothSidesCheck.Location = New System.Drawing.Point(12, 127)
         Me.TopFixingEqualBothSidesCheck.Name = "TopFixingEqualBothSidesCheck"
         Me.TopFixingEqualBothSidesCheck.OcxState = CType(resources.GetObject("TopFixingEqualBothSidesCheck.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.TopFixingEqualBothSidesCheck.Text = "Equal both sides"
         Me.TopFixingEqualBothSidesCheck.Size = New System.Drawing.Size(184, 21)
         Me.TopFixingEqualBothSidesCheck.TabIndex = 57
         '

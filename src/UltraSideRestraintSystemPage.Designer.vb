@@ -54,6 +54,7 @@ Partial Public Class UltraSideRestraintSystemPage
         Me.TypeList.Location = New System.Drawing.Point(12, 25)
         Me.TypeList.Name = "TypeList"
         Me.TypeList.OcxState = CType(resources.GetObject("TypeList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.TypeList.tableName = "UK_SPT_CR_SideRailSystemType"
         Me.TypeList.Size = New System.Drawing.Size(295, 21)
         Me.TypeList.TabIndex = 1
         '
@@ -62,6 +63,7 @@ Partial Public Class UltraSideRestraintSystemPage
         Me.StrutTypeList.Location = New System.Drawing.Point(12, 3)
         Me.StrutTypeList.Name = "StrutTypeList"
         Me.StrutTypeList.OcxState = CType(resources.GetObject("StrutTypeList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.StrutTypeList.tableName = "UK_SPT_CR_SideRailStrutType"
         Me.StrutTypeList.Size = New System.Drawing.Size(295, 21)
         Me.StrutTypeList.TabIndex = 2
         '
@@ -70,6 +72,7 @@ Partial Public Class UltraSideRestraintSystemPage
         Me.SettingOut4Edit.Location = New System.Drawing.Point(12, 113)
         Me.SettingOut4Edit.Name = "SettingOut4Edit"
         Me.SettingOut4Edit.OcxState = CType(resources.GetObject("SettingOut4Edit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.SettingOut4Edit.Text = "Setting out 4"
         Me.SettingOut4Edit.Size = New System.Drawing.Size(275, 21)
         Me.SettingOut4Edit.TabIndex = 8
         '
@@ -78,6 +81,7 @@ Partial Public Class UltraSideRestraintSystemPage
         Me.SettingOut3Edit.Location = New System.Drawing.Point(12, 91)
         Me.SettingOut3Edit.Name = "SettingOut3Edit"
         Me.SettingOut3Edit.OcxState = CType(resources.GetObject("SettingOut3Edit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.SettingOut3Edit.Text = "Setting out 3"
         Me.SettingOut3Edit.Size = New System.Drawing.Size(275, 21)
         Me.SettingOut3Edit.TabIndex = 7
         '
@@ -86,6 +90,7 @@ Partial Public Class UltraSideRestraintSystemPage
         Me.SettingOut2Edit.Location = New System.Drawing.Point(12, 69)
         Me.SettingOut2Edit.Name = "SettingOut2Edit"
         Me.SettingOut2Edit.OcxState = CType(resources.GetObject("SettingOut2Edit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.SettingOut2Edit.Text = "Setting out 2"
         Me.SettingOut2Edit.Size = New System.Drawing.Size(275, 21)
         Me.SettingOut2Edit.TabIndex = 6
         '
@@ -94,6 +99,7 @@ Partial Public Class UltraSideRestraintSystemPage
         Me.SettingOut1Edit.Location = New System.Drawing.Point(12, 47)
         Me.SettingOut1Edit.Name = "SettingOut1Edit"
         Me.SettingOut1Edit.OcxState = CType(resources.GetObject("SettingOut1Edit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.SettingOut1Edit.Text = "Setting out 1"
         Me.SettingOut1Edit.Size = New System.Drawing.Size(275, 21)
         Me.SettingOut1Edit.TabIndex = 5
         '
@@ -102,6 +108,7 @@ Partial Public Class UltraSideRestraintSystemPage
         Me.CladdingFixingList.Location = New System.Drawing.Point(12, 135)
         Me.CladdingFixingList.Name = "CladdingFixingList"
         Me.CladdingFixingList.OcxState = CType(resources.GetObject("CladdingFixingList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.CladdingFixingList.tableName = "UK_SPT_CR_SideRailCladdingFixing"
         Me.CladdingFixingList.Size = New System.Drawing.Size(295, 21)
         Me.CladdingFixingList.TabIndex = 11
         '
@@ -110,6 +117,7 @@ Partial Public Class UltraSideRestraintSystemPage
         Me.CladdingWtList.Location = New System.Drawing.Point(12, 157)
         Me.CladdingWtList.Name = "CladdingWtList"
         Me.CladdingWtList.OcxState = CType(resources.GetObject("CladdingWtList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.CladdingWtList.tableName = "UK_SPT_CR_SideRailCladdingWt"
         Me.CladdingWtList.Size = New System.Drawing.Size(295, 21)
         Me.CladdingWtList.TabIndex = 12
         '
@@ -118,6 +126,7 @@ Partial Public Class UltraSideRestraintSystemPage
         Me.FlushWebList.Location = New System.Drawing.Point(12, 179)
         Me.FlushWebList.Name = "FlushWebList"
         Me.FlushWebList.OcxState = CType(resources.GetObject("FlushWebList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.FlushWebList.tableName = "UK_SPT_CR_SideRailFlushWeb"
         Me.FlushWebList.Size = New System.Drawing.Size(295, 21)
         Me.FlushWebList.TabIndex = 15
         '

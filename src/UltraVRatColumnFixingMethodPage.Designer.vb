@@ -44,6 +44,7 @@ Partial Class UltraVRatColumnFixingMethodPage
         Me.OffsetEdit.Location = New System.Drawing.Point(10, 66)
         Me.OffsetEdit.Name = "OffsetEdit"
         Me.OffsetEdit.OcxState = CType(resources.GetObject("OffsetEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.OffsetEdit.Text = "Offset"
         Me.OffsetEdit.Size = New System.Drawing.Size(275, 21)
         Me.OffsetEdit.TabIndex = 43
         '
@@ -52,6 +53,7 @@ Partial Class UltraVRatColumnFixingMethodPage
         Me.ChangeHandingCheck.Location = New System.Drawing.Point(10, 40)
         Me.ChangeHandingCheck.Name = "ChangeHandingCheck"
         Me.ChangeHandingCheck.OcxState = CType(resources.GetObject("ChangeHandingCheck.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.ChangeHandingCheck.Text = "Change handing"
         Me.ChangeHandingCheck.Size = New System.Drawing.Size(184, 20)
         Me.ChangeHandingCheck.TabIndex = 42
         '
@@ -60,6 +62,7 @@ Partial Class UltraVRatColumnFixingMethodPage
         Me.FixingMethodList.Location = New System.Drawing.Point(10, 13)
         Me.FixingMethodList.Name = "FixingMethodList"
         Me.FixingMethodList.OcxState = CType(resources.GetObject("FixingMethodList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.FixingMethodList.tableName = "UK_SPT_CR_VRFixingMethod"
         Me.FixingMethodList.Size = New System.Drawing.Size(295, 21)
         Me.FixingMethodList.TabIndex = 41
         '
