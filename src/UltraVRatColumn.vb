@@ -1,15 +1,13 @@
 Imports ASBaseLibrary
 Imports AstSTEELAUTOMATIONLib
 
-<Runtime.InteropServices.Guid("f1dcdd39-8e15-427d-9051-0693cd289b51"),
-Runtime.InteropServices.ClassInterface(Runtime.InteropServices.ClassInterfaceType.None),
-ComClass("f1dcdd39-8e15-427d-9051-0693cd289b51", "f9e6f0db-03c4-4945-8e77-9e886b0a3446", "95b09792-9a38-44e3-bee0-d3331ed1201d")>
+<ComClass("f1dcdd39-8e15-427d-9051-0693cd289b51", "f9e6f0db-03c4-4945-8e77-9e886b0a3446", "95b09792-9a38-44e3-bee0-d3331ed1201d")>
 Partial Public Class UltraVRatColumn
 
     Inherits VCRAtColumnBase1
     ''' <summary>
     ''' ClassId, InterfaceId and EventsId must stay equal to the three GUIDs in the ComClass
-    ''' attribute, and ClassId also to the Guid attribute. COM clients find the class by these
+    ''' attribute. COM clients find the class by these
     ''' values, so changing one alone splits the registration from the code.
     ''' </summary>
     Public Const ClassId As String = "f1dcdd39-8e15-427d-9051-0693cd289b51"
