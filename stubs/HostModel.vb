@@ -45,7 +45,7 @@ Namespace AstSTEELAUTOMATIONLib
                 z.Normalize()
                 Dim x = If(pts.Count > 1, pts(1).Subtract(pts(0)), z.CrossProduct(If(Math.Abs(z.z) < 0.9, Vector3d.Make(0, 0, 1), Vector3d.Make(1, 0, 0))))
                 x.Normalize()
-                Dim b As New Bolt(New Role With {.Name = kv.Key}, kv.Value.Item1, CS3d.Make(c, x, z.CrossProduct(x)), pts)
+                Dim b As New Bolt(New Role With {.Name = kv.Key}, kv.Value.Item1, CS3d.Make(c, x, z.CrossProduct(x)), pts) With {.InModel = True}
                 Dim parts As New AstObjectsArr
                 For Each n In kv.Value.Item4
                     parts.Add(m.Objects(n))

@@ -83,8 +83,11 @@ Namespace AstSTEELAUTOMATIONLib
         Private Shared Sub Register(objs As AstObjectsArr, add As Boolean)
             For Each b In objs.OfType(Of Bolt)()
                 For Each part In b.Parts.OfType(Of StraightBeam)()
-                    part.Connected.Remove(b)
-                    If add Then part.Connected.Add(b)
+                    If Not add Then
+                        If Not b.InModel Then part.Connected.Remove(b)
+                    ElseIf Not part.Connected.Contains(b) Then
+                        part.Connected.Add(b)
+                    End If
                 Next
             Next
         End Sub

@@ -53,9 +53,18 @@ Namespace AstSTEELAUTOMATIONLib
         End Function
     End Class
 
-    ' Parts that carry the usual item attributes.
+    ' Parts that carry the usual item attributes; bolts and welds join the parts given to Connect.
     Partial Public MustInherit Class AstPart
         Inherits AstObject
+        Public Property AssemblyLocation As eAssembleLocation
+        Friend ReadOnly Parts As New List(Of Object)
+
+        Public Sub Connect(objs As AstObjectsArr, Optional location As eAssembleLocation = eAssembleLocation.AL_UNDEFINED)
+            For Each o In objs
+                If o IsNot Nothing AndAlso Not Parts.Contains(o) Then Parts.Add(o)
+            Next
+            If location <> eAssembleLocation.AL_UNDEFINED Then AssemblyLocation = location
+        End Sub
         Public Property Material As String = ""
         Public Property Coating As String = ""
         Public Property Denotation As String = ""
@@ -254,16 +263,16 @@ Namespace AstSTEELAUTOMATIONLib
         Public Property BoltType As String = ""
         Public Property Diameter As Double
         Public Property BoltSet As String = ""
-        Public Property AssemblyLocation As eAssembleLocation
         Public Property ScrewLength As Double
         Public Property BindingLengthAddition As Double
         Public Property FinishCalculationAtGap As Boolean
         Public Property HoleTolerance As Double
         Private m_CS As CS3d
         Private ReadOnly m_Points As New List(Of Point3d)
-        Friend ReadOnly Parts As New List(Of Object)
         ' Hole definitions per joined part (ChangeHole).
         Friend ReadOnly HoleDefinitions As New Dictionary(Of Object, BoltHoleDefinition)
+        ' A bolt of the model file, which no joint result takes away.
+        Friend InModel As Boolean
 
         ' The bolts sit at the given points; the axis is cs's Z.
         Public Sub New(role As Role, diameter As Double, cs As CS3d, points As IEnumerable(Of Point3d))
@@ -304,13 +313,6 @@ Namespace AstSTEELAUTOMATIONLib
             HoleTolerance = tolerance
         End Sub
 
-        Public Sub Connect(objs As AstObjectsArr, Optional location As eAssembleLocation = eAssembleLocation.AL_UNDEFINED)
-            For Each o In objs
-                If o IsNot Nothing AndAlso Not Parts.Contains(o) Then Parts.Add(o)
-            Next
-            If location <> eAssembleLocation.AL_UNDEFINED Then AssemblyLocation = location
-        End Sub
-
         Public Sub ChangeHole(part As Object, definition As BoltHoleDefinition)
             HoleDefinitions(part) = definition
         End Sub
@@ -332,7 +334,6 @@ Namespace AstSTEELAUTOMATIONLib
 
     Partial Public Class Weld
         Inherits AstPart
-        Public Property AssemblyLocation As eAssembleLocation
         Public Property WeldType As eWeldType
         Public Property Size As Double
         Public Property SingleLength As Double
@@ -340,7 +341,6 @@ Namespace AstSTEELAUTOMATIONLib
         Public Property Text As String = ""
         Private ReadOnly m_Point As Point3d
         Private ReadOnly m_CS As CS3d
-        Friend ReadOnly Parts As New List(Of Object)
         ' Per seam: type, surface, preparation, size, distance.
         Friend ReadOnly Seams As New Dictionary(Of eWeldSeam, Double())
 
@@ -361,13 +361,6 @@ Namespace AstSTEELAUTOMATIONLib
 
         Public Sub ChangeWeldInfos(singleLength As Double, continuous As Integer, text As String)
             Me.SingleLength = singleLength : Me.Continuous = continuous : Me.Text = text
-        End Sub
-
-        Public Sub Connect(objs As AstObjectsArr, Optional location As eAssembleLocation = eAssembleLocation.AL_UNDEFINED)
-            For Each o In objs
-                If o IsNot Nothing AndAlso Not Parts.Contains(o) Then Parts.Add(o)
-            Next
-            If location <> eAssembleLocation.AL_UNDEFINED Then AssemblyLocation = location
         End Sub
 
         Public Overrides Function ToString() As String
