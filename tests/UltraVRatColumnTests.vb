@@ -1,0 +1,119 @@
+Imports System.IO
+Imports AstSTEELAUTOMATIONLib
+Imports AxASTCONTROLSLib
+Imports ExampleHost
+Imports JalreVan
+Imports Xunit
+
+Public Class UltraVRatColumnTests
+    Private Const ProgId As String = "JalreVan.UltraVRatColumn"
+
+    Private Shared Function Model(name As String) As String
+        Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "models", name)
+    End Function
+
+    ' The shipped model with its lines passed through edit, as a file of its own.
+    Private Shared Function EditedModel(edit As Func(Of String, String)) As String
+        Dim file = Path.GetTempFileName()
+        IO.File.WriteAllLines(file, IO.File.ReadAllLines(Model("vrat-column.model")).Select(edit).Where(Function(l) l IsNot Nothing))
+        Return file
+    End Function
+
+    Private Shared Function Build(modelPath As String) As String()
+        Dim output As New StringWriter
+        Program.Run(ProgId, modelPath, output)
+        Return output.ToString().Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries)
+    End Function
+
+    Private Shared Function Count(lines As String(), start As String) As Integer
+        Return lines.Count(Function(l) l.StartsWith(start))
+    End Function
+
+    <Fact>
+    Public Sub RailCleatBuildsARailPerGapWithCleatsOnTheRailCleats()
+        Dim lines = Build(Model("vrat-column.model"))
+        ' Two gaps between three rails and one up to the eaves beam, left of the column.
+        Assert.Equal({"StraightBeam VR#60 ULT VR 17016 (-3,1500.8,170)-(-3,3500.8,170)",
+                      "StraightBeam VR#61 ULT VR 17016 (-3,3500.8,170)-(-3,5500.8,170)",
+                      "StraightBeam VR#62 ULT VR 17016 (-3,5500.8,170)-(-3,6400,170)"}, lines.Where(Function(l) l.StartsWith("StraightBeam VR#")))
+        ' The lower cleat lies on the column's 8 mm rail cleat; the upper end clears the Z rail's flange with a dropped cleat.
+        Assert.Contains("StraightBeam Cleat#70 L 50x50x5 (-53,1508.8,167)-(-53,1508.8,17)", lines)
+        Assert.Contains("StraightBeam Cleat#700 L 75x75x6 (-53,3499.2,17)-(-53,3499.2,167)", lines)
+        Assert.Contains("StraightBeam Cleat#722 L 50x50x5 (-53,6400,60)-(-53,6400,170)", lines)
+        ' The rails' own bolts fix the cleats, so only cleat, flange and eaves bolts are new.
+        Assert.Equal(8, Count(lines, "Bolt "))
+        Assert.Equal(3, Count(lines, "Hole "))
+        Assert.Equal(0, Count(lines, "plate "))
+    End Sub
+
+    <Fact>
+    Public Sub FinPlateBuildsTwoWeldedPlatesPerRail()
+        Dim lines = Build(Model("vrat-column-finplate.model"))
+        Assert.Equal(3, Count(lines, "StraightBeam VR#"))
+        Assert.Equal(0, Count(lines, "StraightBeam Cleat#"))
+        Assert.Contains("plate Cold_Rolled_Tie#90 170.5x100x8 (-25,1550.8,84.8)", lines)
+        Assert.Equal(6, Count(lines, "plate "))
+        Assert.Equal(6, Count(lines, "Weld Weld#10 a6 "))
+    End Sub
+
+    <Fact>
+    Public Sub WideFaceWithAPcrSectionBuildsPcrStrutsOnTheColumnLine()
+        Dim lines = Build(Model("vrat-column-pcr.model"))
+        Assert.Equal({"StraightBeam PCR#40 ULT SRS 14614 (0,3500.8,170.5)-(0,1500.8,170.5)",
+                      "StraightBeam PCR#41 ULT SRS 14614 (0,5500.8,170.5)-(0,3500.8,170.5)",
+                      "StraightBeam PCR#42 ULT SRS 14614 (0,6400,170.5)-(0,5500.8,170.5)"}, lines.Where(Function(l) l.StartsWith("StraightBeam PCR#")))
+        ' Cleat holes for the rail bolts either side of the column, at every rail the struts meet.
+        Assert.Equal(5, Count(lines, "Hole Not_Visible D14 (-33,"))
+        Assert.Equal(2, Count(lines, "StraightBeam Cleat#822 ") + Count(lines, "StraightBeam Cleat#722 "))
+    End Sub
+
+    <Fact>
+    Public Sub PagesShowTheJointAndAChangeRebuildsIt()
+        Dim joint = Program.Start(ProgId, Model("vrat-column-finplate.model"))
+        Using sheet = Program.CreateSheet(joint)
+            Dim pages = sheet.Controls.OfType(Of TabControl)().Single().TabPages.Cast(Of TabPage)().Select(Function(t) t.Controls(0)).ToList()
+            Assert.Equal({"Vertical rails", "Fixing method", "Fixing parameters"}, sheet.Controls.OfType(Of TabControl)().Single().TabPages.Cast(Of TabPage)().Select(Function(t) t.Text))
+            Assert.Equal("Narrow", CType(pages(0).Controls("FixingFaceList"), AxAstComboTableControl).stringKey)
+            Assert.Equal("FinPlate", CType(pages(1).Controls("FixingMethodList"), AxAstComboTableControl).stringKey)
+            Dim thickness = CType(pages(2).Controls("PlateThicknessEdit"), AxAstUnitControl)
+            Assert.Equal(8.0, thickness.DoubleValue)
+            Assert.True(thickness.Enabled)
+
+            thickness.DoubleValue = 10
+            Assert.Equal(10.0, CType(joint.Rule, UltraVRatColumn).VRatColumnPlateThickness)
+            Assert.Equal(6, joint.CreatedObjects.OfType(Of plate)().Count(Function(p) p.Thickness = 10))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SavedSettingsLoadIntoANewRule()
+        Dim joint = Program.Start(ProgId, Model("vrat-column.model"))
+        Dim rule = CType(joint.Rule, UltraVRatColumn)
+        rule.VRatColumnOffset = 12.5
+        rule.VRatColumnChangeHanding = True
+        joint.SaveData(rule)
+
+        Dim loaded As New UltraVRatColumn
+        joint.LoadData(loaded)
+        Assert.Equal(12.5, loaded.VRatColumnOffset)
+        Assert.True(loaded.VRatColumnChangeHanding)
+        Assert.Equal("RailCleat", loaded.VRatColumnFixingMethod)
+        Assert.Equal("VR", loaded.VerticalRailModelRoleName)
+    End Sub
+
+    <Fact>
+    Public Sub WithoutRailCleatBoltsItSaysSoAndUsesFinPlates()
+        Dim joint As Joint = Nothing
+        Dim boxes = MessageBoxes.Run(Sub() joint = Program.Start(ProgId, EditedModel(Function(l) If(l.StartsWith("bolt "), Nothing, l))))
+        Assert.Equal({"No rail cleat bolt was found 33 mm either side of the column at side rail ""1"". The vertical rails are fixed with fin plates instead."}, boxes.Texts)
+        Assert.Equal("FinPlate", CType(joint.Rule, UltraVRatColumn).VRatColumnFixingMethod)
+        Assert.Equal(6, joint.CreatedObjects.OfType(Of plate)().Count())
+    End Sub
+
+    <Fact>
+    Public Sub ARailThatIsNotUltraCancelsWithItsSection()
+        Dim modelPath = EditedModel(Function(l) l.Replace("""ULT Z 17016""", """UB 305x165x40"""))
+        Dim boxes = MessageBoxes.Run(Sub() Assert.Throws(Of ASBaseLibrary.CancelRuleException)(Sub() Program.Start(ProgId, modelPath)))
+        Assert.Equal({"The side rail section UB 305x165x40 is not an Ultra side rail section, so no vertical rails can be fixed to it."}, boxes.Texts)
+    End Sub
+End Class
