@@ -48,7 +48,7 @@ Partial Public Class VCRAtColumnBase1
     Private Function BottomToTop(rails As AstObjectsArr) As AstObjectsArr
         Dim up As Vector3d = m_SupportingColumn.EndPoint.Subtract(m_SupportingColumn.StartPoint)
         Dim sorted As AstObjectsArr = ThisJoint.CreateObjectsArray()
-        For Each rail In rails.Cast(Of StraightBeam).OrderBy(Function(r) Dot(GeometryHelpers.RelativePoint(r.StartPoint, r.EndPoint, 0.5).Subtract(m_SupportingColumn.StartPoint), up))
+        For Each rail In rails.Cast(Of StraightBeam).OrderBy(Function(r) Dot(GeometryHelpers.CrossSectionCentre(r).Subtract(m_SupportingColumn.StartPoint), up))
             sorted.Add(rail)
         Next
         Return sorted
@@ -66,16 +66,15 @@ Partial Public Class VCRAtColumnBase1
         If IsEavesBeam Then m_EavesBraceData.EavesBeamGaugeLine3 = RailSectionData.FromBeam(If(m_LeftEavesBeam, m_RightEavesBeam)).GaugeLine3
 
         Dim xDir As Vector3d = rail.EndPoint.Subtract(rail.StartPoint)
-        Dim column As Point3d = m_SupportingColumn.StartPoint
-        Dim toColumn As Double = Dot(column.Subtract(GeometryHelpers.RelativePoint(rail.StartPoint, rail.EndPoint, 0.5)), xDir)
-        If (toColumn < 0) = isLeft Then xDir.Multiply(-1)
         xDir.Normalize()
-        Dim zDir As Vector3d = xDir.CrossProduct(m_SupportingColumn.EndPoint.Subtract(column))
+        Dim origin As Point3d = GeometryHelpers.CrossSectionCentre(rail)
+        Dim toColumn As Vector3d = GeometryHelpers.CrossSectionCentre(m_SupportingColumn).Subtract(origin)
+        If (Dot(toColumn, xDir) < 0) = isLeft Then xDir.Multiply(-1)
+        Dim zDir As Vector3d = xDir.CrossProduct(m_SupportingColumn.EndPoint.Subtract(m_SupportingColumn.StartPoint))
         zDir.Normalize()
-        Dim origin As Point3d = rail.StartPoint
         Dim along As New Vector3d
         along.setFrom(xDir)
-        along.Multiply(Dot(column.Subtract(origin), xDir))
+        along.Multiply(Dot(toColumn, xDir))
         origin.Add(along)
 
         m_SystemCS = New CS3d

@@ -12,10 +12,10 @@ Public Class UltraVRatColumnTests
         Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "models", name)
     End Function
 
-    ' The shipped model with its lines passed through edit, as a file of its own.
-    Private Shared Function EditedModel(edit As Func(Of String, String)) As String
+    ' The shipped model with its lines passed through edit and the extra lines added, as a file of its own.
+    Private Shared Function EditedModel(edit As Func(Of String, String), ParamArray extra As String()) As String
         Dim file = Path.GetTempFileName()
-        IO.File.WriteAllLines(file, IO.File.ReadAllLines(Model("vrat-column.model")).Select(edit).Where(Function(l) l IsNot Nothing))
+        IO.File.WriteAllLines(file, IO.File.ReadAllLines(Model("vrat-column.model")).Select(edit).Where(Function(l) l IsNot Nothing).Concat(extra))
         Return file
     End Function
 
@@ -44,6 +44,15 @@ Public Class UltraVRatColumnTests
         Assert.Equal(8, Count(lines, "Bolt "))
         Assert.Equal(3, Count(lines, "Hole "))
         Assert.Equal(0, Count(lines, "plate "))
+    End Sub
+
+    <Fact>
+    Public Sub ChangeOfHandingBuildsOnTheRightRailsAndTheirBolts()
+        Dim lines = Build(EditedModel(Function(l) l, "set VRatColumnChangeHanding True"))
+        Assert.Equal({"StraightBeam VR#60 ULT VR 17016 (3,3500.8,170)-(3,1500.8,170)",
+                      "StraightBeam VR#61 ULT VR 17016 (3,5500.8,170)-(3,3500.8,170)",
+                      "StraightBeam VR#62 ULT VR 17016 (3,6400,170)-(3,5500.8,170)"}, lines.Where(Function(l) l.StartsWith("StraightBeam VR#")))
+        Assert.Contains("StraightBeam Cleat#80 L 50x50x5 (53,1508.8,17)-(53,1508.8,167)", lines)
     End Sub
 
     <Fact>
