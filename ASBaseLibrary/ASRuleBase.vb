@@ -28,9 +28,9 @@ End Class
 Partial Public Class JointPropertyCollection
     Friend ReadOnly Items As New Dictionary(Of String, JointProperty)
 
-    ' fromDefaults: the first run takes the value from the defaults table (rows Name, Joint, Value);
-    ' fromTemplate: then from the template table (rows Name, Value). A key added again replaces
-    ' its first registration.
+    ' fromDefaults / fromTemplate: the value is taken from the defaults table (Name, Joint, Value)
+    ' / the template table (Name, Value) when the rule first runs. A key added again replaces its
+    ' first registration.
     Public Sub Add(name As String, value As Object, Optional persistency As ePersistency = ePersistency.Constant,
                    Optional sinceVersion As Integer = 0, Optional metaData As Object = Nothing,
                    Optional fromDefaults As Boolean = True, Optional fromTemplate As Boolean = True)
@@ -193,7 +193,8 @@ Partial Public Class ASRuleBase
         Next
     End Sub
 
-    ' Once per rule: defaults table rows of this joint, then template rows, over the coded defaults.
+    ' Once per rule, at its first Query, InField or CreateObjects (before set or stored values): the
+    ' defaults table rows of this joint, then the template rows, over the coded defaults.
     Private Sub ReadTables()
         If m_TablesRead Then Return
         m_TablesRead = True

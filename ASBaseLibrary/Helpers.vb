@@ -33,7 +33,7 @@ Partial Public Class GeneralHelpers
     End Class
 End Class
 
-Public Module GeometryHelpers
+Partial Public Module GeometryHelpers
     ' p1 + (p2 - p1) * t
     Public Function RelativePoint(p1 As Point3d, p2 As Point3d, t As Double) As Point3d
         Dim p As New Point3d
@@ -53,7 +53,7 @@ Public Module GeometryHelpers
 End Module
 
 ' ConstructionHelpers and CreateASObjects build on the joint of the rule that runs (ASRuleBase.Joint).
-Public Module ConstructionHelpers
+Partial Public Module ConstructionHelpers
     Friend CurrentJoint As Joint
 
     Public Function ConstructRole(name As String, Optional classType As eClassType = eClassType.BEAM, Optional flag As Boolean = False) As Role
@@ -63,7 +63,7 @@ Public Module ConstructionHelpers
     End Function
 End Module
 
-Public Module CreateASObjects
+Partial Public Module CreateASObjects
     ' A plate centred on cs's origin in its XY plane: length along X, width along Y.
     Public Function CreateRectangularPlate(role As Role, width As Double, length As Double, thickness As Double, cs As CS3d) As plate
         Return ConstructionHelpers.CurrentJoint.CreatePlate(role, length, width, thickness, cs)
