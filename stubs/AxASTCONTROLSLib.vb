@@ -127,10 +127,9 @@ Namespace AxASTCONTROLSLib
                 m_List.Items.Clear()
                 Dim table As New OdbcTable()
                 table.SetCurrent(value)
-                For row As Integer = 0 To table.RowCount - 1
-                    table.SetCurrentRow(row)
-                    m_Keys.Add(CStr(table.GetAt(0)))
-                    m_List.Items.Add(CStr(table.GetAt(1)))
+                For Each row In table.Rows
+                    m_Keys.Add(row(0))
+                    m_List.Items.Add(row(1))
                 Next
                 stringKey = key
             End Set
@@ -144,6 +143,19 @@ Namespace AxASTCONTROLSLib
             Set(value As String)
                 m_List.SelectedIndex = m_Keys.IndexOf(value)
             End Set
+        End Property
+    End Class
+
+End Namespace
+
+Namespace DSCODBCCOMLib
+
+    Partial Public Class OdbcTable
+        ' All rows of the current table, for AxAstComboTableControl.
+        Friend ReadOnly Property Rows As List(Of String())
+            Get
+                Return m_Rows
+            End Get
         End Property
     End Class
 
