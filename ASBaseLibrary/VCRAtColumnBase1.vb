@@ -10,7 +10,7 @@ Partial Public Class VCRAtColumnBase1
     Public Shared Function GetRailCleatThickness(bolt As Bolt, pt As Point3d, ByRef found As Boolean, ByRef atPoint As Boolean, ByRef thickness As Double) As Double
         found = False : atPoint = False : thickness = 0
         If bolt Is Nothing Then Return 0
-        Dim parts As AstObjectsArr = CObj(bolt).GetConnectedObjects()
+        Dim parts As AstObjectsArr = bolt.GetConnectedObjects()
         Dim beams = parts.OfType(Of StraightBeam)().OrderBy(Function(b) b.StartPoint.DistanceTo(b.EndPoint)).ToList()
         If beams.Count < 2 Then Return 0
         found = True

@@ -121,4 +121,16 @@ Namespace AstSTEELAUTOMATIONLib
         STWeld_From_Annotations = 13 : STWeld_Is_Shop_Weld = 14 : STWeld_Is_Site_weld = 15
     End Enum
 
+    Public Enum MemberWeldType
+        ftFilletWeld = 0
+    End Enum
+
+    Public Enum MemberWeldSurfaceShape
+        ssUndefined = 0
+    End Enum
+
+    Public Enum MemberWeldPreparation
+        psUndefined = 0
+    End Enum
+
 End Namespace

@@ -274,6 +274,15 @@ Namespace AstSTEELAUTOMATIONLib
         ' A bolt of the model file, which no joint result takes away.
         Friend InModel As Boolean
 
+        ' The parts the bolt joins.
+        Public Function GetConnectedObjects() As AstObjectsArr
+            Dim r As New AstObjectsArr
+            For Each o In Parts
+                r.Add(o)
+            Next
+            Return r
+        End Function
+
         ' The bolts sit at the given points; the axis is cs's Z.
         Public Sub New(role As Role, diameter As Double, cs As CS3d, points As IEnumerable(Of Point3d))
             Me.Role = role
