@@ -33,13 +33,13 @@ Public Class UltraVRatColumnTests
     Public Sub RailCleatBuildsARailPerGapWithCleatsOnTheRailCleats()
         Dim lines = Build(Model("vrat-column.model"))
         ' Two gaps between three rails and one up to the eaves beam, left of the column.
-        Assert.Equal({"StraightBeam VR#60 ULT VR 17016 (-3,1500.8,170)-(-3,3500.8,170)",
-                      "StraightBeam VR#61 ULT VR 17016 (-3,3500.8,170)-(-3,5500.8,170)",
-                      "StraightBeam VR#62 ULT VR 17016 (-3,5500.8,170)-(-3,6400,170)"}, lines.Where(Function(l) l.StartsWith("StraightBeam VR#")))
+        Assert.Equal({"StraightBeam VR#60 ULT VR 14614 (-3,1500.7,145)-(-3,3500.7,145)",
+                      "StraightBeam VR#61 ULT VR 14614 (-3,3500.7,145)-(-3,5500.7,145)",
+                      "StraightBeam VR#62 ULT VR 14614 (-3,5500.7,145)-(-3,6400,145)"}, lines.Where(Function(l) l.StartsWith("StraightBeam VR#")))
         ' The lower cleat lies on the column's 8 mm rail cleat; the upper end clears the Z rail's flange with a dropped cleat.
-        Assert.Contains("StraightBeam Cleat#70 L 50x50x5 (-53,1508.8,167)-(-53,1508.8,17)", lines)
-        Assert.Contains("StraightBeam Cleat#700 L 75x75x6 (-53,3499.2,17)-(-53,3499.2,167)", lines)
-        Assert.Contains("StraightBeam Cleat#722 L 50x50x5 (-53,6400,60)-(-53,6400,170)", lines)
+        Assert.Contains("StraightBeam Cleat#70 L 50x50x5 (-53,1508.7,137)-(-53,1508.7,17)", lines)
+        Assert.Contains("StraightBeam Cleat#700 L 75x75x6 (-53,3499.3,17)-(-53,3499.3,137)", lines)
+        Assert.Contains("StraightBeam Cleat#722 L 50x50x5 (-53,6400,35)-(-53,6400,145)", lines)
         ' The rails' own bolts fix the cleats, so only cleat, flange and eaves bolts are new.
         Assert.Equal(8, Count(lines, "Bolt "))
         Assert.Equal(3, Count(lines, "Hole "))
@@ -49,10 +49,10 @@ Public Class UltraVRatColumnTests
     <Fact>
     Public Sub ChangeOfHandingBuildsOnTheRightRailsAndTheirBolts()
         Dim lines = Build(EditedModel(Function(l) l, "set VRatColumnChangeHanding True"))
-        Assert.Equal({"StraightBeam VR#60 ULT VR 17016 (3,3500.8,170)-(3,1500.8,170)",
-                      "StraightBeam VR#61 ULT VR 17016 (3,5500.8,170)-(3,3500.8,170)",
-                      "StraightBeam VR#62 ULT VR 17016 (3,6400,170)-(3,5500.8,170)"}, lines.Where(Function(l) l.StartsWith("StraightBeam VR#")))
-        Assert.Contains("StraightBeam Cleat#80 L 50x50x5 (53,1508.8,17)-(53,1508.8,167)", lines)
+        Assert.Equal({"StraightBeam VR#60 ULT VR 14614 (3,3500.7,145)-(3,1500.7,145)",
+                      "StraightBeam VR#61 ULT VR 14614 (3,5500.7,145)-(3,3500.7,145)",
+                      "StraightBeam VR#62 ULT VR 14614 (3,6400,145)-(3,5500.7,145)"}, lines.Where(Function(l) l.StartsWith("StraightBeam VR#")))
+        Assert.Contains("StraightBeam Cleat#80 L 50x50x5 (53,1508.7,17)-(53,1508.7,137)", lines)
     End Sub
 
     <Fact>
@@ -60,7 +60,7 @@ Public Class UltraVRatColumnTests
         Dim lines = Build(Model("vrat-column-finplate.model"))
         Assert.Equal(3, Count(lines, "StraightBeam VR#"))
         Assert.Equal(0, Count(lines, "StraightBeam Cleat#"))
-        Assert.Contains("plate Cold_Rolled_Tie#90 170.5x100x8 (-25,1550.8,84.8)", lines)
+        Assert.Contains("plate Cold_Rolled_Tie#90 145.5x100x8 (-25,1550.7,72.2)", lines)
         Assert.Equal(6, Count(lines, "plate "))
         Assert.Equal(6, Count(lines, "Weld Weld#10 a6 "))
     End Sub
@@ -68,9 +68,9 @@ Public Class UltraVRatColumnTests
     <Fact>
     Public Sub WideFaceWithAPcrSectionBuildsPcrStrutsOnTheColumnLine()
         Dim lines = Build(Model("vrat-column-pcr.model"))
-        Assert.Equal({"StraightBeam PCR#40 ULT SRS 14614 (0,3500.8,170.5)-(0,1500.8,170.5)",
-                      "StraightBeam PCR#41 ULT SRS 14614 (0,5500.8,170.5)-(0,3500.8,170.5)",
-                      "StraightBeam PCR#42 ULT SRS 14614 (0,6400,170.5)-(0,5500.8,170.5)"}, lines.Where(Function(l) l.StartsWith("StraightBeam PCR#")))
+        Assert.Equal({"StraightBeam PCR#40 ULT SRS 14614 (0,3500.7,145.5)-(0,1500.7,145.5)",
+                      "StraightBeam PCR#41 ULT SRS 14614 (0,5500.7,145.5)-(0,3500.7,145.5)",
+                      "StraightBeam PCR#42 ULT SRS 14614 (0,6400,145.5)-(0,5500.7,145.5)"}, lines.Where(Function(l) l.StartsWith("StraightBeam PCR#")))
         ' Cleat holes for the rail bolts either side of the column, at every rail the struts meet.
         Assert.Equal(5, Count(lines, "Hole Not_Visible D14 (-33,"))
         Assert.Equal(2, Count(lines, "StraightBeam Cleat#822 ") + Count(lines, "StraightBeam Cleat#722 "))
@@ -121,7 +121,7 @@ Public Class UltraVRatColumnTests
 
     <Fact>
     Public Sub ARailThatIsNotUltraCancelsWithItsSection()
-        Dim modelPath = EditedModel(Function(l) l.Replace("""ULT Z 17016""", """UB 305x165x40"""))
+        Dim modelPath = EditedModel(Function(l) l.Replace("""ULT Z 14614""", """UB 305x165x40"""))
         Dim boxes = MessageBoxes.Run(Sub() Assert.Throws(Of ASBaseLibrary.CancelRuleException)(Sub() Program.Start(ProgId, modelPath)))
         Assert.Equal({"The side rail section UB 305x165x40 is not an Ultra side rail section, so no vertical rails can be fixed to it."}, boxes.Texts)
     End Sub
