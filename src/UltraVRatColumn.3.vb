@@ -430,7 +430,7 @@ Partial Public Class UltraVRatColumn
 
                     CleatsCS.setFrom(SideCS)
                     CleatsCS.Origin = SL
-                    TansVect.Create(StrutData.Cleat.Offset, GapThickness, _
+                    TansVect.Create(If(VRatColumnChangeHanding, 1, -1) * StrutData.Cleat.Offset, GapThickness, _
                             StrutData.Cleat.Lenght - (m_RailData.GaugeLine2 / 2) - StrutData.BoltCSRotation)
                     CleatsCS.TranslateCS(TansVect)
                     CleatsCS.RotateCSAroundY(PI / 2)
@@ -464,7 +464,7 @@ Partial Public Class UltraVRatColumn
 
                         CleatsCS.setFrom(SideCS)
                         CleatsCS.Origin = ER
-                        TansVect.Create(StrutData.Cleat.Offset, -OtherGapThickness, _
+                        TansVect.Create(If(VRatColumnChangeHanding, 1, -1) * StrutData.Cleat.Offset, -OtherGapThickness, _
                                 StrutData.Cleat.Lenght - (m_RailData.GaugeLine2 / 2) - StrutData.BoltCSRotation)
                         CleatsCS.TranslateCS(TansVect)
                         CleatsCS.RotateCSAroundY(PI / 2)

@@ -39,6 +39,7 @@ Public Class UltraVRatColumnTests
         ' The lower cleat lies on the column's 8 mm rail cleat; the upper end clears the Z rail's flange with a dropped cleat.
         Assert.Contains("StraightBeam Cleat#70 L 50x50x5 (-53,1508.7,137)-(-53,1508.7,17)", lines)
         Assert.Contains("StraightBeam Cleat#700 L 75x75x6 (-53,3499.3,17)-(-53,3499.3,137)", lines)
+        Assert.Contains("BeamMultiContourNotch Not_Visible Cleat#700@- (-53,3499.3,137) (-53,3499.3,116) (-53,3484.3,116) (-53,3484.3,137)", lines)
         Assert.Contains("StraightBeam Cleat#722 L 50x50x5 (-53,6400,35)-(-53,6400,145)", lines)
         ' The rails' own bolts fix the cleats, so only cleat, flange and eaves bolts are new.
         Assert.Equal(8, Count(lines, "Bolt "))
