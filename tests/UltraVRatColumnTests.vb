@@ -48,6 +48,13 @@ Public Class UltraVRatColumnTests
     End Sub
 
     <Fact>
+    Public Sub AWallWithoutAnEavesBeamGetsRailsBetweenItsSideRailsOnly()
+        Dim lines = Build(EditedModel(Function(l) If(l.Contains("EB"), Nothing, l)))
+        Assert.Equal(2, Count(lines, "StraightBeam VR#"))
+        Assert.Equal(0, lines.Count(Function(l) l.Contains("(-33,6400,")))
+    End Sub
+
+    <Fact>
     Public Sub ChangeOfHandingBuildsOnTheRightRailsAndTheirBolts()
         Dim lines = Build(EditedModel(Function(l) l, "set VRatColumnChangeHanding True"))
         Assert.Equal({"StraightBeam VR#60 ULT VR 14614 (3,3500.7,145)-(3,1500.7,145)",
