@@ -1405,7 +1405,7 @@ Partial Public Class UltraSideRailAntiSag
                             Else
                                 If m_RowSetoutCount(m_RailCount) = 3 AndAlso SsideRailVR Then
                                     If ((m_RowCount + 1) Mod 2) = 0 Then
-                                        CreateUltraSideVerticalRail(EaveDistance, TempStrutRot, True, False)
+                                        CreateUltraSideVerticalRail(EaveDistance, TempStrutRot, False, True)
                                     Else
                                         CreateUltraSideVerticalRailPCR(EaveDistance, m_PCRStrutData, True)
                                     End If

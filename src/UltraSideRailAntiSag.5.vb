@@ -170,7 +170,7 @@ Partial Public Class UltraSideRailAntiSag
                         If SideDiagonalBraceTopFixingRight = "RailCleatFirewall" Then
                             strBolt = GetNearestBolt(spBeamRail2, 50, pntOrigin, False, Nothing, Nothing, True)
                         ElseIf SideDiagonalBraceTopFixingRight = "RailCleatNonStandard" Then
-                            strBolt = GetNearestBolt(spBeamRail2, SideDiagonalBraceBoltPositionXLeft, pntOrigin, False, Nothing, Nothing, True)
+                            strBolt = GetNearestBolt(spBeamRail2, SideDiagonalBraceBoltPositionXRight, pntOrigin, False, Nothing, Nothing, True)
                         Else
                             strBolt = GetNearestBolt(spBeamRail2, 33, pntOrigin, False, Nothing, Nothing, True)
                         End If
