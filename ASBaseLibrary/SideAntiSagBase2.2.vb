@@ -69,13 +69,11 @@ Partial Public Class SideAntiSagBase2
         m_SideRails = inputs.GetRange(2, inputs.Count - 2 - If(IsEavesBeam, 1, 0))
         m_RailData = RailSectionData.FromBeam(m_SideRails(0))
         If IsEavesBeam Then
-            ' The eaves beam's gauge lines: two on its web, one across its flange.
-            Dim prof = m_EavesBeam.getProfType()
-            EavesBraceData.EavesBeamHeight = prof.getGeometricalData(eProfCommonData.COMMON_PROF_HEIGHT)
-            EavesBraceData.EavesBeamThickness = prof.getGeometricalData(eProfCommonData.PROF_DATA_THICKNESS)
-            EavesBraceData.EavesBeamGaugeLine1 = prof.GaugeLine1
-            EavesBraceData.EavesBeamGaugeLine2 = prof.GaugeLine2
-            EavesBraceData.EavesBeamGaugeLine3 = prof.getGeometricalData(eProfCommonData.PCD_Width) / 2.0#
+            Dim eaves = RailSectionData.FromBeam(m_EavesBeam)
+            EavesBraceData.EavesBeamHeight = eaves.Height
+            EavesBraceData.EavesBeamGaugeLine1 = eaves.GaugeLine1
+            EavesBraceData.EavesBeamGaugeLine2 = eaves.GaugeLine2
+            EavesBraceData.EavesBeamGaugeLine3 = eaves.GaugeLine3
         End If
 
         ' Y up the wall, Z out of it (from the supports to the rails), X = Y x Z along the rails.
