@@ -126,6 +126,20 @@ Public Class UltraSideRailAntiSagTests
         Assert.Equal({"Restraint system", "Vertical rails", "Diagonal braces"}, pages.Pages.Select(Function(p) p.Key))
     End Sub
 
+    ' A mixed face alternates vertical rails and PCRs; each line hangs from the eaves beam.
+    <Fact>
+    Public Sub MixedFaceVerticalRailsHangFromTheEavesOnEveryLine()
+        Dim lines As String() = Nothing, texts As List(Of String) = Nothing
+        Build(Changed("side-wall.model", {"set SideRailStrutType Tubular", "set SideRailStrutType VerticalRail"}, "set VerticalRailFixingFace Mixed",
+                      "set SideRailSystemType UserDefined", "set SettingOut1 1750", "set SettingOut2 1750", "set SettingOut3 1750", "set SettingOut4 1750",
+                      "set DiagonalBraceRailLevels 0"), lines, texts)
+        Assert.Empty(texts)
+        Assert.Equal({"StraightBeam PCR#1330 ULT C 14614 (1750,-200,7700)-(1750,-200,6399.1)",
+                      "StraightBeam VR#1131 ULT VR 14614 (3534,-200,7700)-(3534,-200,6399.1)",
+                      "StraightBeam PCR#1332 ULT C 14614 (5250,-200,7700)-(5250,-200,6399.1)"},
+                     lines.Where(Function(l) l.Contains(",-200,7700)-(")))
+    End Sub
+
     ' Standard system: screw fixing splits the bay in thirds up to 10000, other fixings in quarters
     ' from 7500 and in halves, with a message, beyond 10000.
     <Theory>
