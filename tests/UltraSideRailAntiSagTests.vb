@@ -140,6 +140,19 @@ Public Class UltraSideRailAntiSagTests
                      lines.Where(Function(l) l.Contains(",-200,7700)-(")))
     End Sub
 
+    ' Non-standard rail cleats: each brace ends at its side's cleat bolt and clears that cleat's thickness.
+    <Fact>
+    Public Sub BracesClearTheRailCleatOfTheirOwnSide()
+        Dim lines As String() = Nothing
+        Build(Changed("side-wall.model", {}, "beam CL1 Cleat ""FL 60x6"" 0 0 2796.1 0 -150 2796.1 1 0 0",
+                      "beam CL2 Cleat ""FL 100x8"" 7000 0 2795.1 7000 -150 2795.1 1 0 0",
+                      "bolt B1 12 33 -60 2799.1 0 0 1 CL1 R2", "bolt B2 12 6940 -60 2799.1 0 0 1 CL2 R2",
+                      "set SideDiagonalBraceTopFixingLeft RailCleatNonStandard", "set SideDiagonalBraceTopFixingRight RailCleatNonStandard",
+                      "set SideDiagonalBraceBoltPositionXRight 60"), lines)
+        Assert.Equal({"StraightBeam DB#2100 CHS 48.3x3.2 (2283.3,-47,1050.9)-(33,-47,2753.1)",
+                      "StraightBeam DB#201 CHS 48.3x3.2 (4716.7,-47,1050.9)-(6940,-47,2751.1)"}, Starting(lines, "StraightBeam DB#"))
+    End Sub
+
     ' Standard system: screw fixing splits the bay in thirds up to 10000, other fixings in quarters
     ' from 7500 and in halves, with a message, beyond 10000.
     <Theory>
