@@ -1539,7 +1539,7 @@ Public Class UltraRoofApexTie
       ResultObjects.Add(begShorten)
 
       ' Determine the mitre CS between the second cleat and the tie
-      cleatCS = strutCleat2.GetMiterCS(strut, eBeamEnd.BEGIN_PNT)
+      cleatCS = strutCleat2.GetMiterCS(strut, eBeamEnd.END_PNT)
       stp.CreateFromPointAndNormal(cleatCS.Origin, cleatCS.ZAxis)
       Dim endShorten As BeamShortening = strut.addBeamShortening(eBeamEnd.END_PNT, stp)
       ResultObjects.Add(endShorten)
