@@ -7,8 +7,7 @@ Imports System.Reflection.Metadata
 Imports ASBaseLibrary.SRSSetOutProperties
 Imports ASBaseLibrary.InitialisingReportDataEventArgs
 
-<Guid("96cf4505-424c-4295-8412-5e84c88dc443"), _
- ComClass("96cf4505-424c-4295-8412-5e84c88dc443", "3bc1d806-9ce9-411c-896c-fa7049fa27a2", "9083a5e4-bafe-464b-9057-e9fe9d9e5a60")> Partial Public Class UltraRoofAntiSag
+<ComClass("96cf4505-424c-4295-8412-5e84c88dc443", "3bc1d806-9ce9-411c-896c-fa7049fa27a2", "9083a5e4-bafe-464b-9057-e9fe9d9e5a60")> Partial Public Class UltraRoofAntiSag
     Inherits RoofAntiSagBase1
     ''' <summary>
     ''' Sizes every per-row array below. With 4 the cleat arrays have indices 0 to 3, m_IsSRSOffset

@@ -1,2 +1,0 @@
-Namespace AstSTEELAUTOMATIONLib
-End Namespace
