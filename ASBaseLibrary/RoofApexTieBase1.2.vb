@@ -1,6 +1,5 @@
 Imports AstSTEELAUTOMATIONLib
 Imports DSCGEOMCOMLib
-Imports DSCODBCCOMLib
 
 ' The apex tie joints' base: picks the two apex purlins, finds the restraint items already fixed to
 ' the first one, and works out each slope's CS, the roof width and slope and the purlin data.
@@ -14,12 +13,6 @@ Partial Public Class RoofApexTieBase1
   Protected m_RowCount As Integer
   Protected m_WeldRole As Role
 
-  ' The purlin's section data: StandardKEY from UK_SPT_CR_StandardKeys, the rest from the profile.
-  Partial Public Class PurlinSection
-    Public StandardKEY As String = ""
-    Public Height, Thickness, GaugeLines, GaugeLine1, GaugeLine2 As Double
-  End Class
-
   Public Property Purlin1 As StraightBeam
   Public Property Purlin2 As StraightBeam
   Public Property ExistingItems As AstObjectsArr
@@ -32,7 +25,7 @@ Partial Public Class RoofApexTieBase1
   ' The length the setting out divides (the first purlin's) and the first slope in degrees.
   Public Property RoofWidth As Double
   Public Property RoofSlope1 As Double
-  Public Property PurlinData As PurlinSection
+  Public Property PurlinData As RailSectionData
 
   Public ReadOnly Property NumberOfExistingItems As Integer
     Get
@@ -302,7 +295,7 @@ Partial Public Class RoofApexTieBase1
   Private Function RestraintItemsAt(purlin As StraightBeam) As List(Of Object)
     Dim found As New List(Of Object)
     For Each connected As Object In purlin.GetConnectedObjects()
-      If Not CType(connected, IAstObject).IsKindOf(eClassType.ClassBolt) Then Continue For
+      If TypeOf connected IsNot Bolt Then Continue For
       For Each part As Object In CType(connected, Bolt).GetConnectedObjects()
         If part IsNot purlin AndAlso Not found.Contains(part) AndAlso TypeOf part Is StraightBeam _
             AndAlso Array.IndexOf(m_RestrainedNames, CType(part, StraightBeam).getProfType().getSectionName()) >= 0 Then
@@ -335,7 +328,7 @@ Partial Public Class RoofApexTieBase1
     Dim outside As New Point3d
     outside.setFrom(centre)
     v.setFrom(y)
-    v.Multiply(purlin.getProfType().getGeometricalData(eProfCommonData.PCD_Width) * 2.0 + 1000.0)
+    v.Multiply(1000.0)
     outside.Add(v)
     v.Multiply(-1.0)
     Dim face As New Point3d
@@ -360,17 +353,15 @@ Partial Public Class RoofApexTieBase1
   End Function
 
   ' Gauge lines are measured from the bottom flange along the web (SystemCS Z).
-  Private Shared Function GetPurlinData(purlin As StraightBeam) As PurlinSection
-    Dim profile As ProfType = purlin.getProfType()
-    Dim data As New PurlinSection
-    data.Height = profile.getGeometricalData(eProfCommonData.eComBeamDepth)
-    data.Thickness = profile.getGeometricalData(eProfCommonData.PROF_DATA_THICKNESS)
-    data.GaugeLine1 = profile.GaugeLine1
-    data.GaugeLine2 = profile.GaugeLine2
+  Private Shared Function GetPurlinData(purlin As StraightBeam) As RailSectionData
+    Dim data As RailSectionData = RailSectionData.FromBeam(purlin)
+    data.Thickness = purlin.getProfType().getGeometricalData(eProfCommonData.PROF_DATA_THICKNESS)
     data.GaugeLines = If(data.GaugeLine2 > 0.0, 2, 1)
-
-    Dim table As OdbcTable = GeneralHelpers.FindRow("UK_SPT_CR_StandardKeys", profile.getSectionName())
-    If table IsNot Nothing Then data.StandardKEY = table.GetAt(1)
     Return data
   End Function
+End Class
+
+' The apex purlins' section data adds the wall thickness and the number of gauge lines.
+Partial Public Class RailSectionData
+  Public Thickness, GaugeLines As Double
 End Class
