@@ -339,7 +339,7 @@ Partial Public Class RoofAntiSagBase1
         IsRidgeHotRolled = IsRidgeEavesBeam AndAlso IsHotRolled(RidgeEavesBeam)
 
         ' The bay runs between the rafters; with one rafter it is the purlins' overhang beyond it
-        ' (a cantilever); with none, the first purlin's length.
+        ' (a cantilever), the shorter side; with none, the first purlin's length.
         Dim ends = {Local(cs, first.StartPoint).x, Local(cs, first.EndPoint).x}
         Dim x0 = ends.Min(), x1 = ends.Max()
         rafters.Sort(Function(a, b) Local(cs, CrossSectionCentreOf(a)).x.CompareTo(Local(cs, CrossSectionCentreOf(b)).x))
@@ -350,7 +350,7 @@ Partial Public Class RoofAntiSagBase1
             x1 = Local(cs, CrossSectionCentreOf(Rafter2)).x
         ElseIf IsCantilever Then
             Dim r = Local(cs, CrossSectionCentreOf(rafters(0))).x
-            If r - x0 < x1 - r Then
+            If r - x0 > x1 - r Then
                 Rafter1 = rafters(0) : x0 = r
             Else
                 Rafter2 = rafters(0) : x1 = r
