@@ -46,7 +46,7 @@ Partial Public Class UltraRoofApexTieRestraintSystemPage
         Me.TypeList.Location = New System.Drawing.Point(12, 3)
         Me.TypeList.Name = "TypeList"
         Me.TypeList.OcxState = CType(resources.GetObject("TypeList.OcxState"), System.Windows.Forms.AxHost.State)
-        Me.TypeList.tableName = "UK_SPT_CR_RoofApexTieSystemType"
+        Me.TypeList.tableName = "UK_SPT_CR_RoofSystemType"
         Me.TypeList.Size = New System.Drawing.Size(295, 21)
         Me.TypeList.TabIndex = 0
         '
@@ -100,7 +100,7 @@ Partial Public Class UltraRoofApexTieRestraintSystemPage
         Me.CladdingFixingList.Location = New System.Drawing.Point(12, 139)
         Me.CladdingFixingList.Name = "CladdingFixingList"
         Me.CladdingFixingList.OcxState = CType(resources.GetObject("CladdingFixingList.OcxState"), System.Windows.Forms.AxHost.State)
-        Me.CladdingFixingList.tableName = "UK_SPT_CR_RoofApexTieCladdingFixing"
+        Me.CladdingFixingList.tableName = "UK_SPT_CR_RoofCladdingFixing"
         Me.CladdingFixingList.Size = New System.Drawing.Size(295, 21)
         Me.CladdingFixingList.TabIndex = 6
         '
