@@ -69,11 +69,12 @@ Partial Public Class SideAntiSagBase2
         m_SideRails = inputs.GetRange(2, inputs.Count - 2 - If(IsEavesBeam, 1, 0))
         m_RailData = RailSectionData.FromBeam(m_SideRails(0))
         If IsEavesBeam Then
+            ' The eaves beam's gauge lines: two on its web, the third in the middle of its flange.
             Dim eaves = RailSectionData.FromBeam(m_EavesBeam)
             EavesBraceData.EavesBeamHeight = eaves.Height
             EavesBraceData.EavesBeamGaugeLine1 = eaves.GaugeLine1
             EavesBraceData.EavesBeamGaugeLine2 = eaves.GaugeLine2
-            EavesBraceData.EavesBeamGaugeLine3 = eaves.GaugeLine3
+            EavesBraceData.EavesBeamGaugeLine3 = m_EavesBeam.getProfType().getGeometricalData(eProfCommonData.PCD_Width) / 2.0#
         End If
 
         ' Y up the wall, Z out of it (from the supports to the rails), X = Y x Z along the rails.
