@@ -109,6 +109,9 @@ Public Class UltraSideRailAntiSagTests
         Dim restraint = pages.Pages(0).Value, hanger = pages.Pages(2).Value
         Assert.Equal("Tubular", PageControl(restraint, "StrutTypeList").stringKey)
         Assert.True(PageControl(hanger, "SupportHangerCheck").Value)
+        Dim face = PageControl(pages.Pages(1).Value, "FixingFaceList")
+        Assert.Equal("Wide", face.stringKey)
+        Assert.False(face.Enabled)
 
         MessageBoxes.Run(Sub() UserSets(hanger, "SupportHangerCheck", False, "ClickEvent"))
         Dim rebuilt = joint.CreatedObjects.Cast(Of Object).Select(Function(o) o.ToString()).ToArray()
