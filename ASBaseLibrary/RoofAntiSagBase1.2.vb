@@ -6,7 +6,7 @@ Imports DSCGEOMCOMLib
 ' eaves beam, the rafters and the eaves-brace cleats; CreateObjects works out the bay from them.
 Partial Public Class RoofAntiSagBase1
 
-    Public Property LowerHotRolledEavesIsValid As Boolean = True
+    Public Property LowerHotRolledEavesIsValid As Boolean
     Public Property UserDefinedControlInBase As Boolean
     Public Property IsEbCleatsRowsApplyToRoof As Boolean
     Public Property IsLowerEavesStiffenerSelectionRequired As Boolean
@@ -309,9 +309,9 @@ Partial Public Class RoofAntiSagBase1
         UpperEavesBraceCleats = ThisJoint.CreateObjectsArray()
         Dim rafters As New List(Of StraightBeam)
         Dim lower As New List(Of StraightBeam), upper As New List(Of StraightBeam)
-        Dim topY = Local(cs, CrossSectionCentreOf(last)).y
+        Dim topY = Centre(cs, last).y
         For Each b In m_Picked
-            Dim p = Local(cs, CrossSectionCentreOf(b))
+            Dim p = Centre(cs, b)
             Dim along = b.EndPoint.Subtract(b.StartPoint)
             If m_EavesBraceCleats.Contains(b.getProfType().getSectionName(), StringComparer.OrdinalIgnoreCase) Then
                 If p.y < topY / 2 Then lower.Add(b) Else upper.Add(b)
@@ -325,10 +325,10 @@ Partial Public Class RoofAntiSagBase1
         Next
         If Not IsLowerEavesStiffenerSelectionRequired Then lower.Clear()
         If Not IsUpperEavesStiffenerSelectionRequired Then upper.Clear()
-        For Each c In lower.OrderBy(Function(b) Local(cs, CrossSectionCentreOf(b)).x)
+        For Each c In lower.OrderBy(Function(b) Centre(cs, b).x)
             LowerEavesBraceCleats.Add(c)
         Next
-        For Each c In upper.OrderBy(Function(b) Local(cs, CrossSectionCentreOf(b)).x)
+        For Each c In upper.OrderBy(Function(b) Centre(cs, b).x)
             UpperEavesBraceCleats.Add(c)
         Next
         IsBottomEavesHotRolled = IsEavesBeam AndAlso IsHotRolled(EavesBeam)
@@ -342,14 +342,14 @@ Partial Public Class RoofAntiSagBase1
         ' (a cantilever), the shorter side; with none, the first purlin's length.
         Dim ends = {Local(cs, first.StartPoint).x, Local(cs, first.EndPoint).x}
         Dim x0 = ends.Min(), x1 = ends.Max()
-        rafters.Sort(Function(a, b) Local(cs, CrossSectionCentreOf(a)).x.CompareTo(Local(cs, CrossSectionCentreOf(b)).x))
+        rafters.Sort(Function(a, b) Centre(cs, a).x.CompareTo(Centre(cs, b).x))
         IsCantilever = rafters.Count = 1
         If rafters.Count >= 2 Then
             Rafter1 = rafters(0) : Rafter2 = rafters(rafters.Count - 1)
-            x0 = Local(cs, CrossSectionCentreOf(Rafter1)).x
-            x1 = Local(cs, CrossSectionCentreOf(Rafter2)).x
+            x0 = Centre(cs, Rafter1).x
+            x1 = Centre(cs, Rafter2).x
         ElseIf IsCantilever Then
-            Dim r = Local(cs, CrossSectionCentreOf(rafters(0))).x
+            Dim r = Centre(cs, rafters(0)).x
             If r - x0 > x1 - r Then
                 Rafter1 = rafters(0) : x0 = r
             Else
@@ -389,8 +389,9 @@ Partial Public Class RoofAntiSagBase1
         Return q
     End Function
 
-    Private Shared Function CrossSectionCentreOf(b As StraightBeam) As Point3d
-        Return GeometryHelpers.CrossSectionCentre(b)
+    ' The beam's cross-section centre at its middle, in cs.
+    Private Shared Function Centre(cs As CS3d, b As StraightBeam) As Point3d
+        Return Local(cs, GeometryHelpers.CrossSectionCentre(b))
     End Function
 
     ' Cold-rolled sections are lipped Z or C sections; any other section is hot-rolled.
@@ -400,16 +401,14 @@ Partial Public Class RoofAntiSagBase1
     End Function
 
     ' The eaves beam's own sizes, which GetEavesBraceData leaves to the caller.
-    Private Shared Function EavesBraceOf(b As StraightBeam) As EavesBrace
+    Private Function EavesBraceOf(b As StraightBeam) As EavesBrace
         Dim e As New EavesBrace
         If b Is Nothing Then Return e
-        Dim p = b.getProfType()
-        e.KEY = p.getSectionName()
-        e.EavesBeamHeight = p.Height
-        e.EavesBeamThickness = p.Thickness
-        e.EavesBeamGaugeLine1 = p.GaugeLine1
-        e.EavesBeamGaugeLine2 = p.GaugeLine2
-        e.EavesBeamGaugeLine3 = p.Width / 2
+        Dim d = RailSectionData.FromBeam(b)
+        e.EavesBeamThickness = SideAntiSagBase2.GetRailThickness(b, ManufacturerName)
+        e.EavesBeamGaugeLine1 = d.GaugeLine1
+        e.EavesBeamGaugeLine2 = d.GaugeLine2
+        e.EavesBeamGaugeLine3 = d.GaugeLine3
         Return e
     End Function
 End Class
