@@ -17,11 +17,23 @@ Public Class UltraRoofAntiSagTests
     End Function
 
     ' A shipped model with the second rafter (and the purlins' and eaves beams' far ends) moved to
-    ' span and extra lines added, as a temporary file.
-    Private Shared Function Changed(name As String, span As Double, ParamArray extra() As String) As String
+    ' span, turned about the eaves line (world X) by turn degrees and extra lines added, as a
+    ' temporary file.
+    Private Shared Function Changed(name As String, span As Double, turn As Double, ParamArray extra() As String) As String
+        Dim inv = Globalization.CultureInfo.InvariantCulture
+        Dim c = Math.Cos(turn * Math.PI / 180), s = Math.Sin(turn * Math.PI / 180)
+        Dim lines = File.ReadAllText("models/" & name).Replace(" 7000 ", " " & span & " ").Replace("7300 ", span + 300 & " ").Split(vbLf(0)).ToList()
+        For i = 0 To lines.Count - 1
+            Dim f = lines(i).Split(" "c)
+            Dim at = If(f(0) = "bolt", 3, If(f(0) = "beam", Array.FindIndex(f, Function(t) t.EndsWith("""")) + 1, f.Length))
+            For k = at To Math.Min(at + 6, f.Length - 3) Step 3
+                Dim y = Double.Parse(f(k + 1), inv), z = Double.Parse(f(k + 2), inv)
+                f(k + 1) = (y * c - z * s).ToString(inv) : f(k + 2) = (y * s + z * c).ToString(inv)
+            Next
+            lines(i) = String.Join(" ", f)
+        Next
         Dim path = IO.Path.GetTempFileName()
-        Dim text = File.ReadAllText("models/" & name).Replace(" 7000 ", " " & span & " ").Replace("7300 ", span + 300 & " ")
-        File.WriteAllText(path, text & String.Join(vbLf, extra) & vbLf)
+        File.WriteAllLines(path, lines.Concat(extra))
         Return path
     End Function
 
@@ -103,16 +115,18 @@ Public Class UltraRoofAntiSagTests
         Assert.Contains(Printed(joint), Function(l) l.StartsWith("StraightBeam SRS#100") AndAlso l.Contains("(1000,"))
     End Sub
 
-    ' The restraint table for this bay (slope 10 degrees, an eaves beam) by cladding and span.
+    ' The restraint table for this bay (on an eaves beam) by cladding, slope and span.
     <Theory>
-    <InlineData("Restraining", 7000, False, "ROOF_PURLINTIE", 3500, 2333.3, 4)>
-    <InlineData("Restraining", 7000, True, "ROOF_PURLINTIE", 0, 2333.3, 1)>
-    <InlineData("Restraining", 9500, False, "ROOF_PURLINTIE", 3166.7, 3166.7, 8)>
-    <InlineData("NonRestraining", 7000, False, "ROOF_SRS", 2333.3, 2333.3, 8)>
-    <InlineData("NonRestraining", 9500, False, "ROOF_SRS", 2375, 2375, 12)>
-    <InlineData("TiledSteelDeck", 7000, False, "ROOF_PURLINTIE", 2333.3, 2333.3, 8)>
-    Public Sub RestraintTableSetsTheRowsByCladdingAndSpan(cladding As String, span As Double, fewerRows As Boolean, strut As String, row As Double, eavesRow As Double, struts As Integer)
-        Dim joint = Program.Start(ProgId, Changed("roof-bay.model", span, "set CladdingType " & cladding, "set DecreaseNoOfStandardRows " & fewerRows))
+    <InlineData("Restraining", 10, 7000, False, "ROOF_PURLINTIE", 3500, 2333.3, 4)>
+    <InlineData("Restraining", 10, 7000, True, "ROOF_PURLINTIE", 0, 2333.3, 1)>
+    <InlineData("Restraining", 10, 9500, False, "ROOF_PURLINTIE", 3166.7, 3166.7, 8)>
+    <InlineData("NonRestraining", 10, 7000, False, "ROOF_SRS", 2333.3, 2333.3, 8)>
+    <InlineData("NonRestraining", 10, 9500, False, "ROOF_SRS", 2375, 2375, 12)>
+    <InlineData("TiledSteelDeck", 10, 7000, False, "ROOF_PURLINTIE", 2333.3, 2333.3, 8)>
+    <InlineData("Restraining", 35, 7000, False, "ROOF_SRS", 2333.3, 2333.3, 8)>
+    <InlineData("NonRestraining", 50, 7000, False, "ROOF_HDSRS", 2333.3, 2333.3, 8)>
+    Public Sub RestraintTableSetsTheRowsByCladdingSlopeAndSpan(cladding As String, slope As Double, span As Double, fewerRows As Boolean, strut As String, row As Double, eavesRow As Double, struts As Integer)
+        Dim joint = Program.Start(ProgId, Changed("roof-bay.model", span, slope - 10, "set CladdingType " & cladding, "set DecreaseNoOfStandardRows " & fewerRows))
         Assert.Equal(strut, CStr(joint.Rule.MainStrutType))
         Assert.Equal(row, CDbl(joint.Rule.SettingOut1), 1)
         Assert.Equal(eavesRow, CDbl(joint.Rule.EavesBraceSettingOut1), 1)
@@ -122,7 +136,7 @@ Public Class UltraRoofAntiSagTests
 
     <Fact>
     Public Sub TiledSteelDeckBeyond9000Cancels()
-        Dim boxes = MessageBoxes.Run(Sub() Assert.ThrowsAny(Of Exception)(Sub() Program.Start(ProgId, Changed("roof-bay.model", 9500, "set CladdingType TiledSteelDeck"))))
+        Dim boxes = MessageBoxes.Run(Sub() Assert.ThrowsAny(Of Exception)(Sub() Program.Start(ProgId, Changed("roof-bay.model", 9500, 0, "set CladdingType TiledSteelDeck"))))
         Assert.Contains("Tiled cladding on a steel deck is designed for bays up to 9000 mm; this bay spans 9500", boxes.Texts)
     End Sub
 
