@@ -400,7 +400,8 @@ Partial Public Class RoofAntiSagBase1
         Return Not ((p.SectionKind = "Z" OrElse p.SectionKind = "C") AndAlso p.Lip > 0)
     End Function
 
-    ' The eaves beam's own sizes, which GetEavesBraceData leaves to the caller.
+    ' The eaves beam's own sizes, which GetEavesBraceData leaves to the caller; its flange gauge line
+    ' is taken mid-flange.
     Private Function EavesBraceOf(b As StraightBeam) As EavesBrace
         Dim e As New EavesBrace
         If b Is Nothing Then Return e
@@ -408,7 +409,7 @@ Partial Public Class RoofAntiSagBase1
         e.EavesBeamThickness = SideAntiSagBase2.GetRailThickness(b, ManufacturerName)
         e.EavesBeamGaugeLine1 = d.GaugeLine1
         e.EavesBeamGaugeLine2 = d.GaugeLine2
-        e.EavesBeamGaugeLine3 = d.GaugeLine3
+        e.EavesBeamGaugeLine3 = b.getProfType().Width / 2
         Return e
     End Function
 End Class
