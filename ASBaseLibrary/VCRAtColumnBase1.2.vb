@@ -63,7 +63,8 @@ Partial Public Class VCRAtColumnBase1
         Dim rail As StraightBeam = If(isLeft, m_LeftSideRails(0), m_RightSideRails(0))
         m_RailData = RailSectionData.FromBeam(rail)
         m_EavesBraceData = New EavesBrace
-        If IsEavesBeam Then m_EavesBraceData.EavesBeamGaugeLine3 = RailSectionData.FromBeam(If(m_LeftEavesBeam, m_RightEavesBeam)).GaugeLine3
+        ' The eaves beam's bolts go through the middle of its flange.
+        If IsEavesBeam Then m_EavesBraceData.EavesBeamGaugeLine3 = If(m_LeftEavesBeam, m_RightEavesBeam).getProfType().getGeometricalData(eProfCommonData.PCD_Width) / 2.0#
 
         Dim xDir As Vector3d = rail.EndPoint.Subtract(rail.StartPoint)
         xDir.Normalize()
