@@ -62,7 +62,7 @@ Partial Class UltraVRatColumnVerticalRailsPage
         Me.FixingFaceList.Location = New System.Drawing.Point(10, 13)
         Me.FixingFaceList.Name = "FixingFaceList"
         Me.FixingFaceList.OcxState = CType(resources.GetObject("FixingFaceList.OcxState"), System.Windows.Forms.AxHost.State)
-        Me.FixingFaceList.tableName = "UK_SPT_CR_VerticalRailFixingFace"
+        Me.FixingFaceList.tableName = "UK_SPT_CR_VRFixingFace"
         Me.FixingFaceList.Size = New System.Drawing.Size(295, 21)
         Me.FixingFaceList.TabIndex = 41
         '
