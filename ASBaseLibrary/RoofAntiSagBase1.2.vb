@@ -291,7 +291,7 @@ Partial Public Class RoofAntiSagBase1
         Dim cs As New CS3d
         Dim x = first.EndPoint.Subtract(first.StartPoint)
         x.Normalize()
-        cs.ZAxis = first.getSysCSStart().YAxis
+        cs.ZAxis = first.getSysCSStart().ZAxis
         If last.StartPoint.Subtract(first.StartPoint).GetAngle(cs.ZAxis.CrossProduct(x)) > Math.PI / 2 Then x.Multiply(-1)
         cs.XAxis = x
         cs.YAxis = cs.ZAxis.CrossProduct(x)

@@ -309,7 +309,7 @@ Partial Public Class RoofApexTieBase1
   Private Shared Function SlopeCS(purlin As StraightBeam, other As StraightBeam) As CS3d
     Dim beamCS As CS3d = purlin.getSysCSMid()
     Dim x As Vector3d = beamCS.XAxis
-    Dim z As Vector3d = beamCS.YAxis
+    Dim z As Vector3d = beamCS.ZAxis
     If z.z < 0.0 Then z.Multiply(-1.0)
     Dim y As Vector3d = z.CrossProduct(x)
     If Dot(other.getSysCSMid().Origin.Subtract(beamCS.Origin), y) < 0.0 Then

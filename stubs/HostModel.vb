@@ -4,8 +4,9 @@ Imports DSCGEOMCOMLib
 Namespace AstSTEELAUTOMATIONLib
 
     ' Lines: beam NAME CLASS "SECTION" x1 y1 z1 x2 y2 z2 ux uy uz | bolt NAME DIAMETER x y z nx ny nz BEAM...
-    ' | pick NAME... | set PROPERTY VALUE; '#' starts a comment. Bolt lines with one NAME make one
-    ' group (one bolt a line). A beam's role is named after it.
+    ' | pick NAME... | set PROPERTY VALUE; '#' starts a comment. u is the section's height direction
+    ' (the beam's Z; a flat's thickness). Bolt lines with one NAME make one group (one bolt a line).
+    ' A beam's role is named after it.
     Partial Public Class HostModel
         Public ReadOnly Property Objects As New Dictionary(Of String, Object)
         Public ReadOnly Property Picks As New List(Of Object)

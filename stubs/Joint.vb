@@ -139,7 +139,11 @@ Namespace AstSTEELAUTOMATIONLib
         End Function
 
         Public Function CreateStraightBeam(className As String, sectionName As String, role As Role, pStart As Point3d, pEnd As Point3d, cs As CS3d) As StraightBeam
-            Return New StraightBeam(className, ProfType.Find(sectionName), role, pStart, pEnd, cs.YAxis)
+            ' The height runs along cs's Z; where that runs along the axis, Z = axis x cs's Y.
+            Dim up = cs.ZAxis
+            Dim x = pEnd.Subtract(pStart)
+            If up.CrossProduct(x).Length < 0.000001 * x.Length Then up = x.CrossProduct(cs.YAxis)
+            Return New StraightBeam(className, ProfType.Find(sectionName), role, pStart, pEnd, up)
         End Function
 
         ' nx x ny bolts, dx and dy apart, centred on cs's origin in its XY plane; the axis is cs's Z.

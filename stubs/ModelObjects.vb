@@ -92,7 +92,7 @@ Namespace AstSTEELAUTOMATIONLib
         ' The bolts joined to the beam in the model (see Joint.CreatedObjects, HostModel).
         Friend ReadOnly Connected As New List(Of Object)
 
-        ' up: the section's height direction; only its part square to the axis counts.
+        ' up: the section's height direction (the beam's Z); only its part square to the axis counts.
         Public Sub New(className As String, profile As ProfType, role As Role, p1 As Point3d, p2 As Point3d, up As Vector3d)
             Me.ClassName = className
             Me.Role = role
@@ -132,17 +132,18 @@ Namespace AstSTEELAUTOMATIONLib
             Return m_Profile
         End Function
 
-        ' Beam CS at a point of the system line: X start->end, Y the height direction, Z = X x Y.
+        ' Beam CS at a point of the system line: X start->end, Z the height direction, Y = Z x X
+        ' (the web normal, the section's width direction).
         Private Function SysCS(at As Point3d) As CS3d
             Dim x = m_End.Subtract(m_Start)
             x.Normalize()
-            Dim y = m_Up.Copy()
+            Dim z = m_Up.Copy()
             Dim along = x.Copy()
-            along.Multiply(y.Dot(x))
-            y.Create(y.x - along.x, y.y - along.y, y.z - along.z)
-            If y.Length < 0.000001 Then y = x.CrossProduct(If(Math.Abs(x.z) < 0.9, Vector3d.Make(0, 0, 1), Vector3d.Make(1, 0, 0)))
-            y.Normalize()
-            Return CS3d.Make(at, x, y)
+            along.Multiply(z.Dot(x))
+            z.Create(z.x - along.x, z.y - along.y, z.z - along.z)
+            If z.Length < 0.000001 Then z = x.CrossProduct(If(Math.Abs(x.z) < 0.9, Vector3d.Make(0, 0, 1), Vector3d.Make(1, 0, 0)))
+            z.Normalize()
+            Return CS3d.Make(at, x, z.CrossProduct(x))
         End Function
 
         Public Function getSysCSStart() As CS3d
@@ -165,12 +166,13 @@ Namespace AstSTEELAUTOMATIONLib
             End Select
         End Function
 
-        ' The section's own CS at the start: origin at the section's centre point (0,0 of its outline).
+        ' The section's own CS at the start: origin at the section's centre point (0,0 of its outline,
+        ' whose u runs along Z and v along -Y).
         Public ReadOnly Property PhysCS As CS3d
             Get
                 Dim cs = getSysCSStart()
                 Dim r = m_Profile.RefPoint(refAxis)
-                cs.TranslateCS(Vector3d.Make(0, -r(0), -r(1)))
+                cs.TranslateCS(Vector3d.Make(0, r(1), -r(0)))
                 Return cs
             End Get
         End Property
@@ -179,7 +181,7 @@ Namespace AstSTEELAUTOMATIONLib
         Public Sub getRefAxisWCS(axis As eProfRefAxis, ByRef pt As Point3d, ByRef dir As Vector3d)
             Dim cs = PhysCS
             Dim r = m_Profile.RefPoint(axis)
-            cs.TranslateCS(Vector3d.Make(0, r(0), r(1)))
+            cs.TranslateCS(Vector3d.Make(0, -r(1), r(0)))
             pt = cs.Origin
             dir = cs.XAxis
         End Sub
@@ -192,7 +194,7 @@ Namespace AstSTEELAUTOMATIONLib
             Dim d = direction.Copy() : d.TransformBy(inv)
             Dim len = m_End.DistanceTo(m_Start)
             Dim best As Double = Double.NaN
-            For Each iv In m_Profile.LineIntervals(o, d, len)
+            For Each iv In m_Profile.LineIntervals(Point3d.Make(o.x, o.z, -o.y), Vector3d.Make(d.x, d.z, -d.y), len)
                 Dim t = If(iv(0) > 0, iv(0), If(iv(1) < 0, iv(1), 0))
                 If Double.IsNaN(best) OrElse Math.Abs(t) < Math.Abs(best) Then best = t
             Next

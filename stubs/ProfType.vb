@@ -3,7 +3,7 @@ Imports DSCGEOMCOMLib
 
 Namespace AstSTEELAUTOMATIONLib
 
-    ' A section's outline in its own plane: u along the beam's Y (height), v along Z; (0,0) is the
+    ' A section's outline in its own plane: u along the beam's Z (height), v along -Y; (0,0) is the
     ' web centre at mid-height (Z, C, I), the centre (tubes, rods, flats, boxes) or the middle of
     ' the bounding box (angles).
     Partial Public Class ProfType
@@ -47,8 +47,8 @@ Namespace AstSTEELAUTOMATIONLib
                     Box(h - t, h, -b / 2, b / 2)
                 Case "CHS", "ROD"
                     m_Rings.Add({h, If(SectionKind = "ROD" OrElse t <= 0, 0, Math.Max(h - t, 0))})
-                Case Else    ' FLAT: Height wide, Thickness thick
-                    Box(-h, h, -t / 2, t / 2)
+                Case Else    ' FLAT: lies flat, Height (its width) across, Thickness up
+                    Box(-t / 2, t / 2, -h, h)
             End Select
         End Sub
 

@@ -77,8 +77,8 @@ Public Class UltraRoofAntiSagTests
         Assert.Equal("UserDefined", CStr(joint.Rule.EavesBraceSystemType))
         Assert.Equal(2358.0, CDbl(joint.Rule.EavesBraceSettingOut1), 1)
         Assert.Equal(2334.0, CDbl(joint.Rule.EavesBraceSettingOut2), 1)
-        Assert.Equal({"EB#540 L 50x50x5 (2312,-163.6,-198.2)-(2312,168,194.1)", "EB#541 L 50x50x5 (4646,-163.6,-198.2)-(4646,168,194.1)",
-                      "EB#540 L 50x50x5 (2312,7320.9,1117.9)-(2312,7282.1,1321.3)", "EB#541 L 50x50x5 (4646,7320.9,1117.9)-(4646,7282.1,1321.3)"},
+        Assert.Equal({"EB#540 L 50x50x5 (2312,-62.3,-100.5)-(2312,168,194.1)", "EB#541 L 50x50x5 (4646,-62.3,-100.5)-(4646,168,194.1)",
+                      "EB#540 L 50x50x5 (2312,7418.6,1219.2)-(2312,7282.1,1321.3)", "EB#541 L 50x50x5 (4646,7418.6,1219.2)-(4646,7282.1,1321.3)"},
                      lines.Where(Function(l) l.StartsWith("StraightBeam EB#")).Select(Function(l) l.Substring(13)))
         ' The cleats' own web bolts hold the braces; without cleats each brace gets new ones.
         Assert.DoesNotContain(lines, Function(l) l.StartsWith("Bolt Bolt#4 "))

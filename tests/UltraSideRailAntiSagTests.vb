@@ -147,8 +147,8 @@ Public Class UltraSideRailAntiSagTests
     <Fact>
     Public Sub BracesClearTheRailCleatOfTheirOwnSide()
         Dim lines As String() = Nothing
-        Build(Changed("side-wall.model", {}, "beam CL1 Cleat ""FL 60x6"" 0 0 2796.1 0 -150 2796.1 1 0 0",
-                      "beam CL2 Cleat ""FL 100x8"" 7000 0 2795.1 7000 -150 2795.1 1 0 0",
+        Build(Changed("side-wall.model", {}, "beam CL1 Cleat ""FL 60x6"" 0 0 2796.1 0 -150 2796.1 0 0 1",
+                      "beam CL2 Cleat ""FL 100x8"" 7000 0 2795.1 7000 -150 2795.1 0 0 1",
                       "bolt B1 12 33 -60 2799.1 0 0 1 CL1 R2", "bolt B2 12 6940 -60 2799.1 0 0 1 CL2 R2",
                       "set SideDiagonalBraceTopFixingLeft RailCleatNonStandard", "set SideDiagonalBraceTopFixingRight RailCleatNonStandard",
                       "set SideDiagonalBraceBoltPositionXRight 60"), lines)
