@@ -43,7 +43,7 @@ Public Class UltraRoofAntiSagTests
     End Function
 
     <Fact>
-    Public Sub StandardLayoutTiesTheBaysAndStrutsTheBracedOne()
+    Public Sub StandardLayoutTiesTheBaysStrutsAndBracesTheBracedOne()
         Dim joint = Program.Start(ProgId, "models/roof-bay.model")
         Dim lines = Printed(joint)
         Assert.Equal("ROOF_PURLINTIE", CStr(joint.Rule.MainStrutType))
@@ -56,12 +56,8 @@ Public Class UltraRoofAntiSagTests
         Assert.Equal(2, lines.Count(Function(l) l.StartsWith("Bolt Bolt#2 M12x1 ")))
         Assert.Equal(2, lines.Count(Function(l) l.StartsWith("BeamMultiContourNotch Not_Visible PT#4230")))
         Assert.Contains("Hole Hole D14 (3500,7280.3,1320.9) (3500,7258.6,1444)", lines)
-    End Sub
-
-    <Fact>
-    Public Sub DiagonalBracesRunFromTheBracedBayToTheRafters()
-        Dim joint = Program.Start(ProgId, "models/roof-bay.model")
-        Dim lines = Printed(joint)
+        ' Eaves braces without picked cleats get new web bolts; the diagonal braces run from the braced bay to the rafters.
+        Assert.Equal(4, lines.Count(Function(l) l.StartsWith("Bolt Bolt#4 ")))
         Assert.Contains("StraightBeam DB#910 L 50x50x5 (3500,1990.2,351)-(0,3741.4,659.7)", lines)
         Assert.Contains("StraightBeam DB#9100 L 50x50x5 (3500,1990.2,351)-(7000,3741.4,659.7)", lines)
         Assert.Contains("Bolt Bolt#3 M12x1 (0,3741.4,659.7)", lines)
@@ -80,9 +76,8 @@ Public Class UltraRoofAntiSagTests
         Assert.Equal({"EB#540 L 50x50x5 (2312,-62.3,-100.5)-(2312,168,194.1)", "EB#541 L 50x50x5 (4646,-62.3,-100.5)-(4646,168,194.1)",
                       "EB#540 L 50x50x5 (2312,7418.6,1219.2)-(2312,7282.1,1321.3)", "EB#541 L 50x50x5 (4646,7418.6,1219.2)-(4646,7282.1,1321.3)"},
                      lines.Where(Function(l) l.StartsWith("StraightBeam EB#")).Select(Function(l) l.Substring(13)))
-        ' The cleats' own web bolts hold the braces; without cleats each brace gets new ones.
+        ' The cleats' own web bolts hold the braces.
         Assert.DoesNotContain(lines, Function(l) l.StartsWith("Bolt Bolt#4 "))
-        Assert.Equal(4, Printed(Program.Start(ProgId, "models/roof-bay.model")).Count(Function(l) l.StartsWith("Bolt Bolt#4 ")))
     End Sub
 
     <Fact>

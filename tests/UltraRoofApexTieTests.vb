@@ -44,15 +44,6 @@ Public Class UltraRoofApexTieTests
     End Sub
 
     <Fact>
-    Public Sub UserDefinedArrangementTakesTheRestOfTheWidthAsThirdDistance()
-        Dim joint = Program.Start(ProgId, "models/roof-apex-userdefined.model")
-        Assert.Equal(4000.0, CDbl(joint.Rule.SettingOut3))
-        Assert.Equal({"StraightBeam AT#10 ULT PurlinTie (1980,-189.9,-62.2)-(1980,189.9,-62.2)",
-                      "StraightBeam AT#11 ULT PurlinTie (4980,-189.9,-62.2)-(4980,189.9,-62.2)"},
-                     Beams(Printed(joint)))
-    End Sub
-
-    <Fact>
     Public Sub CladdingChoosesTheBuildType()
         ' Non-restraining cladding: an angle strut bolted to a cleat on each purlin, per row.
         Dim angle = Build("models/roof-apex.model", Sub(rule) rule.CladdingType = "NonRestrained")
@@ -92,6 +83,7 @@ Public Class UltraRoofApexTieTests
             Assert.Equal("UserDefined", CType(page.Controls("TypeList"), AxASTCONTROLSLib.AxAstComboTableControl).stringKey)
             Assert.Equal(3000.0, edit("SettingOut2Edit").DoubleValue)
             Assert.False(edit("SettingOut3Edit").Enabled)
+            ' User-defined: the third distance is the rest of the width.
             edit("SettingOut1Edit").DoubleValue = 2500
             Assert.Equal(3500.0, edit("SettingOut3Edit").DoubleValue)
             Assert.Equal("StraightBeam AT#10 ULT PurlinTie (2480,-189.9,-62.2)-(2480,189.9,-62.2)", joint.CreatedObjects(0).ToString())

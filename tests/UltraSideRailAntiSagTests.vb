@@ -36,7 +36,7 @@ Public Class UltraSideRailAntiSagTests
     End Function
 
     <Fact>
-    Public Sub TubularStrutsStandPerBayAndRowWithTheirBoltsAndHoles()
+    Public Sub TubularStrutsEavesHangersAndBracesOnTheShippedWall()
         Dim lines As String() = Nothing
         Build(Model("side-wall.model"), lines)
         ' Thirds of the 7000 bay in each of the three bays, bottom to top, whatever order the rails were picked in.
@@ -49,6 +49,17 @@ Public Class UltraSideRailAntiSagTests
                      Starting(lines, "StraightBeam TS#9").Where(Function(l) Not l.Contains("TS#93")))
         Assert.Contains("Bolt Bolt#7 M12x1 (2333.3,-162,999.1)", lines)
         Assert.Contains("Hole Hole D14 (2333.3,-37,6399.1) (2333.3,-162,6399.1)", lines)
+        ' Eaves hangers and stiffeners above the top rail.
+        Assert.Equal({"StraightBeam TS#930 ULT TubularStrut 1F (2333.3,-162,6399.1)-(2333.3,-162,7660)",
+                      "StraightBeam TS#931 ULT TubularStrut 1F (4666.7,-162,6399.1)-(4666.7,-162,7660)"}, Starting(lines, "StraightBeam TS#93"))
+        Assert.Equal({"StraightBeam EavesStiffener#40 ULT EBAC200 (2483.3,-190,7720)-(2183.3,-190,7720)",
+                      "StraightBeam EavesStiffener#41 ULT EBAC200 (4816.7,-190,7720)-(4516.7,-190,7720)"}, Starting(lines, "StraightBeam EavesStiffener#"))
+        Assert.Contains("Bolt Bolt#8 M12x2 (2333.3,-200,7737) (2333.3,-200,7862)", lines)
+        ' Diagonal braces from the struts to the supports in the braced bay.
+        Assert.Equal({"StraightBeam DB#2100 CHS 48.3x3.2 (2283.3,-47,1050.9)-(40,-47,2759.1)",
+                      "StraightBeam DB#201 CHS 48.3x3.2 (4716.7,-47,1050.9)-(6960,-47,2759.1)"}, Starting(lines, "StraightBeam DB#"))
+        Assert.Equal(2, Starting(lines, "StraightBeam DBCleat#").Length)
+        Assert.Equal(2, Starting(lines, "Weld Weld#15").Length)
     End Sub
 
     <Theory>
@@ -65,28 +76,11 @@ Public Class UltraSideRailAntiSagTests
     End Sub
 
     <Fact>
-    Public Sub EavesHangersAndStiffenersOnlyWhereTheWallHasAnEavesBeam()
+    Public Sub AWallWithoutAnEavesBeamGetsNoEavesHangersOrStiffeners()
         Dim lines As String() = Nothing
-        Build(Model("side-wall.model"), lines)
-        Assert.Equal({"StraightBeam TS#930 ULT TubularStrut 1F (2333.3,-162,6399.1)-(2333.3,-162,7660)",
-                      "StraightBeam TS#931 ULT TubularStrut 1F (4666.7,-162,6399.1)-(4666.7,-162,7660)"}, Starting(lines, "StraightBeam TS#93"))
-        Assert.Equal({"StraightBeam EavesStiffener#40 ULT EBAC200 (2483.3,-190,7720)-(2183.3,-190,7720)",
-                      "StraightBeam EavesStiffener#41 ULT EBAC200 (4816.7,-190,7720)-(4516.7,-190,7720)"}, Starting(lines, "StraightBeam EavesStiffener#"))
-        Assert.Contains("Bolt Bolt#8 M12x2 (2333.3,-200,7737) (2333.3,-200,7862)", lines)
-
         Build(Model("side-wall-no-eaves.model"), lines)
         Assert.Empty(Starting(lines, "StraightBeam TS#93"))
         Assert.Empty(Starting(lines, "StraightBeam EavesStiffener#"))
-    End Sub
-
-    <Fact>
-    Public Sub DiagonalBracesRunFromTheStrutsToTheSupportsInTheBracedBay()
-        Dim lines As String() = Nothing
-        Build(Model("side-wall.model"), lines)
-        Assert.Equal({"StraightBeam DB#2100 CHS 48.3x3.2 (2283.3,-47,1050.9)-(40,-47,2759.1)",
-                      "StraightBeam DB#201 CHS 48.3x3.2 (4716.7,-47,1050.9)-(6960,-47,2759.1)"}, Starting(lines, "StraightBeam DB#"))
-        Assert.Equal(2, Starting(lines, "StraightBeam DBCleat#").Length)
-        Assert.Equal(2, Starting(lines, "Weld Weld#15").Length)
     End Sub
 
     Private Shared Function PageControl(page As Control, name As String) As Object
