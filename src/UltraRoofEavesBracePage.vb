@@ -26,7 +26,18 @@ Public Class UltraRoofEavesBracePage
     Public Overrides Sub UpdateDisplay()
         m_IsInitialising = True
         m_ThisRule.Joint.LoadData(m_ThisRule)
-        UltraRoofRestraintSystemPage.Fill(Me, m_ThisRule)
+        EavesBraceSystemTypeList.stringKey = m_ThisRule.EavesBraceSystemType
+        EavesBraceTypeList.stringKey = m_ThisRule.EavesBraceType
+        EavesBraceTopTypeList.stringKey = m_ThisRule.EavesBraceTopType
+        EavesBraceSettingOut1Edit.DoubleValue = m_ThisRule.EavesBraceSettingOut1
+        EavesBraceSettingOut2Edit.DoubleValue = m_ThisRule.EavesBraceSettingOut2
+        EavesBraceSettingOut3Edit.DoubleValue = m_ThisRule.EavesBraceSettingOut3
+        EavesBraceSettingOut4Edit.DoubleValue = m_ThisRule.EavesBraceSettingOut4
+        EavesBraceSettingOut5Edit.DoubleValue = m_ThisRule.EavesBraceSettingOut5
+        UnderPurlinCleatGapEdit.DoubleValue = m_ThisRule.UnderPurlinCleatGap
+        EavesBraceCSKBoltCheck.Value = m_ThisRule.EavesBraceCSKBolt
+        EavesBraceSiffenerCheck.Value = m_ThisRule.EavesBraceSiffener
+        ShopAssemblyForUnderPurlinCleatCheck.Value = m_ThisRule.ShopAssemblyForUnderPurlinCleat
 
         ' The gaps are the user's only for a user-defined system (picked cleats make it one); the
         ' last one is what the bay leaves.
@@ -43,16 +54,103 @@ Public Class UltraRoofEavesBracePage
         m_IsInitialising = False
     End Sub
 
-    Private Sub List_SelChange(ByVal sender As Object, ByVal e As EventArgs) Handles EavesBraceSystemTypeList.SelChange, EavesBraceTypeList.SelChange, EavesBraceTopTypeList.SelChange
-        If Not m_IsInitialising Then UltraRoofRestraintSystemPage.Edit(Me, sender, sender.stringKey)
+    Private Sub EavesBraceSystemTypeList_SelChange(ByVal sender As Object, ByVal e As EventArgs) Handles EavesBraceSystemTypeList.SelChange
+        If Not m_IsInitialising AndAlso m_ThisRule.EavesBraceSystemType <> EavesBraceSystemTypeList.stringKey Then
+            m_ThisRule.EavesBraceSystemType = EavesBraceSystemTypeList.stringKey
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
+        End If
     End Sub
 
-    Private Sub Edit_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles EavesBraceSettingOut1Edit.ValueChanged, EavesBraceSettingOut2Edit.ValueChanged, EavesBraceSettingOut3Edit.ValueChanged, EavesBraceSettingOut4Edit.ValueChanged, UnderPurlinCleatGapEdit.ValueChanged
-        If Not m_IsInitialising Then UltraRoofRestraintSystemPage.Edit(Me, sender, sender.DoubleValue)
+    Private Sub EavesBraceTypeList_SelChange(ByVal sender As Object, ByVal e As EventArgs) Handles EavesBraceTypeList.SelChange
+        If Not m_IsInitialising AndAlso m_ThisRule.EavesBraceType <> EavesBraceTypeList.stringKey Then
+            m_ThisRule.EavesBraceType = EavesBraceTypeList.stringKey
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
+        End If
     End Sub
 
-    Private Sub Check_ClickEvent(ByVal sender As Object, ByVal e As EventArgs) Handles EavesBraceCSKBoltCheck.ClickEvent, EavesBraceSiffenerCheck.ClickEvent, ShopAssemblyForUnderPurlinCleatCheck.ClickEvent
-        If Not m_IsInitialising Then UltraRoofRestraintSystemPage.Edit(Me, sender, sender.Value)
+    Private Sub EavesBraceTopTypeList_SelChange(ByVal sender As Object, ByVal e As EventArgs) Handles EavesBraceTopTypeList.SelChange
+        If Not m_IsInitialising AndAlso m_ThisRule.EavesBraceTopType <> EavesBraceTopTypeList.stringKey Then
+            m_ThisRule.EavesBraceTopType = EavesBraceTopTypeList.stringKey
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
+        End If
+    End Sub
+
+    Private Sub EavesBraceSettingOut1Edit_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles EavesBraceSettingOut1Edit.ValueChanged
+        If Not m_IsInitialising AndAlso m_ThisRule.EavesBraceSettingOut1 <> EavesBraceSettingOut1Edit.DoubleValue Then
+            m_ThisRule.EavesBraceSettingOut1 = EavesBraceSettingOut1Edit.DoubleValue
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
+        End If
+    End Sub
+
+    Private Sub EavesBraceSettingOut2Edit_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles EavesBraceSettingOut2Edit.ValueChanged
+        If Not m_IsInitialising AndAlso m_ThisRule.EavesBraceSettingOut2 <> EavesBraceSettingOut2Edit.DoubleValue Then
+            m_ThisRule.EavesBraceSettingOut2 = EavesBraceSettingOut2Edit.DoubleValue
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
+        End If
+    End Sub
+
+    Private Sub EavesBraceSettingOut3Edit_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles EavesBraceSettingOut3Edit.ValueChanged
+        If Not m_IsInitialising AndAlso m_ThisRule.EavesBraceSettingOut3 <> EavesBraceSettingOut3Edit.DoubleValue Then
+            m_ThisRule.EavesBraceSettingOut3 = EavesBraceSettingOut3Edit.DoubleValue
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
+        End If
+    End Sub
+
+    Private Sub EavesBraceSettingOut4Edit_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles EavesBraceSettingOut4Edit.ValueChanged
+        If Not m_IsInitialising AndAlso m_ThisRule.EavesBraceSettingOut4 <> EavesBraceSettingOut4Edit.DoubleValue Then
+            m_ThisRule.EavesBraceSettingOut4 = EavesBraceSettingOut4Edit.DoubleValue
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
+        End If
+    End Sub
+
+    Private Sub UnderPurlinCleatGapEdit_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles UnderPurlinCleatGapEdit.ValueChanged
+        If Not m_IsInitialising AndAlso m_ThisRule.UnderPurlinCleatGap <> UnderPurlinCleatGapEdit.DoubleValue Then
+            m_ThisRule.UnderPurlinCleatGap = UnderPurlinCleatGapEdit.DoubleValue
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
+        End If
+    End Sub
+
+    Private Sub EavesBraceCSKBoltCheck_ClickEvent(ByVal sender As Object, ByVal e As EventArgs) Handles EavesBraceCSKBoltCheck.ClickEvent
+        If Not m_IsInitialising AndAlso m_ThisRule.EavesBraceCSKBolt <> EavesBraceCSKBoltCheck.Value Then
+            m_ThisRule.EavesBraceCSKBolt = EavesBraceCSKBoltCheck.Value
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
+        End If
+    End Sub
+
+    Private Sub EavesBraceSiffenerCheck_ClickEvent(ByVal sender As Object, ByVal e As EventArgs) Handles EavesBraceSiffenerCheck.ClickEvent
+        If Not m_IsInitialising AndAlso m_ThisRule.EavesBraceSiffener <> EavesBraceSiffenerCheck.Value Then
+            m_ThisRule.EavesBraceSiffener = EavesBraceSiffenerCheck.Value
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
+        End If
+    End Sub
+
+    Private Sub ShopAssemblyForUnderPurlinCleatCheck_ClickEvent(ByVal sender As Object, ByVal e As EventArgs) Handles ShopAssemblyForUnderPurlinCleatCheck.ClickEvent
+        If Not m_IsInitialising AndAlso m_ThisRule.ShopAssemblyForUnderPurlinCleat <> ShopAssemblyForUnderPurlinCleatCheck.Value Then
+            m_ThisRule.ShopAssemblyForUnderPurlinCleat = ShopAssemblyForUnderPurlinCleatCheck.Value
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
+        End If
     End Sub
 
 End Class

@@ -1,5 +1,4 @@
 Imports ASBaseLibrary
-Imports AxASTCONTROLSLib
 
 Public Class UltraRoofRestraintSystemPage
     Inherits ASPropertyPageBase
@@ -28,7 +27,16 @@ Public Class UltraRoofRestraintSystemPage
     Public Overrides Sub UpdateDisplay()
         m_IsInitialising = True
         m_ThisRule.Joint.LoadData(m_ThisRule)
-        Fill(Me, m_ThisRule)
+        RoofSystemTypeList.stringKey = m_ThisRule.RoofSystemType
+        CladdingTypeList.stringKey = m_ThisRule.CladdingType
+        CladdingFixingList.stringKey = m_ThisRule.CladdingFixing
+        SagbarTypeAdjacentToSRSList.stringKey = m_ThisRule.SagbarTypeAdjacentToSRS
+        SettingOut1Edit.DoubleValue = m_ThisRule.SettingOut1
+        SettingOut2Edit.DoubleValue = m_ThisRule.SettingOut2
+        SettingOut3Edit.DoubleValue = m_ThisRule.SettingOut3
+        SettingOut4Edit.DoubleValue = m_ThisRule.SettingOut4
+        SettingOut5Edit.DoubleValue = m_ThisRule.SettingOut5
+        DecreaseNoOfStandardRowsCheck.Value = m_ThisRule.DecreaseNoOfStandardRows
         MainStrutTypeText.Text = m_ThisRule.MainStrutType
 
         ' The row gaps are the user's only for a user-defined system; the last one is what the bay leaves.
@@ -41,45 +49,84 @@ Public Class UltraRoofRestraintSystemPage
         m_IsInitialising = False
     End Sub
 
-    Private Sub List_SelChange(ByVal sender As Object, ByVal e As EventArgs) Handles RoofSystemTypeList.SelChange, CladdingTypeList.SelChange, CladdingFixingList.SelChange, SagbarTypeAdjacentToSRSList.SelChange
-        If Not m_IsInitialising Then Edit(Me, sender, sender.stringKey)
+    Private Sub RoofSystemTypeList_SelChange(ByVal sender As Object, ByVal e As EventArgs) Handles RoofSystemTypeList.SelChange
+        If Not m_IsInitialising AndAlso m_ThisRule.RoofSystemType <> RoofSystemTypeList.stringKey Then
+            m_ThisRule.RoofSystemType = RoofSystemTypeList.stringKey
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
+        End If
     End Sub
 
-    Private Sub Edit_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles SettingOut1Edit.ValueChanged, SettingOut2Edit.ValueChanged, SettingOut3Edit.ValueChanged, SettingOut4Edit.ValueChanged
-        If Not m_IsInitialising Then Edit(Me, sender, sender.DoubleValue)
+    Private Sub CladdingTypeList_SelChange(ByVal sender As Object, ByVal e As EventArgs) Handles CladdingTypeList.SelChange
+        If Not m_IsInitialising AndAlso m_ThisRule.CladdingType <> CladdingTypeList.stringKey Then
+            m_ThisRule.CladdingType = CladdingTypeList.stringKey
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
+        End If
     End Sub
 
-    Private Sub Check_ClickEvent(ByVal sender As Object, ByVal e As EventArgs) Handles DecreaseNoOfStandardRowsCheck.ClickEvent
-        If Not m_IsInitialising Then Edit(Me, sender, sender.Value)
+    Private Sub CladdingFixingList_SelChange(ByVal sender As Object, ByVal e As EventArgs) Handles CladdingFixingList.SelChange
+        If Not m_IsInitialising AndAlso m_ThisRule.CladdingFixing <> CladdingFixingList.stringKey Then
+            m_ThisRule.CladdingFixing = CladdingFixingList.stringKey
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
+        End If
     End Sub
 
-    ' A control edits the rule's property of its own name without List, Edit or Check.
-    Private Shared Function PropertyOf(control As Control) As String
-        Return System.Text.RegularExpressions.Regex.Replace(control.Name, "(List|Edit|Check)$", "")
-    End Function
-
-    ' Shows every list, edit and check box of the page from its property.
-    Friend Shared Sub Fill(page As Control, rule As Object)
-        For Each c As Object In page.Controls
-            If TypeOf c Is AxAstComboTableControl Then
-                c.stringKey = CallByName(rule, PropertyOf(c), CallType.Get)
-            ElseIf TypeOf c Is AxAstUnitControl Then
-                c.DoubleValue = CallByName(rule, PropertyOf(c), CallType.Get)
-            ElseIf TypeOf c Is AxAstCheckBoxControl Then
-                c.Value = CallByName(rule, PropertyOf(c), CallType.Get)
-            End If
-        Next
+    Private Sub SagbarTypeAdjacentToSRSList_SelChange(ByVal sender As Object, ByVal e As EventArgs) Handles SagbarTypeAdjacentToSRSList.SelChange
+        If Not m_IsInitialising AndAlso m_ThisRule.SagbarTypeAdjacentToSRS <> SagbarTypeAdjacentToSRSList.stringKey Then
+            m_ThisRule.SagbarTypeAdjacentToSRS = SagbarTypeAdjacentToSRSList.stringKey
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
+        End If
     End Sub
 
-    ' A real change is saved, the joint rebuilt from it and the page shown again.
-    Friend Shared Sub Edit(page As ASPropertyPageBase, control As Control, value As Object)
-        Dim rule As Object = page.CurrentRule
-        If CallByName(rule, PropertyOf(control), CallType.Get) <> value Then
-            CallByName(rule, PropertyOf(control), CallType.Let, value)
-            rule.Joint.SaveData(rule)
-            rule.Joint.UpdateDrivenConstruction()
-            page.UpdateDisplay()
-            control.Focus()
+    Private Sub SettingOut1Edit_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles SettingOut1Edit.ValueChanged
+        If Not m_IsInitialising AndAlso m_ThisRule.SettingOut1 <> SettingOut1Edit.DoubleValue Then
+            m_ThisRule.SettingOut1 = SettingOut1Edit.DoubleValue
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
+        End If
+    End Sub
+
+    Private Sub SettingOut2Edit_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles SettingOut2Edit.ValueChanged
+        If Not m_IsInitialising AndAlso m_ThisRule.SettingOut2 <> SettingOut2Edit.DoubleValue Then
+            m_ThisRule.SettingOut2 = SettingOut2Edit.DoubleValue
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
+        End If
+    End Sub
+
+    Private Sub SettingOut3Edit_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles SettingOut3Edit.ValueChanged
+        If Not m_IsInitialising AndAlso m_ThisRule.SettingOut3 <> SettingOut3Edit.DoubleValue Then
+            m_ThisRule.SettingOut3 = SettingOut3Edit.DoubleValue
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
+        End If
+    End Sub
+
+    Private Sub SettingOut4Edit_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles SettingOut4Edit.ValueChanged
+        If Not m_IsInitialising AndAlso m_ThisRule.SettingOut4 <> SettingOut4Edit.DoubleValue Then
+            m_ThisRule.SettingOut4 = SettingOut4Edit.DoubleValue
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
+        End If
+    End Sub
+
+    Private Sub DecreaseNoOfStandardRowsCheck_ClickEvent(ByVal sender As Object, ByVal e As EventArgs) Handles DecreaseNoOfStandardRowsCheck.ClickEvent
+        If Not m_IsInitialising AndAlso m_ThisRule.DecreaseNoOfStandardRows <> DecreaseNoOfStandardRowsCheck.Value Then
+            m_ThisRule.DecreaseNoOfStandardRows = DecreaseNoOfStandardRowsCheck.Value
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
         End If
     End Sub
 

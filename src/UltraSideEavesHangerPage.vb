@@ -31,37 +31,39 @@ Public Class UltraSideEavesHangerPage
         m_IsInitialising = False
     End Sub
 
-    Private Sub Rebuild()
-        m_ThisRule.Joint.SaveData(m_ThisRule)
-        m_ThisRule.Joint.UpdateDrivenConstruction()
-        UpdateDisplay()
-    End Sub
-
     Private Sub SupportHangerCheck_ClickEvent(ByVal sender As Object, ByVal e As EventArgs) Handles SupportHangerCheck.ClickEvent
-        If Not m_IsInitialising Then
+        If Not m_IsInitialising AndAlso m_ThisRule.SideRailSupportHanger <> SupportHangerCheck.Value Then
             m_ThisRule.SideRailSupportHanger = SupportHangerCheck.Value
-            Rebuild()
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
         End If
     End Sub
 
     Private Sub EavesBraceCleatCheck_ClickEvent(ByVal sender As Object, ByVal e As EventArgs) Handles EavesBraceCleatCheck.ClickEvent
-        If Not m_IsInitialising Then
+        If Not m_IsInitialising AndAlso m_ThisRule.EavesBraceCleat <> EavesBraceCleatCheck.Value Then
             m_ThisRule.EavesBraceCleat = EavesBraceCleatCheck.Value
-            Rebuild()
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
         End If
     End Sub
 
     Private Sub ChangeHandCheck_ClickEvent(ByVal sender As Object, ByVal e As EventArgs) Handles ChangeHandCheck.ClickEvent
-        If Not m_IsInitialising Then
+        If Not m_IsInitialising AndAlso m_ThisRule.EavesBraceCleatChangeHand <> ChangeHandCheck.Value Then
             m_ThisRule.EavesBraceCleatChangeHand = ChangeHandCheck.Value
-            Rebuild()
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
         End If
     End Sub
 
     Private Sub CounterSunkBoltsCheck_ClickEvent(ByVal sender As Object, ByVal e As EventArgs) Handles CounterSunkBoltsCheck.ClickEvent
-        If Not m_IsInitialising Then
+        If Not m_IsInitialising AndAlso m_ThisRule.CounterSunkBolts <> CounterSunkBoltsCheck.Value Then
             m_ThisRule.CounterSunkBolts = CounterSunkBoltsCheck.Value
-            Rebuild()
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
         End If
     End Sub
 End Class

@@ -39,37 +39,39 @@ Public Class UltraSideVerticalRailsPage
         m_IsInitialising = False
     End Sub
 
-    Private Sub Rebuild()
-        m_ThisRule.Joint.SaveData(m_ThisRule)
-        m_ThisRule.Joint.UpdateDrivenConstruction()
-        UpdateDisplay()
-    End Sub
-
     Private Sub FixingFaceList_SelChange(ByVal sender As Object, ByVal e As EventArgs) Handles FixingFaceList.SelChange
         If Not m_IsInitialising AndAlso m_ThisRule.VerticalRailFixingFace <> FixingFaceList.stringKey Then
             m_ThisRule.VerticalRailFixingFace = FixingFaceList.stringKey
-            Rebuild()
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
         End If
     End Sub
 
     Private Sub PCRSectionList_SelChange(ByVal sender As Object, ByVal e As EventArgs) Handles PCRSectionList.SelChange
         If Not m_IsInitialising AndAlso m_ThisRule.VerticalRailPCRSection <> PCRSectionList.stringKey Then
             m_ThisRule.VerticalRailPCRSection = PCRSectionList.stringKey
-            Rebuild()
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
         End If
     End Sub
 
     Private Sub SwapFirstTypeCheck_ClickEvent(ByVal sender As Object, ByVal e As EventArgs) Handles SwapFirstTypeCheck.ClickEvent
-        If Not m_IsInitialising Then
+        If Not m_IsInitialising AndAlso m_ThisRule.SwapFirstType <> SwapFirstTypeCheck.Value Then
             m_ThisRule.SwapFirstType = SwapFirstTypeCheck.Value
-            Rebuild()
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
         End If
     End Sub
 
     Private Sub FactoryAssembledCheck_ClickEvent(ByVal sender As Object, ByVal e As EventArgs) Handles FactoryAssembledCheck.ClickEvent
-        If Not m_IsInitialising Then
+        If Not m_IsInitialising AndAlso m_ThisRule.FactoryAssembledVRCleats <> FactoryAssembledCheck.Value Then
             m_ThisRule.FactoryAssembledVRCleats = FactoryAssembledCheck.Value
-            Rebuild()
+            m_ThisRule.Joint.SaveData(m_ThisRule)
+            m_ThisRule.Joint.UpdateDrivenConstruction()
+            UpdateDisplay()
         End If
     End Sub
 End Class

@@ -51,7 +51,6 @@ Partial Class UltraVRatColumnFixingparametersPage
         Me.PlateThicknessEdit.Name = "PlateThicknessEdit"
         Me.PlateThicknessEdit.OcxState = CType(resources.GetObject("PlateThicknessEdit.OcxState"), System.Windows.Forms.AxHost.State)
         Me.PlateThicknessEdit.Text = "Plate thickness"
-        Me.PlateThicknessEdit.Tag = "VRatColumnPlateThickness"
         Me.PlateThicknessEdit.Size = New System.Drawing.Size(275, 21)
         Me.PlateThicknessEdit.TabIndex = 41
         '
@@ -61,7 +60,6 @@ Partial Class UltraVRatColumnFixingparametersPage
         Me.PlateWidthEdit.Name = "PlateWidthEdit"
         Me.PlateWidthEdit.OcxState = CType(resources.GetObject("PlateWidthEdit.OcxState"), System.Windows.Forms.AxHost.State)
         Me.PlateWidthEdit.Text = "Plate width"
-        Me.PlateWidthEdit.Tag = "VRatColumnPlateWidth"
         Me.PlateWidthEdit.Size = New System.Drawing.Size(275, 21)
         Me.PlateWidthEdit.TabIndex = 42
         '
@@ -71,7 +69,6 @@ Partial Class UltraVRatColumnFixingparametersPage
         Me.PlateEndDistanceEdit.Name = "PlateEndDistanceEdit"
         Me.PlateEndDistanceEdit.OcxState = CType(resources.GetObject("PlateEndDistanceEdit.OcxState"), System.Windows.Forms.AxHost.State)
         Me.PlateEndDistanceEdit.Text = "Plate end distance"
-        Me.PlateEndDistanceEdit.Tag = "VRatColumnPlateEndDistance"
         Me.PlateEndDistanceEdit.Size = New System.Drawing.Size(275, 21)
         Me.PlateEndDistanceEdit.TabIndex = 43
         '
@@ -81,7 +78,6 @@ Partial Class UltraVRatColumnFixingparametersPage
         Me.GapEdit.Name = "GapEdit"
         Me.GapEdit.OcxState = CType(resources.GetObject("GapEdit.OcxState"), System.Windows.Forms.AxHost.State)
         Me.GapEdit.Text = "Gap"
-        Me.GapEdit.Tag = "VRatColumnGap"
         Me.GapEdit.Size = New System.Drawing.Size(275, 21)
         Me.GapEdit.TabIndex = 44
         '
@@ -91,7 +87,6 @@ Partial Class UltraVRatColumnFixingparametersPage
         Me.EndDistanceEdit.Name = "EndDistanceEdit"
         Me.EndDistanceEdit.OcxState = CType(resources.GetObject("EndDistanceEdit.OcxState"), System.Windows.Forms.AxHost.State)
         Me.EndDistanceEdit.Text = "End distance"
-        Me.EndDistanceEdit.Tag = "VRatColumnEndDistance"
         Me.EndDistanceEdit.Size = New System.Drawing.Size(275, 21)
         Me.EndDistanceEdit.TabIndex = 45
         '
@@ -101,7 +96,6 @@ Partial Class UltraVRatColumnFixingparametersPage
         Me.WeldSizeEdit.Name = "WeldSizeEdit"
         Me.WeldSizeEdit.OcxState = CType(resources.GetObject("WeldSizeEdit.OcxState"), System.Windows.Forms.AxHost.State)
         Me.WeldSizeEdit.Text = "Weld size"
-        Me.WeldSizeEdit.Tag = "FinPlateWeldSize"
         Me.WeldSizeEdit.Size = New System.Drawing.Size(275, 21)
         Me.WeldSizeEdit.TabIndex = 46
         '
