@@ -103,6 +103,22 @@ Public Class UltraVRatColumnTests
     End Sub
 
     <Fact>
+    Public Sub SavedSettingsLoadIntoANewRule()
+        Dim joint = Program.Start(ProgId, Model("vrat-column.model"))
+        Dim rule = CType(joint.Rule, UltraVRatColumn)
+        rule.VRatColumnOffset = 12.5
+        rule.VRatColumnChangeHanding = True
+        joint.SaveData(rule)
+
+        Dim loaded As New UltraVRatColumn
+        joint.LoadData(loaded)
+        Assert.Equal(12.5, loaded.VRatColumnOffset)
+        Assert.True(loaded.VRatColumnChangeHanding)
+        Assert.Equal("RailCleat", loaded.VRatColumnFixingMethod)
+        Assert.Equal("VR", loaded.VerticalRailModelRoleName)
+    End Sub
+
+    <Fact>
     Public Sub WithoutRailCleatBoltsItSaysSoAndUsesFinPlates()
         Dim joint As Joint = Nothing
         Dim boxes = MessageBoxes.Run(Sub() joint = Program.Start(ProgId, EditedModel(Function(l) If(l.StartsWith("bolt "), Nothing, l))))
