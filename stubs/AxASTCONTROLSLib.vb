@@ -147,16 +147,3 @@ Namespace AxASTCONTROLSLib
     End Class
 
 End Namespace
-
-Namespace DSCODBCCOMLib
-
-    Partial Public Class OdbcTable
-        ' All rows of the current table, for AxAstComboTableControl.
-        Friend ReadOnly Property Rows As List(Of String())
-            Get
-                Return m_Rows
-            End Get
-        End Property
-    End Class
-
-End Namespace

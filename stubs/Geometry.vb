@@ -1,16 +1,31 @@
 ' Stand-in for the CAD host's geometry library (DSCGEOMCOMLib): plain 3D arithmetic in millimetres.
 Namespace DSCGEOMCOMLib
 
-    Partial Public Class Point3d
+    ' What points and vectors share: three coordinates, printed rounded to 0.1.
+    Partial Public MustInherit Class Coords3d
         Public x, y, z As Double
 
         Public Sub Create(x As Double, y As Double, z As Double)
             Me.x = x : Me.y = y : Me.z = z
         End Sub
 
-        Public Sub setFrom(p As Point3d)
-            Create(p.x, p.y, p.z)
+        Public Sub setFrom(c As Coords3d)
+            Create(c.x, c.y, c.z)
         End Sub
+
+        Public Overrides Function ToString() As String
+            Return "(" & Fmt(x) & "," & Fmt(y) & "," & Fmt(z) & ")"
+        End Function
+
+        Friend Shared Function Fmt(v As Double) As String
+            Dim r = Math.Round(v, 1)
+            If r = 0 Then r = 0
+            Return r.ToString("0.#", Globalization.CultureInfo.InvariantCulture)
+        End Function
+    End Class
+
+    Partial Public Class Point3d
+        Inherits Coords3d
 
         Public Sub Add(v As Vector3d)
             Create(x + v.x, y + v.y, z + v.z)
@@ -36,25 +51,13 @@ Namespace DSCGEOMCOMLib
         End Sub
 
         Friend Function Copy() As Point3d
-            Dim p As New Point3d
-            p.setFrom(Me)
-            Return p
+            Return Make(x, y, z)
         End Function
 
         Friend Shared Function Make(x As Double, y As Double, z As Double) As Point3d
             Dim p As New Point3d
             p.Create(x, y, z)
             Return p
-        End Function
-
-        Public Overrides Function ToString() As String
-            Return "(" & Fmt(x) & "," & Fmt(y) & "," & Fmt(z) & ")"
-        End Function
-
-        Friend Shared Function Fmt(v As Double) As String
-            Dim r = Math.Round(v, 1)
-            If r = 0 Then r = 0
-            Return r.ToString("0.#", Globalization.CultureInfo.InvariantCulture)
         End Function
     End Class
 
@@ -63,15 +66,7 @@ Namespace DSCGEOMCOMLib
     End Class
 
     Partial Public Class Vector3d
-        Public x, y, z As Double
-
-        Public Sub Create(x As Double, y As Double, z As Double)
-            Me.x = x : Me.y = y : Me.z = z
-        End Sub
-
-        Public Sub setFrom(v As Vector3d)
-            Create(v.x, v.y, v.z)
-        End Sub
+        Inherits Coords3d
 
         Public ReadOnly Property Length As Double
             Get
@@ -141,10 +136,6 @@ Namespace DSCGEOMCOMLib
             Dim v As New Vector3d
             v.Create(x, y, z)
             Return v
-        End Function
-
-        Public Overrides Function ToString() As String
-            Return "(" & Point3d.Fmt(x) & "," & Point3d.Fmt(y) & "," & Point3d.Fmt(z) & ")"
         End Function
     End Class
 

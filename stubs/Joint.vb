@@ -157,11 +157,11 @@ Namespace AstSTEELAUTOMATIONLib
                     pts.Add(p)
                 Next
             Next
-            Return New Bolt(role, diameter, cs, pts) With {.Grade = grade, .BoltType = boltType}
+            Return New Bolt(role, diameter, cs, pts)
         End Function
 
         Public Function CreateWeld(role As Role, weldType As eWeldType, size As Double, pt As Point3d, cs As CS3d) As Weld
-            Return New Weld(role, weldType, size, pt, cs)
+            Return New Weld(role, size, pt, cs)
         End Function
 
         Public Function CreateBoltHoleParameter() As BoltHoleDefinition
@@ -180,8 +180,6 @@ Namespace AstSTEELAUTOMATIONLib
 
     ' Answers picks from a list, one answer a pick, and cancels as the host does when none is left.
     Partial Public Class AstUI
-        Public Const InputAbortCode As Integer = &H80040301
-        Public Const InputErrorCode As Integer = &H80040302
         Public Const SelectionCancelCode As Integer = &H80040303
         Private ReadOnly m_Picks As Queue(Of Object)
 

@@ -47,10 +47,6 @@ Namespace AstSTEELAUTOMATIONLib
         Protected Shared Function Pts(points As IEnumerable(Of Point3d)) As String
             Return String.Join(" ", points.Select(Function(p) p.ToString()))
         End Function
-
-        Protected Shared Function Fmt(v As Double) As String
-            Return Point3d.Fmt(v)
-        End Function
     End Class
 
     ' Parts that carry the usual item attributes; bolts and welds join the parts given to Connect.
@@ -168,7 +164,7 @@ Namespace AstSTEELAUTOMATIONLib
 
         ' The section's own CS at the start: origin at the section's centre point (0,0 of its outline,
         ' whose u runs along Z and v along -Y).
-        Public ReadOnly Property PhysCS As CS3d
+        Private ReadOnly Property PhysCS As CS3d
             Get
                 Dim cs = getSysCSStart()
                 Dim r = m_Profile.RefPoint(refAxis)
@@ -251,7 +247,7 @@ Namespace AstSTEELAUTOMATIONLib
         End Function
 
         Public Function CreateHolePattern(role As Role, holeType As eHoleType, arranger As ePatternArranger, diameter As Double, atEnd As eBeamEnd, cs As CS3d) As Hole
-            Return New Hole(Me, role, holeType, arranger, diameter, cs)
+            Return New Hole(role, arranger, diameter, cs)
         End Function
 
         Public Overrides Function ToString() As String
@@ -261,18 +257,13 @@ Namespace AstSTEELAUTOMATIONLib
 
     Partial Public Class Bolt
         Inherits AstPart
-        Public Property Grade As String = ""
-        Public Property BoltType As String = ""
         Public Property Diameter As Double
         Public Property BoltSet As String = ""
         Public Property ScrewLength As Double
         Public Property BindingLengthAddition As Double
         Public Property FinishCalculationAtGap As Boolean
-        Public Property HoleTolerance As Double
         Private m_CS As CS3d
         Private ReadOnly m_Points As New List(Of Point3d)
-        ' Hole definitions per joined part (ChangeHole).
-        Friend ReadOnly HoleDefinitions As New Dictionary(Of Object, BoltHoleDefinition)
         ' A bolt of the model file, which no joint result takes away.
         Friend InModel As Boolean
 
@@ -320,16 +311,15 @@ Namespace AstSTEELAUTOMATIONLib
             End Get
         End Property
 
+        ' A bolt's hole settings are not printed, so not kept.
         Public Sub SetHoleTolerance(tolerance As Double, applyToAll As Boolean)
-            HoleTolerance = tolerance
         End Sub
 
         Public Sub ChangeHole(part As Object, definition As BoltHoleDefinition)
-            HoleDefinitions(part) = definition
         End Sub
 
         Public Overrides Function ToString() As String
-            Return "Bolt " & RoleName() & " M" & Fmt(Diameter) & "x" & m_Points.Count & " " & Pts(m_Points)
+            Return "Bolt " & RoleName() & " M" & Point3d.Fmt(Diameter) & "x" & m_Points.Count & " " & Pts(m_Points)
         End Function
     End Class
 
@@ -345,18 +335,14 @@ Namespace AstSTEELAUTOMATIONLib
 
     Partial Public Class Weld
         Inherits AstPart
-        Public Property WeldType As eWeldType
         Public Property Size As Double
-        Public Property SingleLength As Double
-        Public Property Continuous As Integer
-        Public Property Text As String = ""
         Private ReadOnly m_Point As Point3d
         Private ReadOnly m_CS As CS3d
-        ' Per seam: type, surface, preparation, size, distance.
-        Friend ReadOnly Seams As New Dictionary(Of eWeldSeam, Double())
+        ' Each seam's size (ChangeSeamType).
+        Private ReadOnly m_SeamSizes As New Dictionary(Of eWeldSeam, Double)
 
-        Public Sub New(role As Role, type As eWeldType, size As Double, pt As Point3d, cs As CS3d)
-            Me.Role = role : WeldType = type : Me.Size = size
+        Public Sub New(role As Role, size As Double, pt As Point3d, cs As CS3d)
+            Me.Role = role : Me.Size = size
             m_Point = pt.Copy() : m_CS = cs.Copy()
         End Sub
 
@@ -367,29 +353,28 @@ Namespace AstSTEELAUTOMATIONLib
         End Property
 
         Public Sub ChangeSeamType(seam As eWeldSeam, type As eWeldType, surface As eWeldSurface, preparation As eWeldSeamExecType, size As Double, distance As Double)
-            Seams(seam) = {type, surface, preparation, size, distance}
+            m_SeamSizes(seam) = size
         End Sub
 
+        ' Not printed, so not kept.
         Public Sub ChangeWeldInfos(singleLength As Double, continuous As Integer, text As String)
-            Me.SingleLength = singleLength : Me.Continuous = continuous : Me.Text = text
         End Sub
 
         Public Overrides Function ToString() As String
-            Dim s = If(Seams.ContainsKey(eWeldSeam.TOP), Seams(eWeldSeam.TOP)(3), Size)
-            Return "Weld " & RoleName() & " a" & Fmt(s) & " " & m_Point.ToString()
+            Dim s = If(m_SeamSizes.ContainsKey(eWeldSeam.TOP), m_SeamSizes(eWeldSeam.TOP), Size)
+            Return "Weld " & RoleName() & " a" & Point3d.Fmt(s) & " " & m_Point.ToString()
         End Function
     End Class
 
     ' A rectangular plate in the XY plane of its CS, centred on the origin, thickness along Z.
     Partial Public Class plate
         Inherits AstPart
-        Public ReadOnly Property Width As Double
-        Public ReadOnly Property Length As Double
         Public ReadOnly Property Thickness As Double
+        Private ReadOnly m_Width, m_Length As Double
         Private ReadOnly m_CS As CS3d
 
         Public Sub New(role As Role, width As Double, length As Double, thickness As Double, cs As CS3d)
-            Me.Role = role : _Width = width : _Length = length : _Thickness = thickness
+            Me.Role = role : m_Width = width : m_Length = length : _Thickness = thickness
             m_CS = cs.Copy()
         End Sub
 
@@ -399,26 +384,20 @@ Namespace AstSTEELAUTOMATIONLib
             End Get
         End Property
 
-        Public ReadOnly Property cs As CS3d
-            Get
-                Return m_CS.Copy()
-            End Get
-        End Property
-
         Public Overrides Function ToString() As String
-            Return "plate " & RoleName() & " " & Fmt(Width) & "x" & Fmt(Length) & "x" & Fmt(Thickness) & " " & m_CS.Origin.ToString()
+            Return "plate " & RoleName() & " " & Point3d.Fmt(m_Width) & "x" & Point3d.Fmt(m_Length) & "x" & Point3d.Fmt(Thickness) & " " & m_CS.Origin.ToString()
         End Function
     End Class
 
     Partial Public Class SpecialPart
         Inherits AstPart
-        Public Property BlockName As String
+        Private ReadOnly m_BlockName As String
         Public Property UseBlockNameAsDennotation As Boolean
         Public Property Weight As Double
         Private ReadOnly m_CS As CS3d
 
         Public Sub New(role As Role, blockName As String, cs As CS3d)
-            Me.Role = role : Me.BlockName = blockName : m_CS = cs.Copy()
+            Me.Role = role : m_BlockName = blockName : m_CS = cs.Copy()
         End Sub
 
         Protected Overrides ReadOnly Property Kind As eClassType
@@ -428,7 +407,7 @@ Namespace AstSTEELAUTOMATIONLib
         End Property
 
         Public Overrides Function ToString() As String
-            Return "SpecialPart " & RoleName() & " " & BlockName & " " & m_CS.Origin.ToString()
+            Return "SpecialPart " & RoleName() & " " & m_BlockName & " " & m_CS.Origin.ToString()
         End Function
     End Class
 
@@ -436,18 +415,15 @@ Namespace AstSTEELAUTOMATIONLib
     ' on the origin, or a circle around it).
     Partial Public Class Hole
         Inherits AstObject
-        Public ReadOnly Property Part As StraightBeam
-        Public Property HoleType As eHoleType
-        Public Property Arranger As ePatternArranger
-        Public Property Diameter As Double
-        Public Property SlotLength As Double
-        Public Property SlotDirection As eAxisDirection
+        Private m_Arranger As ePatternArranger
+        Private ReadOnly m_Diameter As Double
+        Private m_SlotLength As Double
         Private ReadOnly m_CS As CS3d
         Private m_Dx, m_Dy, m_Radius As Double
         Private m_Nx As Integer = 1, m_Ny As Integer = 1
 
-        Public Sub New(part As StraightBeam, role As Role, holeType As eHoleType, arranger As ePatternArranger, diameter As Double, cs As CS3d)
-            _Part = part : Me.Role = role : Me.HoleType = holeType : Me.Arranger = arranger : Me.Diameter = diameter
+        Public Sub New(role As Role, arranger As ePatternArranger, diameter As Double, cs As CS3d)
+            Me.Role = role : m_Arranger = arranger : m_Diameter = diameter
             m_CS = cs.Copy()
         End Sub
 
@@ -458,31 +434,31 @@ Namespace AstSTEELAUTOMATIONLib
         End Property
 
         Public Sub SetRectangularArrangerInfo(dx As Double, dy As Double, nx As Integer, ny As Integer)
-            Arranger = ePatternArranger.eRectangular
+            m_Arranger = ePatternArranger.eRectangular
             m_Dx = dx : m_Dy = dy : m_Nx = nx : m_Ny = ny
         End Sub
 
         Public Sub SetCircularArrangerInfo(radius As Double, n As Integer)
-            Arranger = ePatternArranger.CircularArranger
+            m_Arranger = ePatternArranger.CircularArranger
             m_Radius = radius : m_Nx = n : m_Ny = 1
         End Sub
 
         Public Sub SetHoleSlotLength(length As Double)
-            SlotLength = length
+            m_SlotLength = length
         End Sub
 
+        ' Slots print their length only.
         Public Sub SetHoleSlotDirection(direction As eAxisDirection)
-            SlotDirection = direction
         End Sub
 
-        Public ReadOnly Property Centres As List(Of Point3d)
+        Private ReadOnly Property Centres As List(Of Point3d)
             Get
                 Dim r As New List(Of Point3d)
                 Dim m = m_CS.Matrix3d
                 For i = 0 To m_Nx - 1
                     For j = 0 To m_Ny - 1
                         Dim p As Point3d
-                        If Arranger = ePatternArranger.CircularArranger Then
+                        If m_Arranger = ePatternArranger.CircularArranger Then
                             Dim a = 2 * Math.PI * i / Math.Max(m_Nx, 1)
                             p = Point3d.Make(m_Radius * Math.Cos(a), m_Radius * Math.Sin(a), 0)
                         Else
@@ -497,18 +473,17 @@ Namespace AstSTEELAUTOMATIONLib
         End Property
 
         Public Overrides Function ToString() As String
-            Return "Hole " & RoleName() & " D" & Fmt(Diameter) & If(SlotLength > 0, " slot" & Fmt(SlotLength), "") & " " & Pts(Centres)
+            Return "Hole " & RoleName() & " D" & Point3d.Fmt(m_Diameter) & If(m_SlotLength > 0, " slot" & Point3d.Fmt(m_SlotLength), "") & " " & Pts(Centres)
         End Function
     End Class
 
     Partial Public Class BeamShortening
         Inherits AstObject
-        Public ReadOnly Property Beam As StraightBeam
-        Public ReadOnly Property AtEnd As eBeamEnd
+        Private ReadOnly m_AtEnd As eBeamEnd
         Private ReadOnly m_Plane As plane
 
         Public Sub New(beam As StraightBeam, atEnd As eBeamEnd, cut As plane)
-            _Beam = beam : _AtEnd = atEnd : Role = beam.Role
+            m_AtEnd = atEnd : Role = beam.Role
             m_Plane = New plane
             m_Plane.CreateFromPointAndNormal(cut.Point, cut.Normal)
         End Sub
@@ -520,7 +495,7 @@ Namespace AstSTEELAUTOMATIONLib
         End Property
 
         Public Overrides Function ToString() As String
-            Return "BeamShortening " & RoleName() & " " & EndName(AtEnd) & " " & m_Plane.ToString()
+            Return "BeamShortening " & RoleName() & " " & EndName(m_AtEnd) & " " & m_Plane.ToString()
         End Function
 
         Friend Shared Function EndName(e As eBeamEnd) As String
@@ -530,12 +505,12 @@ Namespace AstSTEELAUTOMATIONLib
 
     Partial Public Class BeamMultiContourNotch
         Inherits AstObject
-        Public ReadOnly Property Beam As StraightBeam
-        Public ReadOnly Property AtEnd As eBeamEnd
+        Private ReadOnly m_Beam As StraightBeam
+        Private ReadOnly m_AtEnd As eBeamEnd
         Private ReadOnly m_Vertices As List(Of Point3d)
 
         Public Sub New(beam As StraightBeam, role As Role, atEnd As eBeamEnd, contour As AugPolygon3d)
-            _Beam = beam : Me.Role = role : _AtEnd = atEnd
+            m_Beam = beam : Me.Role = role : m_AtEnd = atEnd
             m_Vertices = contour.Vertices.Select(Function(p) p.Copy()).ToList()
         End Sub
 
@@ -546,7 +521,7 @@ Namespace AstSTEELAUTOMATIONLib
         End Property
 
         Public Overrides Function ToString() As String
-            Return "BeamMultiContourNotch " & RoleName() & " " & If(Beam.Role Is Nothing, "-", Beam.Role.Name) & "@" & BeamShortening.EndName(AtEnd) & " " & Pts(m_Vertices)
+            Return "BeamMultiContourNotch " & RoleName() & " " & If(m_Beam.Role Is Nothing, "-", m_Beam.Role.Name) & "@" & BeamShortening.EndName(m_AtEnd) & " " & Pts(m_Vertices)
         End Function
     End Class
 

@@ -35,11 +35,12 @@ Namespace DSCODBCCOMLib
     End Module
 
     Partial Public Class OdbcTable
-        Private m_Rows As New List(Of String())
+        ' All rows of the current table (AxAstComboTableControl lists them).
+        Friend Rows As New List(Of String())
         Private ReadOnly m_Criteria As New List(Of KeyValuePair(Of Integer, Object))
         Private m_Current As Integer = -1
 
-        Public Shared ReadOnly Property Folder As String
+        Private Shared ReadOnly Property Folder As String
             Get
                 Dim f = Environment.GetEnvironmentVariable("ASTORRULES_FOLDER")
                 If String.IsNullOrEmpty(f) Then f = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(OdbcTable).Assembly.Location), "AstorRules")
@@ -50,7 +51,7 @@ Namespace DSCODBCCOMLib
         ' Opens "AstorRules.Name" or "Name"; clears the search criteria and the current row.
         Public Sub SetCurrent(tableName As String)
             Dim name = If(tableName.StartsWith("AstorRules.", StringComparison.OrdinalIgnoreCase), tableName.Substring(11), tableName)
-            m_Rows = CsvText.ReadRows(IO.Path.Combine(Folder, name & ".csv")).Skip(1).ToList()
+            Rows = CsvText.ReadRows(IO.Path.Combine(Folder, name & ".csv")).Skip(1).ToList()
             m_Criteria.Clear()
             m_Current = -1
         End Sub
@@ -61,20 +62,20 @@ Namespace DSCODBCCOMLib
 
         ' The first row meeting every criterion becomes current; returns its index or -1.
         Public Function Search() As Object
-            m_Current = m_Rows.FindIndex(Function(r) m_Criteria.All(Function(c) Matches(r, c.Key, c.Value)))
+            m_Current = Rows.FindIndex(Function(r) m_Criteria.All(Function(c) Matches(r, c.Key, c.Value)))
             Return m_Current
         End Function
 
         ' Makes the row with that key (column 0) current; returns its index or -1.
         Public Function SetCurrentKey(key As String) As Object
-            m_Current = m_Rows.FindIndex(Function(r) Matches(r, 0, key))
+            m_Current = Rows.FindIndex(Function(r) Matches(r, 0, key))
             Return m_Current
         End Function
 
         ' The current row's field as text; Nothing when there is no current row or the field is empty.
         Public Function GetAt(column As Integer) As Object
-            If m_Current < 0 OrElse column >= m_Rows(m_Current).Length OrElse m_Rows(m_Current)(column) = "" Then Return Nothing
-            Return m_Rows(m_Current)(column)
+            If m_Current < 0 OrElse column >= Rows(m_Current).Length OrElse Rows(m_Current)(column) = "" Then Return Nothing
+            Return Rows(m_Current)(column)
         End Function
 
         Private Shared Function Matches(row As String(), column As Integer, value As Object) As Boolean

@@ -4,7 +4,7 @@ Imports DSCGEOMCOMLib
 Namespace AstSTEELAUTOMATIONLib
 
     ' A section's outline in its own plane: u along the beam's Z (height), v along -Y; (0,0) is the
-    ' web centre at mid-height (Z, C, I), the centre (tubes, rods, flats, boxes) or the middle of
+    ' web centre at mid-height (Z, C, I), the centre (tubes, rods, flats) or the middle of
     ' the bounding box (angles).
     Partial Public Class ProfType
         Public ReadOnly Property Name As String
@@ -40,11 +40,6 @@ Namespace AstSTEELAUTOMATIONLib
                 Case "L"
                     Box(-h, h, -b / 2, -b / 2 + t)
                     Box(-h, -h + t, -b / 2, b / 2)
-                Case "RHS"
-                    Box(-h, h, -b / 2, -b / 2 + t)
-                    Box(-h, h, b / 2 - t, b / 2)
-                    Box(-h, -h + t, -b / 2, b / 2)
-                    Box(h - t, h, -b / 2, b / 2)
                 Case "CHS", "ROD"
                     m_Rings.Add({h, If(SectionKind = "ROD" OrElse t <= 0, 0, Math.Max(h - t, 0))})
                 Case Else    ' FLAT: lies flat, Height (its width) across, Thickness up
