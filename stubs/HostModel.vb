@@ -25,7 +25,7 @@ Namespace AstSTEELAUTOMATIONLib
                     Case "beam"
                         Dim p = Function(i As Integer) Point3d.Make(num(f(i)), num(f(i + 1)), num(f(i + 2)))
                         Dim u = Vector3d.Make(num(f(10)), num(f(11)), num(f(12)))
-                        m.Objects(f(1)) = New StraightBeam(f(2), ProfType.Find(f(3)), New Role With {.Name = f(1)}, p(4), p(7), u)
+                        m.Objects(f(1)) = New StraightBeam(ProfType.Find(f(3)), New Role With {.Name = f(1)}, p(4), p(7), u)
                     Case "bolt"
                         If Not bolts.ContainsKey(f(1)) Then
                             bolts(f(1)) = Tuple.Create(num(f(2)), Vector3d.Make(num(f(6)), num(f(7)), num(f(8))), New List(Of Point3d), f.Skip(9).ToList())

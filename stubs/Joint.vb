@@ -109,7 +109,7 @@ Namespace AstSTEELAUTOMATIONLib
             m_Updating = True
             Try
                 m_Rule.CreateObjects()
-            Catch ex As Exception When IsCancel(ex)
+            Catch ex As Exception When ex.GetType().Name = "CancelRuleException"
                 m_Created = old
             Finally
                 m_Updating = False
@@ -121,13 +121,6 @@ Namespace AstSTEELAUTOMATIONLib
             Dim ruleType = m_Rule.GetType()
             Return New StackTrace().GetFrames().Any(Function(f) f.GetMethod() IsNot Nothing AndAlso f.GetMethod().Name = "CreateObjects" AndAlso
                                                         f.GetMethod().DeclaringType IsNot Nothing AndAlso f.GetMethod().DeclaringType.IsAssignableFrom(ruleType))
-        End Function
-
-        Private Shared Function IsCancel(ex As Exception) As Boolean
-            While TypeOf ex Is Reflection.TargetInvocationException AndAlso ex.InnerException IsNot Nothing
-                ex = ex.InnerException
-            End While
-            Return ex.GetType().Name = "CancelRuleException"
         End Function
 
         Public Function CreateObjectsArray() As AstObjectsArr
@@ -143,7 +136,7 @@ Namespace AstSTEELAUTOMATIONLib
             Dim up = cs.ZAxis
             Dim x = pEnd.Subtract(pStart)
             If up.CrossProduct(x).Length < 0.000001 * x.Length Then up = x.CrossProduct(cs.YAxis)
-            Return New StraightBeam(className, ProfType.Find(sectionName), role, pStart, pEnd, up)
+            Return New StraightBeam(ProfType.Find(sectionName), role, pStart, pEnd, up)
         End Function
 
         ' nx x ny bolts, dx and dy apart, centred on cs's origin in its XY plane; the axis is cs's Z.
@@ -161,7 +154,7 @@ Namespace AstSTEELAUTOMATIONLib
         End Function
 
         Public Function CreateWeld(role As Role, weldType As eWeldType, size As Double, pt As Point3d, cs As CS3d) As Weld
-            Return New Weld(role, size, pt, cs)
+            Return New Weld(role, size, pt)
         End Function
 
         Public Function CreateBoltHoleParameter() As BoltHoleDefinition

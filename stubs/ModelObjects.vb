@@ -11,22 +11,12 @@ Namespace AstSTEELAUTOMATIONLib
     Partial Public Class Role
         Public Property Name As String = ""
         Public Property ClassType As eClassType
-        Private ReadOnly m_Attributes As New Dictionary(Of eAttributeCodes, Object)
 
-        Public Property Attribute(code As eAttributeCodes) As Object
-            Get
-                Dim v As Object = Nothing
-                m_Attributes.TryGetValue(code, v)
-                Return v
-            End Get
+        ' Not printed, so not kept.
+        Public WriteOnly Property Attribute(code As eAttributeCodes) As Object
             Set(value As Object)
-                m_Attributes(code) = value
             End Set
         End Property
-
-        Public Overrides Function ToString() As String
-            Return Name
-        End Function
     End Class
 
     Partial Public MustInherit Class AstObject
@@ -78,7 +68,6 @@ Namespace AstSTEELAUTOMATIONLib
     Partial Public Class StraightBeam
         Inherits AstPart
         Implements IStraightBeam
-        Public Property ClassName As String = ""
         Private ReadOnly m_Profile As ProfType
         Private m_Start, m_End As Point3d
         Private ReadOnly m_Up As Vector3d
@@ -89,8 +78,7 @@ Namespace AstSTEELAUTOMATIONLib
         Friend ReadOnly Connected As New List(Of Object)
 
         ' up: the section's height direction (the beam's Z); only its part square to the axis counts.
-        Public Sub New(className As String, profile As ProfType, role As Role, p1 As Point3d, p2 As Point3d, up As Vector3d)
-            Me.ClassName = className
+        Public Sub New(profile As ProfType, role As Role, p1 As Point3d, p2 As Point3d, up As Vector3d)
             Me.Role = role
             m_Profile = profile
             m_Start = p1.Copy() : m_End = p2.Copy() : m_Up = up.Copy()
@@ -337,13 +325,11 @@ Namespace AstSTEELAUTOMATIONLib
         Inherits AstPart
         Public Property Size As Double
         Private ReadOnly m_Point As Point3d
-        Private ReadOnly m_CS As CS3d
         ' Each seam's size (ChangeSeamType).
         Private ReadOnly m_SeamSizes As New Dictionary(Of eWeldSeam, Double)
 
-        Public Sub New(role As Role, size As Double, pt As Point3d, cs As CS3d)
-            Me.Role = role : Me.Size = size
-            m_Point = pt.Copy() : m_CS = cs.Copy()
+        Public Sub New(role As Role, size As Double, pt As Point3d)
+            Me.Role = role : Me.Size = size : m_Point = pt.Copy()
         End Sub
 
         Protected Overrides ReadOnly Property Kind As eClassType
@@ -371,11 +357,10 @@ Namespace AstSTEELAUTOMATIONLib
         Inherits AstPart
         Public ReadOnly Property Thickness As Double
         Private ReadOnly m_Width, m_Length As Double
-        Private ReadOnly m_CS As CS3d
+        Private ReadOnly m_Origin As Point3d
 
         Public Sub New(role As Role, width As Double, length As Double, thickness As Double, cs As CS3d)
-            Me.Role = role : m_Width = width : m_Length = length : _Thickness = thickness
-            m_CS = cs.Copy()
+            Me.Role = role : m_Width = width : m_Length = length : _Thickness = thickness : m_Origin = cs.Origin
         End Sub
 
         Protected Overrides ReadOnly Property Kind As eClassType
@@ -385,7 +370,7 @@ Namespace AstSTEELAUTOMATIONLib
         End Property
 
         Public Overrides Function ToString() As String
-            Return "plate " & RoleName() & " " & Point3d.Fmt(m_Width) & "x" & Point3d.Fmt(m_Length) & "x" & Point3d.Fmt(Thickness) & " " & m_CS.Origin.ToString()
+            Return "plate " & RoleName() & " " & Point3d.Fmt(m_Width) & "x" & Point3d.Fmt(m_Length) & "x" & Point3d.Fmt(Thickness) & " " & m_Origin.ToString()
         End Function
     End Class
 
@@ -394,10 +379,10 @@ Namespace AstSTEELAUTOMATIONLib
         Private ReadOnly m_BlockName As String
         Public Property UseBlockNameAsDennotation As Boolean
         Public Property Weight As Double
-        Private ReadOnly m_CS As CS3d
+        Private ReadOnly m_Origin As Point3d
 
         Public Sub New(role As Role, blockName As String, cs As CS3d)
-            Me.Role = role : m_BlockName = blockName : m_CS = cs.Copy()
+            Me.Role = role : m_BlockName = blockName : m_Origin = cs.Origin
         End Sub
 
         Protected Overrides ReadOnly Property Kind As eClassType
@@ -407,7 +392,7 @@ Namespace AstSTEELAUTOMATIONLib
         End Property
 
         Public Overrides Function ToString() As String
-            Return "SpecialPart " & RoleName() & " " & m_BlockName & " " & m_CS.Origin.ToString()
+            Return "SpecialPart " & RoleName() & " " & m_BlockName & " " & m_Origin.ToString()
         End Function
     End Class
 
