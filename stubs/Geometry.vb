@@ -87,6 +87,11 @@ Namespace DSCGEOMCOMLib
             Return Make(y * v.z - z * v.y, z * v.x - x * v.z, x * v.y - y * v.x)
         End Function
 
+        ' A world axis well away from this direction, to build a square one from.
+        Friend Function AxisAcross() As Vector3d
+            Return If(Math.Abs(z) < 0.9, Make(0, 0, 1), Make(1, 0, 0))
+        End Function
+
         Friend Function Dot(v As Vector3d) As Double
             Return x * v.x + y * v.y + z * v.z
         End Function

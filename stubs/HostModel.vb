@@ -44,7 +44,7 @@ Namespace AstSTEELAUTOMATIONLib
                 Dim c = Point3d.Make(pts.Average(Function(p) p.x), pts.Average(Function(p) p.y), pts.Average(Function(p) p.z))
                 Dim z = kv.Value.Item2
                 z.Normalize()
-                Dim x = If(pts.Count > 1, pts(1).Subtract(pts(0)), z.CrossProduct(If(Math.Abs(z.z) < 0.9, Vector3d.Make(0, 0, 1), Vector3d.Make(1, 0, 0))))
+                Dim x = If(pts.Count > 1, pts(1).Subtract(pts(0)), z.CrossProduct(z.AxisAcross()))
                 x.Normalize()
                 Dim b As New Bolt(New Role With {.Name = kv.Key}, kv.Value.Item1, CS3d.Make(c, x, z.CrossProduct(x)), pts) With {.InModel = True}
                 Dim parts As New AstObjectsArr

@@ -121,11 +121,9 @@ Namespace AstSTEELAUTOMATIONLib
         Private Function SysCS(at As Point3d) As CS3d
             Dim x = m_End.Subtract(m_Start)
             x.Normalize()
-            Dim z = m_Up.Copy()
-            Dim along = x.Copy()
-            along.Multiply(z.Dot(x))
-            z.Create(z.x - along.x, z.y - along.y, z.z - along.z)
-            If z.Length < 0.000001 Then z = x.CrossProduct(If(Math.Abs(x.z) < 0.9, Vector3d.Make(0, 0, 1), Vector3d.Make(1, 0, 0)))
+            Dim z = m_Up.Copy(), d = m_Up.Dot(x)
+            z.Create(z.x - x.x * d, z.y - x.y * d, z.z - x.z * d)
+            If z.Length < 0.000001 Then z = x.CrossProduct(x.AxisAcross())
             z.Normalize()
             Return CS3d.Make(at, x, z.CrossProduct(x))
         End Function
@@ -209,7 +207,7 @@ Namespace AstSTEELAUTOMATIONLib
                 o.Add(v)
                 n.Normalize()
             Else
-                n = If(Math.Abs(d1.z) < 0.9, Vector3d.Make(0, 0, 1), Vector3d.Make(1, 0, 0)).CrossProduct(d1)
+                n = d1.AxisAcross().CrossProduct(d1)
                 n.Normalize()
             End If
             Dim z = Vector3d.Make(d1.x + d2.x, d1.y + d2.y, d1.z + d2.z)
