@@ -25,7 +25,7 @@ Namespace AstSTEELAUTOMATIONLib
                     Case "beam"
                         Dim p = Function(i As Integer) Point3d.Make(num(f(i)), num(f(i + 1)), num(f(i + 2)))
                         Dim u = Vector3d.Make(num(f(10)), num(f(11)), num(f(12)))
-                        m.Objects(f(1)) = New StraightBeam(f(2), ProfType.Find(f(3)), New Role With {.Name = f(1)}, p(4), p(7), u)
+                        m.Objects(f(1)) = New StraightBeam(ProfType.Find(f(3)), New Role With {.Name = f(1)}, p(4), p(7), u)
                     Case "bolt"
                         If Not bolts.ContainsKey(f(1)) Then
                             bolts(f(1)) = Tuple.Create(num(f(2)), Vector3d.Make(num(f(6)), num(f(7)), num(f(8))), New List(Of Point3d), f.Skip(9).ToList())
@@ -44,7 +44,7 @@ Namespace AstSTEELAUTOMATIONLib
                 Dim c = Point3d.Make(pts.Average(Function(p) p.x), pts.Average(Function(p) p.y), pts.Average(Function(p) p.z))
                 Dim z = kv.Value.Item2
                 z.Normalize()
-                Dim x = If(pts.Count > 1, pts(1).Subtract(pts(0)), z.CrossProduct(If(Math.Abs(z.z) < 0.9, Vector3d.Make(0, 0, 1), Vector3d.Make(1, 0, 0))))
+                Dim x = If(pts.Count > 1, pts(1).Subtract(pts(0)), z.CrossProduct(z.AxisAcross()))
                 x.Normalize()
                 Dim b As New Bolt(New Role With {.Name = kv.Key}, kv.Value.Item1, CS3d.Make(c, x, z.CrossProduct(x)), pts) With {.InModel = True}
                 Dim parts As New AstObjectsArr
