@@ -37,6 +37,22 @@ Partial Public Class JointPropertyCollection
         Items(name) = New JointProperty With {.Name = name, .Value = value, .Persistency = persistency,
             .SinceVersion = sinceVersion, .FromDefaults = fromDefaults, .FromTemplate = fromTemplate}
     End Sub
+
+    ' The bolt and weld settings of the roof joints' parts (defaults table).
+    Friend Sub AddBoltAndWeldKeys()
+        Add("BoltsGrade", "8.8", ePersistency.PermanentPersistent, 1)
+        Add("BoltsType", "SET", ePersistency.PermanentPersistent, 1)
+        Add("BoltsAssembly", "Standard", ePersistency.PermanentPersistent, 1)
+        Add("BoltsModelRoleName", "Bolt", ePersistency.PermanentPersistent, 1)
+        For Each w In {"UpperWeldType", "LowerWeldType", "UpperWeldShape", "LowerWeldShape", "UpperWeldPreparation", "LowerWeldPreparation", "WeldContinuous"}
+            Add(w, 0, ePersistency.PermanentPersistent, 1)
+        Next
+        Add("UpperWeldSize", 6.0#, ePersistency.PermanentPersistent, 1)
+        Add("LowerWeldSize", 6.0#, ePersistency.PermanentPersistent, 1)
+        Add("LowerWeldUpperDist", 0.1#, ePersistency.PermanentPersistent, 1)
+        Add("WeldSingleLength", 0.0#, ePersistency.PermanentPersistent, 1)
+        Add("WeldText", "", ePersistency.PermanentPersistent, 1)
+    End Sub
 End Class
 
 Partial Public Class RuleStatus
@@ -199,18 +215,15 @@ Partial Public Class ASRuleBase
         If m_TablesRead Then Return
         m_TablesRead = True
         For Each p In JointProperties.Items.Values
-            If p.FromDefaults AndAlso DefaultsTableName <> "" Then ReadValue(p, DefaultsTableName, Me.GetType().Name)
-            If p.FromTemplate AndAlso TemplateTableName <> "" Then ReadValue(p, TemplateTableName, Nothing)
+            If p.FromDefaults AndAlso DefaultsTableName <> "" Then ReadValue(p, GeneralHelpers.FindRow(DefaultsTableName, p.Name, Me.GetType().Name), 2)
+            If p.FromTemplate AndAlso TemplateTableName <> "" Then ReadValue(p, GeneralHelpers.FindRow(TemplateTableName, p.Name), 1)
         Next
     End Sub
 
-    Private Shared Sub ReadValue(p As JointProperty, table As String, jointName As String)
-        Dim t As New OdbcTable
-        t.SetCurrent(GeneralHelpers.AddAstorRulesDSNToTableName(table))
-        t.AddSearchCriteria(0, p.Name)
-        If jointName IsNot Nothing Then t.AddSearchCriteria(1, jointName)
-        If t.Search() < 0 Then Return
-        Dim s = CStr(t.GetAt(If(jointName Is Nothing, 1, 2)))
+    ' p's value from column col of the row t stands on; none when t is Nothing.
+    Private Shared Sub ReadValue(p As JointProperty, t As OdbcTable, col As Integer)
+        If t Is Nothing Then Return
+        Dim s = CStr(t.GetAt(col))
         If TypeOf p.Value Is String OrElse p.Value Is Nothing Then
             p.Value = s
         ElseIf TypeOf p.Value Is Boolean Then

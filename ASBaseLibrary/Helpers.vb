@@ -1,3 +1,4 @@
+Imports System.Runtime.InteropServices
 Imports AstSTEELAUTOMATIONLib
 Imports DSCGEOMCOMLib
 Imports DSCODBCCOMLib
@@ -15,6 +16,15 @@ Partial Public Class GeneralHelpers
             t.AddSearchCriteria(i, values(i))
         Next
         Return If(t.Search() < 0, Nothing, t)
+    End Function
+
+    ' The picked object; Nothing when the user ends the selection (a wall without an eaves beam).
+    Friend Shared Function PickOrNothing(pAstUI As AstUI, prompt As String) As Object
+        Try
+            Return pAstUI.PickObject(prompt)
+        Catch ex As COMException When ex.ErrorCode = ASErrorCodes.SelectionCancelCode
+            Return Nothing
+        End Try
     End Function
 
     Partial Public Class DatabaseUtilities
@@ -49,6 +59,32 @@ Partial Public Module GeometryHelpers
         d.Multiply(If(atEnd = eBeamEnd.eBeamStartPt, 0, If(atEnd = eBeamEnd.eBeamEndPt, 1, 0.5)) * beam.StartPoint.DistanceTo(beam.EndPoint))
         p.Add(d)
         Return p
+    End Function
+
+    Friend Function Dot(a As Vector3d, b As Vector3d) As Double
+        Return a.x * b.x + a.y * b.y + a.z * b.z
+    End Function
+
+    Friend Function MakeCS(origin As Point3d, x As Vector3d, y As Vector3d, z As Vector3d) As CS3d
+        Dim cs As New CS3d
+        cs.Origin = origin
+        cs.XAxis = x
+        cs.YAxis = y
+        cs.ZAxis = z
+        Return cs
+    End Function
+
+    ' The beams in the order of their middles along dir, in a new array of the joint.
+    Friend Function SortedAlong(beams As IEnumerable, dir As Vector3d) As AstObjectsArr
+        Dim sorted As AstObjectsArr = ConstructionHelpers.CurrentJoint.CreateObjectsArray()
+        Dim along = Function(b As StraightBeam)
+                        Dim c = CrossSectionCentre(b)
+                        Return c.x * dir.x + c.y * dir.y + c.z * dir.z
+                    End Function
+        For Each b In beams.Cast(Of StraightBeam).OrderBy(along)
+            sorted.Add(b)
+        Next
+        Return sorted
     End Function
 End Module
 

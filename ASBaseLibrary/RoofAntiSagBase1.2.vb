@@ -243,18 +243,7 @@ Partial Public Class RoofAntiSagBase1
             For i = 1 To 4
                 .Add("SettingOut" & i, 0.0#, ePersistency.Persistent, 1, Nothing, True, True)
             Next
-            .Add("BoltsGrade", "8.8", ePersistency.PermanentPersistent, 1)
-            .Add("BoltsType", "SET", ePersistency.PermanentPersistent, 1)
-            .Add("BoltsAssembly", "Standard", ePersistency.PermanentPersistent, 1)
-            .Add("BoltsModelRoleName", "Bolt", ePersistency.PermanentPersistent, 1)
-            For Each w In {"UpperWeldType", "LowerWeldType", "UpperWeldShape", "LowerWeldShape", "UpperWeldPreparation", "LowerWeldPreparation", "WeldContinuous"}
-                .Add(w, 0, ePersistency.PermanentPersistent, 1)
-            Next
-            .Add("UpperWeldSize", 6.0#, ePersistency.PermanentPersistent, 1)
-            .Add("LowerWeldSize", 6.0#, ePersistency.PermanentPersistent, 1)
-            .Add("LowerWeldUpperDist", 0.1#, ePersistency.PermanentPersistent, 1)
-            .Add("WeldSingleLength", 0.0#, ePersistency.PermanentPersistent, 1)
-            .Add("WeldText", "", ePersistency.PermanentPersistent, 1)
+            .AddBoltAndWeldKeys()
         End With
     End Sub
 
@@ -305,8 +294,6 @@ Partial Public Class RoofAntiSagBase1
         cs.Origin = bottom
 
         EavesBeam = Nothing : RidgeEavesBeam = Nothing : Rafter1 = Nothing : Rafter2 = Nothing
-        LowerEavesBraceCleats = ThisJoint.CreateObjectsArray()
-        UpperEavesBraceCleats = ThisJoint.CreateObjectsArray()
         Dim rafters As New List(Of StraightBeam)
         Dim lower As New List(Of StraightBeam), upper As New List(Of StraightBeam)
         Dim topY = Centre(cs, last).y
@@ -325,12 +312,8 @@ Partial Public Class RoofAntiSagBase1
         Next
         If Not IsLowerEavesStiffenerSelectionRequired Then lower.Clear()
         If Not IsUpperEavesStiffenerSelectionRequired Then upper.Clear()
-        For Each c In lower.OrderBy(Function(b) Centre(cs, b).x)
-            LowerEavesBraceCleats.Add(c)
-        Next
-        For Each c In upper.OrderBy(Function(b) Centre(cs, b).x)
-            UpperEavesBraceCleats.Add(c)
-        Next
+        LowerEavesBraceCleats = GeometryHelpers.SortedAlong(lower, x)
+        UpperEavesBraceCleats = GeometryHelpers.SortedAlong(upper, x)
         IsBottomEavesHotRolled = IsEavesBeam AndAlso IsHotRolled(EavesBeam)
         If IsBottomEavesHotRolled AndAlso Not LowerHotRolledEavesIsValid Then
             EavesBeam = Nothing
@@ -400,16 +383,12 @@ Partial Public Class RoofAntiSagBase1
         Return Not ((p.SectionKind = "Z" OrElse p.SectionKind = "C") AndAlso p.Lip > 0)
     End Function
 
-    ' The eaves beam's own sizes, which GetEavesBraceData leaves to the caller; its flange gauge line
-    ' is taken mid-flange.
+    ' The eaves beam's own sizes, which GetEavesBraceData leaves to the caller.
     Private Function EavesBraceOf(b As StraightBeam) As EavesBrace
         Dim e As New EavesBrace
         If b Is Nothing Then Return e
-        Dim d = RailSectionData.FromBeam(b)
         e.EavesBeamThickness = SideAntiSagBase2.GetRailThickness(b, ManufacturerName)
-        e.EavesBeamGaugeLine1 = d.GaugeLine1
-        e.EavesBeamGaugeLine2 = d.GaugeLine2
-        e.EavesBeamGaugeLine3 = b.getProfType().Width / 2
+        e.SetGaugeLines(b)
         Return e
     End Function
 End Class

@@ -234,22 +234,7 @@ Partial Public Class RoofApexTieBase1
       .Add("CladdingType", "", BasicPropertyType, 1)
       .Add("RestraintType", "", BasicPropertyType, 1)
       .Add("LotOrPhase", "", ePersistency.PermanentPersistent, 1)
-      .Add("BoltsGrade", "8.8", ePersistency.PermanentPersistent, 1)
-      .Add("BoltsType", "SET", ePersistency.PermanentPersistent, 1)
-      .Add("BoltsAssembly", "Standard", ePersistency.PermanentPersistent, 1)
-      .Add("BoltsModelRoleName", "Bolt", ePersistency.PermanentPersistent, 1)
-      .Add("UpperWeldType", 0, ePersistency.PermanentPersistent, 1)
-      .Add("LowerWeldType", 0, ePersistency.PermanentPersistent, 1)
-      .Add("UpperWeldShape", 0, ePersistency.PermanentPersistent, 1)
-      .Add("LowerWeldShape", 0, ePersistency.PermanentPersistent, 1)
-      .Add("UpperWeldPreparation", 0, ePersistency.PermanentPersistent, 1)
-      .Add("LowerWeldPreparation", 0, ePersistency.PermanentPersistent, 1)
-      .Add("UpperWeldSize", 6.0, ePersistency.PermanentPersistent, 1)
-      .Add("LowerWeldSize", 6.0, ePersistency.PermanentPersistent, 1)
-      .Add("LowerWeldUpperDist", 0.1, ePersistency.PermanentPersistent, 1)
-      .Add("WeldSingleLength", 0.0, ePersistency.PermanentPersistent, 1)
-      .Add("WeldContinuous", 0, ePersistency.PermanentPersistent, 1)
-      .Add("WeldText", "", ePersistency.PermanentPersistent, 1)
+      .AddBoltAndWeldKeys()
     End With
   End Sub
 
@@ -318,15 +303,8 @@ Partial Public Class RoofApexTieBase1
     End If
 
     ' The web face toward the other purlin, at mid-depth.
-    Dim centre As New Point3d
-    Dim axisDir As New Vector3d
-    purlin.getRefAxisWCS(eProfRefAxis.eCenter_CenterOfProfile, centre, axisDir)
+    Dim outside As Point3d = GeometryHelpers.CrossSectionCentre(purlin)
     Dim v As New Vector3d
-    v.setFrom(axisDir)
-    v.Multiply(purlin.StartPoint.DistanceTo(purlin.EndPoint) / 2.0)
-    centre.Add(v)
-    Dim outside As New Point3d
-    outside.setFrom(centre)
     v.setFrom(y)
     v.Multiply(1000.0)
     outside.Add(v)
@@ -340,16 +318,7 @@ Partial Public Class RoofApexTieBase1
     v.Multiply(back)
     face.Add(v)
 
-    Dim cs As New CS3d
-    cs.Origin = face
-    cs.XAxis = x
-    cs.YAxis = y
-    cs.ZAxis = x.CrossProduct(y)
-    Return cs
-  End Function
-
-  Private Shared Function Dot(a As Vector3d, b As Vector3d) As Double
-    Return a.x * b.x + a.y * b.y + a.z * b.z
+    Return GeometryHelpers.MakeCS(face, x, y, x.CrossProduct(y))
   End Function
 
   ' Gauge lines are measured from the bottom flange along the web (SystemCS Z).

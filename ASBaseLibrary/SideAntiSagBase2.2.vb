@@ -1,4 +1,3 @@
-Imports System.Runtime.InteropServices
 Imports AstSTEELAUTOMATIONLib
 Imports DSCGEOMCOMLib
 
@@ -40,21 +39,15 @@ Partial Public Class SideAntiSagBase2
     Public Overrides Sub Query(pAstUI As AstUI)
         MyBase.Query(pAstUI)
         Dim inputs As AstObjectsArr = ThisJoint.CreateObjectsArray()
-        Dim rails As New List(Of StraightBeam)
-        For Each rail As StraightBeam In pAstUI.PickObjects("Select the side rails")
-            rails.Add(rail)
-        Next
+        Dim rails As AstObjectsArr = pAstUI.PickObjects("Select the side rails")
         inputs.Add(pAstUI.PickObject("Select the first support"))
         inputs.Add(pAstUI.PickObject("Select the second support"))
-        For Each rail In rails.OrderBy(Function(r) GeometryHelpers.CrossSectionCentre(r).z)
+        For Each rail In GeometryHelpers.SortedAlong(rails, Vector(0, 0, 1))
             inputs.Add(rail)
         Next
-        Me("IsEavesBeam").Value = False
-        Try
-            inputs.Add(pAstUI.PickObject("Select the eaves beam"))
-            Me("IsEavesBeam").Value = True
-        Catch ex As COMException When ex.ErrorCode = ASErrorCodes.SelectionCancelCode
-        End Try
+        Dim eaves = GeneralHelpers.PickOrNothing(pAstUI, "Select the eaves beam")
+        Me("IsEavesBeam").Value = eaves IsNot Nothing
+        If eaves IsNot Nothing Then inputs.Add(eaves)
         ThisJoint.InputObjects = inputs
     End Sub
 
@@ -68,14 +61,7 @@ Partial Public Class SideAntiSagBase2
         m_EavesBeam = If(IsEavesBeam, inputs(inputs.Count - 1), Nothing)
         m_SideRails = inputs.GetRange(2, inputs.Count - 2 - If(IsEavesBeam, 1, 0))
         m_RailData = RailSectionData.FromBeam(m_SideRails(0))
-        If IsEavesBeam Then
-            ' The eaves beam's gauge lines: two on its web, the third in the middle of its flange.
-            Dim eaves = RailSectionData.FromBeam(m_EavesBeam)
-            EavesBraceData.EavesBeamHeight = eaves.Height
-            EavesBraceData.EavesBeamGaugeLine1 = eaves.GaugeLine1
-            EavesBraceData.EavesBeamGaugeLine2 = eaves.GaugeLine2
-            EavesBraceData.EavesBeamGaugeLine3 = m_EavesBeam.getProfType().getGeometricalData(eProfCommonData.PCD_Width) / 2.0#
-        End If
+        If IsEavesBeam Then EavesBraceData.SetGaugeLines(m_EavesBeam)
 
         ' Y up the wall, Z out of it (from the supports to the rails), X = Y x Z along the rails.
         Dim bottom As Point3d = GeometryHelpers.CrossSectionCentre(m_SideRails(0))
@@ -104,21 +90,13 @@ Partial Public Class SideAntiSagBase2
         offset.Multiply(-m_RailData.Height / 2.0#)
         origin.Add(offset)
 
-        m_SystemCS = New CS3d
-        m_SystemCS.Origin = origin
-        m_SystemCS.XAxis = xDir
-        m_SystemCS.YAxis = yDir
-        m_SystemCS.ZAxis = zDir
+        m_SystemCS = GeometryHelpers.MakeCS(origin, xDir, yDir, zDir)
     End Sub
 
     Private Shared Function Vector(x As Double, y As Double, z As Double) As Vector3d
         Dim v As New Vector3d
         v.Create(x, y, z)
         Return v
-    End Function
-
-    Private Shared Function Dot(a As Vector3d, b As Vector3d) As Double
-        Return a.x * b.x + a.y * b.y + a.z * b.z
     End Function
 
     ' v less its part along the unit vector u, normalised.

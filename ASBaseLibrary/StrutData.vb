@@ -1,3 +1,5 @@
+Imports AstSTEELAUTOMATIONLib
+
 ' Records filled from the AstorRules tables (RoofAntiSagBase1.GetStrutData / GetEavesBraceData) or by the joints.
 Partial Public Class Cleat
     Public ClassName As String = ""
@@ -45,4 +47,12 @@ Partial Public Class EavesBrace
     Public BottomCleatSectionName As String = ""
     Public TopCleatClassName As String = ""
     Public TopCleatSectoinName As String = ""
+
+    ' The eaves beam's web gauge lines (its section's) and its flange gauge line, mid-flange.
+    Friend Sub SetGaugeLines(eavesBeam As StraightBeam)
+        Dim prof = eavesBeam.getProfType()
+        EavesBeamGaugeLine1 = prof.GaugeLine1
+        EavesBeamGaugeLine2 = prof.GaugeLine2
+        EavesBeamGaugeLine3 = prof.getGeometricalData(eProfCommonData.PCD_Width) / 2.0#
+    End Sub
 End Class

@@ -1,4 +1,3 @@
-Imports System.Runtime.InteropServices
 Imports AstSTEELAUTOMATIONLib
 Imports DSCGEOMCOMLib
 
@@ -21,10 +20,12 @@ Partial Public Class VCRAtColumnBase1
     Public Overrides Sub Query(pAstUI As AstUI)
         MyBase.Query(pAstUI)
         m_SupportingColumn = pAstUI.PickObject("Select the supporting column")
-        m_LeftSideRails = BottomToTop(pAstUI.PickObjects("Select the side rails left of the column"))
-        m_RightSideRails = BottomToTop(pAstUI.PickObjects("Select the side rails right of the column"))
-        m_LeftEavesBeam = PickEavesBeam(pAstUI, "Select the eaves beam left of the column")
-        m_RightEavesBeam = PickEavesBeam(pAstUI, "Select the eaves beam right of the column")
+        ' The rails in the order of their height up the column.
+        Dim up As Vector3d = m_SupportingColumn.EndPoint.Subtract(m_SupportingColumn.StartPoint)
+        m_LeftSideRails = GeometryHelpers.SortedAlong(pAstUI.PickObjects("Select the side rails left of the column"), up)
+        m_RightSideRails = GeometryHelpers.SortedAlong(pAstUI.PickObjects("Select the side rails right of the column"), up)
+        m_LeftEavesBeam = GeneralHelpers.PickOrNothing(pAstUI, "Select the eaves beam left of the column")
+        m_RightEavesBeam = GeneralHelpers.PickOrNothing(pAstUI, "Select the eaves beam right of the column")
         Dim inputs As AstObjectsArr = ThisJoint.CreateObjectsArray()
         inputs.Add(m_SupportingColumn)
         For Each rail In m_LeftSideRails.Cast(Of Object).Concat(m_RightSideRails.Cast(Of Object))
@@ -35,25 +36,6 @@ Partial Public Class VCRAtColumnBase1
         ThisJoint.InputObjects = inputs
     End Sub
 
-    ' A wall without an eaves beam cancels its pick.
-    Private Shared Function PickEavesBeam(pAstUI As AstUI, prompt As String) As StraightBeam
-        Try
-            Return pAstUI.PickObject(prompt)
-        Catch ex As COMException When ex.ErrorCode = ASErrorCodes.SelectionCancelCode
-            Return Nothing
-        End Try
-    End Function
-
-    ' The rails in the order of their height up the column.
-    Private Function BottomToTop(rails As AstObjectsArr) As AstObjectsArr
-        Dim up As Vector3d = m_SupportingColumn.EndPoint.Subtract(m_SupportingColumn.StartPoint)
-        Dim sorted As AstObjectsArr = ThisJoint.CreateObjectsArray()
-        For Each rail In rails.Cast(Of StraightBeam).OrderBy(Function(r) Dot(GeometryHelpers.CrossSectionCentre(r).Subtract(m_SupportingColumn.StartPoint), up))
-            sorted.Add(rail)
-        Next
-        Return sorted
-    End Function
-
     ' Works out the rail data and the system CS: X along the rails from the left ones to the right
     ' ones, Y up the column, Z = X x Y; the origin on the bottom rail's axis (its mid-depth) at the
     ' column's axis.
@@ -63,8 +45,7 @@ Partial Public Class VCRAtColumnBase1
         Dim rail As StraightBeam = If(isLeft, m_LeftSideRails(0), m_RightSideRails(0))
         m_RailData = RailSectionData.FromBeam(rail)
         m_EavesBraceData = New EavesBrace
-        ' The eaves beam's bolts go through the middle of its flange.
-        If IsEavesBeam Then m_EavesBraceData.EavesBeamGaugeLine3 = If(m_LeftEavesBeam, m_RightEavesBeam).getProfType().getGeometricalData(eProfCommonData.PCD_Width) / 2.0#
+        If IsEavesBeam Then m_EavesBraceData.SetGaugeLines(If(m_LeftEavesBeam, m_RightEavesBeam))
 
         Dim xDir As Vector3d = rail.EndPoint.Subtract(rail.StartPoint)
         xDir.Normalize()
@@ -78,16 +59,8 @@ Partial Public Class VCRAtColumnBase1
         along.Multiply(Dot(toColumn, xDir))
         origin.Add(along)
 
-        m_SystemCS = New CS3d
-        m_SystemCS.Origin = origin
-        m_SystemCS.XAxis = xDir
-        m_SystemCS.YAxis = zDir.CrossProduct(xDir)
-        m_SystemCS.ZAxis = zDir
+        m_SystemCS = GeometryHelpers.MakeCS(origin, xDir, zDir.CrossProduct(xDir), zDir)
     End Sub
-
-    Private Shared Function Dot(a As Vector3d, b As Vector3d) As Double
-        Return a.x * b.x + a.y * b.y + a.z * b.z
-    End Function
 
     Public ReadOnly Property NumberOfLeftRails As Integer
         Get
