@@ -8,11 +8,16 @@ Public Module Program
             Console.Error.WriteLine("usage: ExampleHost <ProgId> <model file> [--pages]")
             Return 2
         End If
-        If args.Length > 2 AndAlso args(2) = "--pages" Then
-            Application.Run(CreateSheet(Start(args(0), args(1))))
-        Else
-            Run(args(0), args(1), Console.Out)
-        End If
+        Try
+            If args.Length > 2 AndAlso args(2) = "--pages" Then
+                Application.Run(CreateSheet(Start(args(0), args(1))))
+            Else
+                Run(args(0), args(1), Console.Out)
+            End If
+        Catch cancelled As ASBaseLibrary.CancelRuleException
+            Console.Error.WriteLine("The joint was cancelled: " & cancelled.Message)
+            Return 1
+        End Try
         Return 0
     End Function
 

@@ -17,8 +17,8 @@ Imports ASBaseLibrary.InitialisingReportDataEventArgs
     Friend Const MAX_NUM_ROWS As Integer = 4
 
     ''' <summary>
-    ''' ClassId, InterfaceId and EventsId must stay identical to the GUIDs in the Guid and ComClass
-    ''' attributes above. COM clients bind to these values, so changing one side alone breaks
+    ''' ClassId, InterfaceId and EventsId must stay identical to the GUIDs in the ComClass
+    ''' attribute above. COM clients bind to these values, so changing one side alone breaks
     ''' registration or binding.
     ''' </summary>
     Public Const ClassId As String = "96cf4505-424c-4295-8412-5e84c88dc443"
