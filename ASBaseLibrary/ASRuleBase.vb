@@ -66,8 +66,11 @@ Partial Public Class RuleDialogs
     Public Property FirstPageBitmap As Integer
     Friend ReadOnly Pages As New List(Of KeyValuePair(Of Control, Integer))
 
+    ' A page leaves the list when the host disposes it with its closed sheet.
     Public Sub Add(page As Control, titleId As Integer)
-        Pages.Add(New KeyValuePair(Of Control, Integer)(page, titleId))
+        Dim entry As New KeyValuePair(Of Control, Integer)(page, titleId)
+        Pages.Add(entry)
+        AddHandler page.Disposed, Sub() Pages.Remove(entry)
     End Sub
 
     Public Sub UpdateDisplays()

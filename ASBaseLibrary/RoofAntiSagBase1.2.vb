@@ -244,6 +244,8 @@ Partial Public Class RoofAntiSagBase1
                 .Add("SettingOut" & i, 0.0#, ePersistency.Persistent, 1, Nothing, True, True)
             Next
             .AddBoltAndWeldKeys()
+            ' Set by Query: the first inputs that are purlins, so that a loaded joint tells them apart.
+            .Add("PurlinCount", 0, ePersistency.Persistent, 1, Nothing, False, False)
         End With
     End Sub
 
@@ -269,12 +271,19 @@ Partial Public Class RoofAntiSagBase1
             inputs.Add(o)
         Next
         ThisJoint.InputObjects = inputs
+        Me("PurlinCount").Value = Purlins.Count
     End Sub
 
     ' Works out the bay from the picked beams, then makes the result list and the roles the joint
     ' uses but does not make.
     Public Overrides Sub CreateObjects()
         MyBase.CreateObjects()
+        ' A joint loaded without Query takes its picks back from its inputs, in Query's order.
+        If Purlins.Count = 0 Then
+            For Each o In ThisJoint.InputObjects
+                If Purlins.Count < Me("PurlinCount").Value Then Purlins.Add(o) Else m_Picked.Add(o)
+            Next
+        End If
         NumberOfPurlins = Purlins.Count
         Dim first As StraightBeam = Purlins(0), last As StraightBeam = Purlins(NumberOfPurlins - 1)
         Dim cs As New CS3d

@@ -15,6 +15,14 @@ Partial Public Class VCRAtColumnBase1
     Protected m_SystemCS As CS3d
     Protected m_EavesBraceData As EavesBrace
 
+    ' Set by Query, filed so that a loaded joint tells its inputs apart.
+    Protected Overrides Sub SupplyProperties()
+        MyBase.SupplyProperties()
+        For Each key In {"LeftRailCount", "RightRailCount", "IsLeftEavesBeam", "IsRightEavesBeam"}
+            JointProperties.Add(key, 0, ePersistency.Persistent, , , False, False)
+        Next
+    End Sub
+
     ' Picks the column, the rails left and right of it and, where the wall has them, the eaves beams
     ' left and right; the joint keeps them as its inputs in that order.
     Public Overrides Sub Query(pAstUI As AstUI)
@@ -34,6 +42,26 @@ Partial Public Class VCRAtColumnBase1
         If m_LeftEavesBeam IsNot Nothing Then inputs.Add(m_LeftEavesBeam)
         If m_RightEavesBeam IsNot Nothing Then inputs.Add(m_RightEavesBeam)
         ThisJoint.InputObjects = inputs
+        Me("LeftRailCount").Value = m_LeftSideRails.Count
+        Me("RightRailCount").Value = m_RightSideRails.Count
+        Me("IsLeftEavesBeam").Value = If(m_LeftEavesBeam Is Nothing, 0, 1)
+        Me("IsRightEavesBeam").Value = If(m_RightEavesBeam Is Nothing, 0, 1)
+    End Sub
+
+    ' A joint loaded without Query takes its picks back from its inputs, in Query's order; the bolts
+    ' the joint adds follow them.
+    Private Sub TakeInputs()
+        Dim inputs = ThisJoint.InputObjects.OfType(Of StraightBeam).ToList()
+        Dim nLeft As Integer = Me("LeftRailCount").Value, nRight As Integer = Me("RightRailCount").Value
+        m_SupportingColumn = inputs(0)
+        m_LeftSideRails = ThisJoint.CreateObjectsArray()
+        m_RightSideRails = ThisJoint.CreateObjectsArray()
+        For i = 1 To nLeft + nRight
+            If i <= nLeft Then m_LeftSideRails.Add(inputs(i)) Else m_RightSideRails.Add(inputs(i))
+        Next
+        Dim n = nLeft + nRight + 1
+        If Me("IsLeftEavesBeam").Value = 1 Then m_LeftEavesBeam = inputs(n) : n += 1
+        If Me("IsRightEavesBeam").Value = 1 Then m_RightEavesBeam = inputs(n)
     End Sub
 
     ' Works out the rail data and the system CS: X along the rails from the left ones to the right
@@ -41,6 +69,7 @@ Partial Public Class VCRAtColumnBase1
     ' column's axis.
     Public Overrides Sub CreateObjects()
         MyBase.CreateObjects()
+        If m_SupportingColumn Is Nothing Then TakeInputs()
         Dim isLeft As Boolean = m_LeftSideRails.Count > 0
         Dim rail As StraightBeam = If(isLeft, m_LeftSideRails(0), m_RightSideRails(0))
         m_RailData = RailSectionData.FromBeam(rail)

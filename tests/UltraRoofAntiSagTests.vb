@@ -110,6 +110,17 @@ Public Class UltraRoofAntiSagTests
         Assert.Contains(Printed(joint), Function(l) l.StartsWith("StraightBeam SRS#100") AndAlso l.Contains("(1000,"))
     End Sub
 
+    <Fact>
+    Public Sub SavedJointRebuildsInANewRule()
+        Dim joint = Program.Start(ProgId, "models/roof-bay-cleats.model")
+        Dim saved = Rebuild(joint, Sub(rule) rule.CladdingType = "NonRestraining")
+        ' As a reopened model: the host hands the joint a new rule and loads it; no Query.
+        joint.Rule = CreateObject(ProgId)
+        joint.LoadData(joint.Rule)
+        Assert.Empty(MessageBoxes.Run(AddressOf joint.UpdateDrivenConstruction).Texts)
+        Assert.Equal(saved, Printed(joint))
+    End Sub
+
     ' The restraint table for this bay (on an eaves beam) by cladding, slope and span.
     <Theory>
     <InlineData("Restraining", 10, 7000, False, "ROOF_PURLINTIE", 3500, 2333.3, 4)>

@@ -108,14 +108,28 @@ Public Class UltraVRatColumnTests
         Dim rule = CType(joint.Rule, UltraVRatColumn)
         rule.VRatColumnOffset = 12.5
         rule.VRatColumnChangeHanding = True
+        joint.UpdateDrivenConstruction()
         joint.SaveData(rule)
+        Dim saved = joint.CreatedObjects.Cast(Of Object)().Select(Function(o) o.ToString()).ToArray()
 
+        ' As a reopened model: the host hands the joint a new rule and loads it; no Query.
         Dim loaded As New UltraVRatColumn
+        joint.Rule = loaded
         joint.LoadData(loaded)
         Assert.Equal(12.5, loaded.VRatColumnOffset)
         Assert.True(loaded.VRatColumnChangeHanding)
-        Assert.Equal("RailCleat", loaded.VRatColumnFixingMethod)
-        Assert.Equal("VR", loaded.VerticalRailModelRoleName)
+        Assert.Empty(MessageBoxes.Run(AddressOf joint.UpdateDrivenConstruction).Texts)
+        Assert.Equal(saved, joint.CreatedObjects.Cast(Of Object)().Select(Function(o) o.ToString()))
+    End Sub
+
+    <Fact>
+    Public Sub TheSheetOpensAgainAfterItWasClosedAndTheJointRebuilt()
+        Dim joint = Program.Start(ProgId, Model("vrat-column.model"))
+        Program.CreateSheet(joint).Dispose()
+        Assert.Empty(MessageBoxes.Run(AddressOf joint.UpdateDrivenConstruction).Texts)
+        Using sheet = Program.CreateSheet(joint)
+            Assert.Equal(3, sheet.Controls.OfType(Of TabControl)().Single().TabPages.Count)
+        End Using
     End Sub
 
     <Fact>
