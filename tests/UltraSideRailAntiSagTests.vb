@@ -166,6 +166,15 @@ Public Class UltraSideRailAntiSagTests
         If message <> "" Then Assert.Contains(message, texts)
     End Sub
 
+    ' Rails more than 2500 apart are past the table's bands: a warning, then the struts of band "None".
+    <Fact>
+    Public Sub RailsMoreThan2500ApartWarnAndGetTheirStruts()
+        Dim lines As String() = Nothing, texts As List(Of String) = Nothing
+        Build(Changed("side-wall-no-eaves.model", {"pick R3 R1 R4 R2", "pick R1 R3"}), lines, texts)
+        Assert.Equal({"The gap between side rails ""1"" and ""2"" exceeds 2500 mm."}, texts)
+        Assert.Equal(2, Starting(lines, "StraightBeam TS#").Length)
+    End Sub
+
     <Fact>
     Public Sub ClipFixingFallsBackToScrewFixingOnRailsThinnerThan1_8()
         Dim lines As String() = Nothing, texts As List(Of String) = Nothing
