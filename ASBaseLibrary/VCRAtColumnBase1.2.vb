@@ -18,9 +18,12 @@ Partial Public Class VCRAtColumnBase1
     ' Set by Query, filed so that a loaded joint tells its inputs apart.
     Protected Overrides Sub SupplyProperties()
         MyBase.SupplyProperties()
-        For Each key In {"LeftRailCount", "RightRailCount", "IsLeftEavesBeam", "IsRightEavesBeam"}
-            JointProperties.Add(key, 0, ePersistency.Persistent, , , False, False)
-        Next
+        With JointProperties
+            .Add("LeftRailCount", 0, ePersistency.Persistent, , , False, False)
+            .Add("RightRailCount", 0, ePersistency.Persistent, , , False, False)
+            .Add("IsLeftEavesBeam", False, ePersistency.Persistent, , , False, False)
+            .Add("IsRightEavesBeam", False, ePersistency.Persistent, , , False, False)
+        End With
     End Sub
 
     ' Picks the column, the rails left and right of it and, where the wall has them, the eaves beams
@@ -44,8 +47,8 @@ Partial Public Class VCRAtColumnBase1
         ThisJoint.InputObjects = inputs
         Me("LeftRailCount").Value = m_LeftSideRails.Count
         Me("RightRailCount").Value = m_RightSideRails.Count
-        Me("IsLeftEavesBeam").Value = If(m_LeftEavesBeam Is Nothing, 0, 1)
-        Me("IsRightEavesBeam").Value = If(m_RightEavesBeam Is Nothing, 0, 1)
+        Me("IsLeftEavesBeam").Value = m_LeftEavesBeam IsNot Nothing
+        Me("IsRightEavesBeam").Value = m_RightEavesBeam IsNot Nothing
     End Sub
 
     ' A joint loaded without Query takes its picks back from its inputs, in Query's order; the bolts
@@ -60,8 +63,8 @@ Partial Public Class VCRAtColumnBase1
             If i <= nLeft Then m_LeftSideRails.Add(inputs(i)) Else m_RightSideRails.Add(inputs(i))
         Next
         Dim n = nLeft + nRight + 1
-        If Me("IsLeftEavesBeam").Value = 1 Then m_LeftEavesBeam = inputs(n) : n += 1
-        If Me("IsRightEavesBeam").Value = 1 Then m_RightEavesBeam = inputs(n)
+        If Me("IsLeftEavesBeam").Value Then m_LeftEavesBeam = inputs(n) : n += 1
+        If Me("IsRightEavesBeam").Value Then m_RightEavesBeam = inputs(n)
     End Sub
 
     ' Works out the rail data and the system CS: X along the rails from the left ones to the right
