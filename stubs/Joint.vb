@@ -150,7 +150,7 @@ Namespace AstSTEELAUTOMATIONLib
                     pts.Add(p)
                 Next
             Next
-            Return New Bolt(role, diameter, cs, pts)
+            Return New Bolt(role, diameter, cs, pts) With {.Grade = grade, .BoltType = boltType}
         End Function
 
         Public Function CreateWeld(role As Role, weldType As eWeldType, size As Double, pt As Point3d, cs As CS3d) As Weld

@@ -30,7 +30,7 @@ Namespace AstSTEELAUTOMATIONLib
             Return type = Kind
         End Function
 
-        Protected Function RoleName() As String
+        Protected Friend Function RoleName() As String
             Return If(Role Is Nothing OrElse Role.Name = "", "-", Role.Name)
         End Function
 
@@ -248,6 +248,10 @@ Namespace AstSTEELAUTOMATIONLib
         Public Property ScrewLength As Double
         Public Property BindingLengthAddition As Double
         Public Property FinishCalculationAtGap As Boolean
+        Public Property Grade As String = ""
+        Public Property BoltType As String = ""
+        ' The parts whose holes ChangeHole sinks.
+        Private ReadOnly m_SunkIn As New List(Of AstObject)
         Private m_CS As CS3d
         Private ReadOnly m_Points As New List(Of Point3d)
         ' A bolt of the model file, which no joint result takes away.
@@ -297,15 +301,19 @@ Namespace AstSTEELAUTOMATIONLib
             End Get
         End Property
 
-        ' A bolt's hole settings are not printed, so not kept.
+        ' A bolt's hole tolerance is not printed, so not kept.
         Public Sub SetHoleTolerance(tolerance As Double, applyToAll As Boolean)
         End Sub
 
+        ' Of a changed hole only a sunk one is printed.
         Public Sub ChangeHole(part As Object, definition As BoltHoleDefinition)
+            If definition.HoleType = eHoleType.SunkenHole AndAlso Not m_SunkIn.Contains(part) Then m_SunkIn.Add(part)
         End Sub
 
         Public Overrides Function ToString() As String
-            Return "Bolt " & RoleName() & " M" & Point3d.Fmt(Diameter) & "x" & m_Points.Count & " " & Pts(m_Points)
+            Return "Bolt " & RoleName() & " M" & Point3d.Fmt(Diameter) & "x" & m_Points.Count & " " & Pts(m_Points) &
+                If(Grade = "", "", " " & Grade) & If(BoltType = "", "", " " & BoltType) &
+                If(m_SunkIn.Count = 0, "", " sunk in " & String.Join(",", m_SunkIn.Select(Function(o) o.RoleName())))
         End Function
     End Class
 

@@ -60,8 +60,8 @@ Public Class UltraRoofAntiSagTests
         Assert.Equal(4, lines.Count(Function(l) l.StartsWith("Bolt Bolt#4 ")))
         Assert.Contains("StraightBeam DB#910 L 50x50x5 (3500,1990.2,351)-(0,3741.4,659.7)", lines)
         Assert.Contains("StraightBeam DB#9100 L 50x50x5 (3500,1990.2,351)-(7000,3741.4,659.7)", lines)
-        Assert.Contains("Bolt Bolt#3 M12x1 (0,3741.4,659.7)", lines)
-        Assert.Contains("Bolt Bolt#3 M12x1 (7000,3741.4,659.7)", lines)
+        Assert.Contains("Bolt Bolt#3 M12x1 (0,3741.4,659.7) 8.8 SET", lines)
+        Assert.Contains("Bolt Bolt#3 M12x1 (7000,3741.4,659.7) 8.8 SET", lines)
         Assert.Single(CType(joint.Rule.Rafter1.GetConnectedObjects(), IEnumerable))
         Assert.Equal("2,", CStr(joint.Rule.DiagonalBracePurlinLevels))
     End Sub

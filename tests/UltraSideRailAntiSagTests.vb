@@ -47,14 +47,14 @@ Public Class UltraSideRailAntiSagTests
                       "StraightBeam TS#920 ULT TubularStrut 1F (2333.3,-162,4599.1)-(2333.3,-162,6399.1)",
                       "StraightBeam TS#921 ULT TubularStrut 1F (4666.7,-162,4599.1)-(4666.7,-162,6399.1)"},
                      Starting(lines, "StraightBeam TS#9").Where(Function(l) Not l.Contains("TS#93")))
-        Assert.Contains("Bolt Bolt#7 M12x1 (2333.3,-162,999.1)", lines)
+        Assert.Contains("Bolt Bolt#7 M12x1 (2333.3,-162,999.1) 8.8 SET SCREW", lines)
         Assert.Contains("Hole Hole D14 (2333.3,-37,6399.1) (2333.3,-162,6399.1)", lines)
         ' Eaves hangers and stiffeners above the top rail.
         Assert.Equal({"StraightBeam TS#930 ULT TubularStrut 1F (2333.3,-162,6399.1)-(2333.3,-162,7660)",
                       "StraightBeam TS#931 ULT TubularStrut 1F (4666.7,-162,6399.1)-(4666.7,-162,7660)"}, Starting(lines, "StraightBeam TS#93"))
         Assert.Equal({"StraightBeam EavesStiffener#40 ULT EBAC200 (2483.3,-190,7720)-(2183.3,-190,7720)",
                       "StraightBeam EavesStiffener#41 ULT EBAC200 (4816.7,-190,7720)-(4516.7,-190,7720)"}, Starting(lines, "StraightBeam EavesStiffener#"))
-        Assert.Contains("Bolt Bolt#8 M12x2 (2333.3,-200,7737) (2333.3,-200,7862)", lines)
+        Assert.Contains("Bolt Bolt#8 M12x2 (2333.3,-200,7737) (2333.3,-200,7862) 8.8 SET", lines)
         ' Diagonal braces from the struts to the supports in the braced bay.
         Assert.Equal({"StraightBeam DB#2100 CHS 48.3x3.2 (2283.3,-47,1050.9)-(40,-47,2759.1)",
                       "StraightBeam DB#201 CHS 48.3x3.2 (4716.7,-47,1050.9)-(6960,-47,2759.1)"}, Starting(lines, "StraightBeam DB#"))
@@ -138,6 +138,7 @@ Public Class UltraSideRailAntiSagTests
     End Sub
 
     ' Non-standard rail cleats: each brace ends at its side's cleat bolt and clears that cleat's thickness.
+    ' Countersunk bolts of grade 10.9: the eaves-brace bolts' holes in the eaves beam are sunk.
     <Fact>
     Public Sub BracesClearTheRailCleatOfTheirOwnSide()
         Dim lines As String() = Nothing
@@ -145,9 +146,10 @@ Public Class UltraSideRailAntiSagTests
                       "beam CL2 Cleat ""FL 100x8"" 7000 0 2795.1 7000 -150 2795.1 0 0 1",
                       "bolt B1 12 33 -60 2799.1 0 0 1 CL1 R2", "bolt B2 12 6940 -60 2799.1 0 0 1 CL2 R2",
                       "set SideDiagonalBraceTopFixingLeft RailCleatNonStandard", "set SideDiagonalBraceTopFixingRight RailCleatNonStandard",
-                      "set SideDiagonalBraceBoltPositionXRight 60"), lines)
+                      "set SideDiagonalBraceBoltPositionXRight 60", "set CounterSunkBolts True", "set BoltsGrade 10.9"), lines)
         Assert.Equal({"StraightBeam DB#2100 CHS 48.3x3.2 (2283.3,-47,1050.9)-(33,-47,2753.1)",
                       "StraightBeam DB#201 CHS 48.3x3.2 (4716.7,-47,1050.9)-(6940,-47,2751.1)"}, Starting(lines, "StraightBeam DB#"))
+        Assert.Contains("Bolt Bolt#8 M12x2 (2333.3,-200,7737) (2333.3,-200,7862) 10.9 CSK sunk in EB", lines)
     End Sub
 
     ' Standard system: screw fixing splits the bay in thirds up to 10000, other fixings in quarters
