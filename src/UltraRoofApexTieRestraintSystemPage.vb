@@ -50,6 +50,12 @@ Public Class UltraRoofApexTieRestraintSystemPage
     Private Sub TypeList_SelChange(ByVal sender As Object, ByVal e As EventArgs) Handles TypeList.SelChange
         If Not m_IsInitialising AndAlso m_ThisRule.ApexSystemType <> TypeList.stringKey Then
             m_ThisRule.ApexSystemType = TypeList.stringKey
+            ' User defined keeps only the first two distances and the rest of the width; the
+            ' Standard fourth and fifth would add rows past the purlins' end.
+            If m_ThisRule.ApexSystemType = "UserDefined" Then
+                m_ThisRule.SettingOut4 = 0
+                m_ThisRule.SettingOut5 = 0
+            End If
             m_ThisRule.Joint.SaveData(m_ThisRule)
             m_ThisRule.Joint.UpdateDrivenConstruction()
             UpdateDisplay()

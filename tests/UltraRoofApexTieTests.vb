@@ -88,6 +88,15 @@ Public Class UltraRoofApexTieTests
             Assert.Equal(3500.0, edit("SettingOut3Edit").DoubleValue)
             Assert.Equal("StraightBeam AT#10 ULT PurlinTie (2480,-189.9,-62.2)-(2480,189.9,-62.2)", joint.CreatedObjects(0).ToString())
         End Using
+        ' Picking "User defined" after Standard fifths clears the fourth and fifth distances: the rows stay on the purlins.
+        joint = Program.Start(ProgId, Roof(11000, 15, "pick P1", "pick P2", "set CladdingType NonRestrained"))
+        Using sheet = Program.CreateSheet(joint)
+            Dim list = CType(CType(sheet.Controls(0), TabControl).TabPages(0).Controls(0).Controls("TypeList").Controls(0), ComboBox)
+            list.SelectedIndex = list.Items.IndexOf("User defined")
+            GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list, {EventArgs.Empty})
+            Assert.Equal({0.0, 0.0}, {joint.Rule.SettingOut4, joint.Rule.SettingOut5}.Select(Function(v) CDbl(v)))
+            Assert.All(Beams(Printed(joint)), Sub(l) Assert.InRange(Val(l.Split("("c)(1)), 0, 11000))
+        End Using
     End Sub
 
     <Theory>
