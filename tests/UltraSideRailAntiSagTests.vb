@@ -87,10 +87,17 @@ Public Class UltraSideRailAntiSagTests
         Return page.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(page)
     End Function
 
-    ' The user's pick on a page: the control takes the value and raises its event.
-    Private Shared Sub UserSets(page As Control, control As String, value As Object, handler As String)
-        CallByName(PageControl(page, control), If(TypeOf value Is String, "stringKey", "Value"), CallType.Let, value)
-        page.GetType().GetMethod(control & "_" & handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(page, {page, EventArgs.Empty})
+    ' The user's pick on a page: a list takes the key and commits it, a box is clicked over to the value;
+    ' the control raises its own event.
+    Private Shared Sub UserSets(page As Control, control As String, value As Object)
+        Dim inner As Control = PageControl(page, control).Controls(0)
+        If TypeOf inner Is CheckBox Then
+            Assert.NotEqual(value, CType(inner, CheckBox).Checked)
+            inner.GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(inner, {EventArgs.Empty})
+        Else
+            CallByName(PageControl(page, control), "stringKey", CallType.Let, value)
+            inner.GetType().GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(inner, {EventArgs.Empty})
+        End If
     End Sub
 
     <Fact>
@@ -107,13 +114,13 @@ Public Class UltraSideRailAntiSagTests
         Assert.Equal("Wide", face.stringKey)
         Assert.False(face.Enabled)
 
-        MessageBoxes.Run(Sub() UserSets(hanger, "SupportHangerCheck", False, "ClickEvent"))
+        MessageBoxes.Run(Sub() UserSets(hanger, "SupportHangerCheck", False))
         Dim rebuilt = joint.CreatedObjects.Cast(Of Object).Select(Function(o) o.ToString()).ToArray()
         Assert.False(joint.Rule.SideRailSupportHanger)
         Assert.Empty(Starting(rebuilt, "StraightBeam TS#93"))
         Assert.Equal(6, Starting(rebuilt, "StraightBeam TS#9").Length)
 
-        MessageBoxes.Run(Sub() UserSets(restraint, "StrutTypeList", "SRS", "SelChange"))
+        MessageBoxes.Run(Sub() UserSets(restraint, "StrutTypeList", "SRS"))
         rebuilt = joint.CreatedObjects.Cast(Of Object).Select(Function(o) o.ToString()).ToArray()
         Assert.Equal(6, Starting(rebuilt, "StraightBeam SRS#10").Length)
 
