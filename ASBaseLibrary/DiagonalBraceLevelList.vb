@@ -6,7 +6,8 @@ Partial Public Class DiagonalBraceLevelList
 
     Public Event ChangeCompleted()
 
-    Private ReadOnly m_Header As New Button With {.Dock = DockStyle.Top, .Height = 21, .TextAlign = ContentAlignment.MiddleLeft}
+    ' The header shows the levels when closed; a click on it opens or closes the list.
+    Private ReadOnly m_Header As New TextBox With {.Dock = DockStyle.Top, .Height = 21, .ReadOnly = True}
     Private ReadOnly m_List As New CheckedListBox With {.Dock = DockStyle.Fill, .CheckOnClick = True, .Visible = False}
     Private m_Bays As String() = {}
     Private m_ListVisible As Boolean

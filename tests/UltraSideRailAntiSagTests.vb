@@ -113,6 +113,9 @@ Public Class UltraSideRailAntiSagTests
         Dim face = PageControl(pages.Pages(1).Value, "FixingFaceList")
         Assert.Equal("Wide", face.stringKey)
         Assert.False(face.Enabled)
+        ' The closed level list shows its levels in a header that paints its text under Mono.
+        Dim levels = CType(PageControl(pages.Pages(3).Value, "DbRailLevelsList"), Control)
+        Assert.Equal("1", levels.Controls.OfType(Of TextBox)().Single().Text)
 
         MessageBoxes.Run(Sub() UserSets(hanger, "SupportHangerCheck", False))
         Dim rebuilt = joint.CreatedObjects.Cast(Of Object).Select(Function(o) o.ToString()).ToArray()
