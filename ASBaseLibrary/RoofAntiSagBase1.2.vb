@@ -262,7 +262,7 @@ Partial Public Class RoofAntiSagBase1
                     m_Picked.Add(o)
                 Next
             Loop
-        Catch ex As COMException When ex.ErrorCode = AstUI.SelectionCancelCode
+        Catch ex As COMException When ex.ErrorCode = ASErrorCodes.SelectionCancelCode
         End Try
         For Each o In Purlins
             inputs.Add(o)
