@@ -68,7 +68,8 @@ Namespace AstSTEELAUTOMATIONLib
         End Property
 
         ' The joint's result. Handing it over puts its bolts into the model (the parts they join
-        ' list them) and takes the previous result's bolts out.
+        ' list them) and takes the previous result out: its bolts, and its parts from the model's
+        ' bolts they were joined to.
         Public Property CreatedObjects As AstObjectsArr
             Get
                 Return m_Created
@@ -87,6 +88,15 @@ Namespace AstSTEELAUTOMATIONLib
                         If Not b.InModel Then part.Connected.Remove(b)
                     ElseIf Not part.Connected.Contains(b) Then
                         part.Connected.Add(b)
+                    End If
+                Next
+            Next
+            For Each part In objs.OfType(Of AstPart)()
+                For Each b In part.JoinedBy.OfType(Of Bolt)().Where(Function(x) x.InModel)
+                    If Not add Then
+                        b.Parts.Remove(part)
+                    ElseIf Not b.Parts.Contains(part) Then
+                        b.Parts.Add(part)
                     End If
                 Next
             Next

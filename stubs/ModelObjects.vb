@@ -44,10 +44,15 @@ Namespace AstSTEELAUTOMATIONLib
         Inherits AstObject
         Public Property AssemblyLocation As eAssembleLocation
         Friend ReadOnly Parts As New List(Of Object)
+        ' The bolts and welds that joined this part (see Joint.CreatedObjects).
+        Friend ReadOnly JoinedBy As New List(Of AstPart)
 
         Public Sub Connect(objs As AstObjectsArr, Optional location As eAssembleLocation = eAssembleLocation.AL_UNDEFINED)
             For Each o In objs
-                If o IsNot Nothing AndAlso Not Parts.Contains(o) Then Parts.Add(o)
+                If o IsNot Nothing AndAlso Not Parts.Contains(o) Then
+                    Parts.Add(o)
+                    If TypeOf o Is AstPart Then CType(o, AstPart).JoinedBy.Add(Me)
+                End If
             Next
             If location <> eAssembleLocation.AL_UNDEFINED Then AssemblyLocation = location
         End Sub

@@ -123,6 +123,16 @@ Public Class UltraVRatColumnTests
     End Sub
 
     <Fact>
+    Public Sub ARebuildOnDeepRailsWhoseCleatsAreBoltedInTheModelGivesTheSameResult()
+        ' On 200 deep rails the bottom dropped cleats, joined to the model's rail cleat bolts, are shorter than the rail cleats.
+        Dim joint = Program.Start(ProgId, EditedModel(Function(l) l.Replace("ULT Z 14614", "ULT Z 20218").Replace(" 72.5 ", " 100 ").Replace(" 115 ", " 170 ").Replace(" 107 ", " 162 ").Replace(" 144.1 ", " 199.1 ")))
+        Dim built = joint.CreatedObjects.Cast(Of Object)().Select(Function(o) o.ToString()).ToArray()
+        joint.UpdateDrivenConstruction()
+        joint.UpdateDrivenConstruction()
+        Assert.Equal(built, joint.CreatedObjects.Cast(Of Object)().Select(Function(o) o.ToString()))
+    End Sub
+
+    <Fact>
     Public Sub TheSheetOpensAgainAfterItWasClosedAndTheJointRebuilt()
         Dim joint = Program.Start(ProgId, Model("vrat-column.model"))
         Program.CreateSheet(joint).Dispose()
