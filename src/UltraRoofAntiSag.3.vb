@@ -170,7 +170,7 @@ Partial Public Class UltraRoofAntiSag
                 If Me.RoofSlope > 30 AndAlso (Me.IsBottomEavesHotRolled = False OrElse CladdingType = "TiledNoSteelDeck") Then
                     v_IsConditionMetForDuoPitch = True
 
-                ElseIf CladdingType = "TiledSteelDeck" AndAlso Me.RoofCondition = "DuoPitch" AndAlso Me.IsEavesBeam = False Then
+                ElseIf CladdingType = "TiledSteelDeck" AndAlso Me.RoofCondition = "DuoPitch" Then
                     v_IsConditionMetForDuoPitch = True
 
                 ElseIf CladdingType = "TiledNoSteelDeck" AndAlso Me.IsBottomEavesHotRolled = False Then
@@ -867,6 +867,8 @@ Partial Public Class UltraRoofAntiSag
 
                         End If
 
+                        Me.HaveTwoOptionsForRows = True
+
                         Me.m_MainStrutType = "ROOF_PURLINTIE"
 
                     Else
@@ -1242,6 +1244,7 @@ Partial Public Class UltraRoofAntiSag
                         Throw New CancelRuleException()
                     End If
 
+                    Me.m_MainStrutType = "ROOF_SRS"
                     Me.RoofSystemType = "UserDefined"
                     Me.EavesBraceSystemType = "UserDefined"
 

@@ -384,9 +384,9 @@ Partial Public Class UltraRoofAntiSag
         resObjes.Add(notch)
 
         Dim plane As New planeClass
-        ' The trim plane passes through the notch's far vertex, normal to the tie axis, so the
-        ' shortening reaches the notch's inner edge.
-        plane.CreateFromPointAndNormal(pth, cs.XAxis)
+        ' The trim plane passes through the notch's first vertex, normal to the tie axis, so the
+        ' tie ends at the hook tab's tip and keeps the tab.
+        plane.CreateFromPointAndNormal(ptd, cs.XAxis)
         Dim axs As BeamShortening = tie.addBeamShortening(bEnd, plane)
 
 

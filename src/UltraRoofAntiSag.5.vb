@@ -488,7 +488,7 @@ Partial Public Class UltraRoofAntiSag
 
         Dim HoleStrutSRSCut2 As AstSTEELAUTOMATIONLib.Hole
         HoleStrutSRSCut2 = SRSBeamObj.CreateHolePattern(HoleRole, AstSTEELAUTOMATIONLib.eHoleType.CIRCULAR, _
-                                                        AstSTEELAUTOMATIONLib.ePatternArranger.RECTANGULAR_ARRANGER, StrutData.BoltDiameter + 2.0#, AstSTEELAUTOMATIONLib.eBeamEnd.BEGIN, NewCleatCS)
+                                                        AstSTEELAUTOMATIONLib.ePatternArranger.RECTANGULAR_ARRANGER, StrutData.BoltDiameter + 2.0#, AstSTEELAUTOMATIONLib.eBeamEnd.MY_END, NewCleatCS)
         HoleStrutSRSCut2.SetRectangularArrangerInfo(0.0#, 0.0#, 1, 1)
         ResultObjects.Add(HoleStrutSRSCut2)
 

@@ -263,7 +263,7 @@ Partial Public Class UltraRoofAntiSag
         If IsMiddle AndAlso Not IsRolled Then
             LocalVector.Multiply(-m_DiagonalBrace.ShortenAtStart - 10)
         Else
-            LocalVector.Multiply(m_DiagonalBrace.ShortenAtEnd)
+            LocalVector.Multiply(-m_DiagonalBrace.ShortenAtEnd)
         End If
 
         LocalPoint.SetFrom(TopAnchorPoint)

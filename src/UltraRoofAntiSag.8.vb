@@ -820,8 +820,8 @@ Partial Public Class UltraRoofAntiSag
         blBShear1.Connect(wAstObjArr1, eAssembleLocation.None_Assembly_Location)
         ResultObjects.Add(blBShear1)
 
-        ' The hole goes into Purlins(0) one gauge line away from the bolt, and the side flips for
-        ' HookBolts.
+        ' The hole goes into the bolted purlin (the last one for a ridge brace) one gauge line away
+        ' from the bolt, and the side flips for HookBolts and for a ridge brace.
         If Not IsThereSRSOverPurlin Then
 
             'Add a hole on the FL
@@ -831,10 +831,13 @@ Partial Public Class UltraRoofAntiSag
             If Me.CladdingFixing = "HookBolts" Then
                 tmpVctr.Multiply(-1)
             End If
+            If IsRidge Then
+                tmpVctr.Multiply(-1)
+            End If
             CSBSStart.TranslateCS(tmpVctr)
             CSBSStart.RotateCSAroundX(Math.PI / 2)
             Dim sRL1 As Role = ConstructRole("Hole", eClassType.Hole, False)
-            Dim holes1 As Hole = CType(CType(Purlins(0), StraightBeam), StraightBeam).CreateHolePattern(sRL1, eHoleType.PseudoCircularHole, ePatternArranger.RectangularArranger, m_StrutData.BoltDiameter + 2, eBeamEnd.NoneEnd, CSBSStart)
+            Dim holes1 As Hole = CType(CType(Purlins(If(IsRidge, Purlins.Count - 1, 0)), StraightBeam), StraightBeam).CreateHolePattern(sRL1, eHoleType.PseudoCircularHole, ePatternArranger.RectangularArranger, m_StrutData.BoltDiameter + 2, eBeamEnd.NoneEnd, CSBSStart)
             holes1.SetRectangularArrangerInfo(0, PurlinData.GaugeLine2, 1, 1)
             ResultObjects.Add(holes1)
 

@@ -238,7 +238,7 @@ Namespace AstSTEELAUTOMATIONLib
         End Function
 
         Public Function CreateHolePattern(role As Role, holeType As eHoleType, arranger As ePatternArranger, diameter As Double, atEnd As eBeamEnd, cs As CS3d) As Hole
-            Return New Hole(role, arranger, diameter, cs)
+            Return New Hole(role, arranger, diameter, cs) With {.Beam = Me}
         End Function
 
         Public Overrides Function ToString() As String
@@ -417,6 +417,8 @@ Namespace AstSTEELAUTOMATIONLib
         Private ReadOnly m_CS As CS3d
         Private m_Dx, m_Dy, m_Radius As Double
         Private m_Nx As Integer = 1, m_Ny As Integer = 1
+        ' The beam the hole is cut into.
+        Public Property Beam As StraightBeam
 
         Public Sub New(role As Role, arranger As ePatternArranger, diameter As Double, cs As CS3d)
             Me.Role = role : m_Arranger = arranger : m_Diameter = diameter

@@ -55,6 +55,8 @@ Public Class UltraRoofAntiSagTests
         Assert.Equal(2, lines.Count(Function(l) l.StartsWith("Bolt Bolt#1 ")))
         Assert.Equal(2, lines.Count(Function(l) l.StartsWith("Bolt Bolt#2 M12x1 ")))
         Assert.Equal(2, lines.Count(Function(l) l.StartsWith("BeamMultiContourNotch Not_Visible PT#4230")))
+        ' The tie is trimmed at its notch's first vertex, so it keeps the hook tab.
+        Assert.Contains("BeamShortening PT#4230 start (3500,5505.4,1011.5)n(0,1,0.2)", lines)
         Assert.Contains("Hole Hole D14 (3500,7280.3,1320.9) (3500,7258.6,1444)", lines)
         ' Eaves braces without picked cleats get new web bolts; the diagonal braces run from the braced bay to the rafters.
         Assert.Equal(4, lines.Count(Function(l) l.StartsWith("Bolt Bolt#4 ")))
@@ -62,6 +64,11 @@ Public Class UltraRoofAntiSagTests
         Assert.Contains("StraightBeam DB#9100 L 50x50x5 (3500,1990.2,351)-(7000,3741.4,659.7)", lines)
         Assert.Contains("Bolt Bolt#3 M12x1 (0,3741.4,659.7) 8.8 SET", lines)
         Assert.Contains("Bolt Bolt#3 M12x1 (7000,3741.4,659.7) 8.8 SET", lines)
+        Assert.Contains("BeamShortening DB#910 end (17.8,3732.4,658.2)n(0.9,-0.4,-0.1)", lines)
+        ' The ridge eaves braces' holes go into the last purlin, at its other gauge line.
+        Dim ridgeHoles = joint.CreatedObjects.OfType(Of Hole)().Where(Function(h) h.ToString().EndsWith(",7260.4,1444.4)")).ToArray()
+        Assert.Equal(2, ridgeHoles.Length)
+        Assert.All(ridgeHoles, Sub(h) Assert.Same(joint.Rule.Purlins(4), h.Beam))
         Assert.Single(CType(joint.Rule.Rafter1.GetConnectedObjects(), IEnumerable))
         Assert.Equal("2,", CStr(joint.Rule.DiagonalBracePurlinLevels))
     End Sub
