@@ -520,11 +520,11 @@ SkipIt:
             tmpObjectsArray.Add(tmpRightStrutEndCleat)
             Dim tmpWeld As AstSTEELAUTOMATIONLib.Weld
             tmpWeld = ThisJoint.CreateWeld(m_WeldsRole, CType(UpperWeldType, eWeldType), UpperWeldSize, tmpPointI, tmpCs3d)
-            tmpWeld.AssemblyLocation = eAssembleLocation.AS_ERECTION_ASSEMBLY
+            tmpWeld.AssemblyLocation = eAssembleLocation.AS_SHOP_ASSEMBLY
             tmpWeld.ChangeSeamType(eWeldSeam.AS_AUXILIARY_SEAM, CType(UpperWeldType, eWeldType), CType(UpperWeldSurfaceShape, eWeldSurface), CType(UpperWeldPreparation, eWeldSeamExecType), UpperWeldSize, LowerWeldDistanceFromUpper)
             tmpWeld.ChangeSeamType(eWeldSeam.AS_CUT_SIDE_SEAM, CType(LowerWeldType, eWeldType), CType(LowerWeldSurfaceShape, eWeldSurface), CType(LowerWeldPreparation, eWeldSeamExecType), LowerWeldSize, LowerWeldDistanceFromUpper)
             tmpWeld.ChangeWeldInfos(WeldSingleLength, WeldContinuous, WeldText)
-            tmpWeld.Connect(tmpObjectsArray, eAssembleLocation.AS_ERECTION_ASSEMBLY)
+            tmpWeld.Connect(tmpObjectsArray, eAssembleLocation.AS_SHOP_ASSEMBLY)
             ResultObjects.Add(tmpWeld)
         End If
         'Side Joint Bolts

@@ -983,8 +983,9 @@ Partial Public Class UltraSideRailAntiSag
         Next
 
         ' Column NumberOfRows flags a braced bay; the columns below it record whether each brace
-        ' was created.
-        ReDim m_IsDiagonalBrace(NumberOfRails - 1, NumberOfRows + 1)
+        ' of the first pass was created, the columns after it those of the final pass, whose bays
+        ' may have been respaced to up to 20 lines.
+        ReDim m_IsDiagonalBrace(NumberOfRails - 1, NumberOfRows + 20)
         Dim SplitArray() As String = Nothing
         Dim ColumnIndex As String
 
@@ -1342,9 +1343,8 @@ Partial Public Class UltraSideRailAntiSag
             MsgBox(DatabaseUtilities.GetGUIString(83605), vbExclamation, ApplicationTitle)
         End If
 
-        ' Eaves hangers follow the top bay's strut count, or bay 0 for a single rail. Their
-        ' positions read row m_RailCount of RowSetOut, which after the loop above holds
-        ' NumberOfRails - 1.
+        ' Eaves hangers follow the top bay's strut count and positions, or bay 0 for a single
+        ' rail.
         Dim EavesBraceRailNumber As Integer = 0
         If NumberOfRails > 1 Then
             EavesBraceRailNumber = NumberOfRails - 2
@@ -1356,7 +1356,7 @@ Partial Public Class UltraSideRailAntiSag
 
             EaveDistance = 0
             For m_RowCount = 0 To m_RowSetoutCount(EavesBraceRailNumber) - 1
-                EaveDistance += RowSetOut(m_RailCount, m_RowCount)
+                EaveDistance += RowSetOut(EavesBraceRailNumber, m_RowCount)
                 ' DBSectionName still holds TubularSectionKey from the last bay. Tubular hangers
                 ' pass True as the last argument, unlike SRS and HDS, and every hanger gets an
                 ' eaves stiffener.
@@ -1451,13 +1451,13 @@ Partial Public Class UltraSideRailAntiSag
             For m_RowCount = 0 To m_RowSetoutCount(m_RailCount) - 1
                 EaveDistance += RowSetOut(m_RailCount, m_RowCount)
                 If m_IsDiagonalBrace(m_RailCount, NumberOfRows) Then
-                    m_IsDiagonalBrace(m_RailCount, m_RowCount) = False
+                    m_IsDiagonalBrace(m_RailCount, NumberOfRows + 1 + m_RowCount) = False
                     If m_RowSetoutCount(m_RailCount) = 3 AndAlso SsideRailVR Then
                         If m_RowCount = 1 Then
-                            m_IsDiagonalBrace(m_RailCount, m_RowCount) = CreatePRIRORASideDiagonalBrace(m_DiagonalBrace, EaveDistance, EaveDistance, BaySpan - EaveDistance, BraceSecKey, False, False, LeftOpening, RightOpening, True)
+                            m_IsDiagonalBrace(m_RailCount, NumberOfRows + 1 + m_RowCount) = CreatePRIRORASideDiagonalBrace(m_DiagonalBrace, EaveDistance, EaveDistance, BaySpan - EaveDistance, BraceSecKey, False, False, LeftOpening, RightOpening, True)
 
 
-                            If m_IsDiagonalBrace(m_RailCount, m_RowCount) = False Then
+                            If m_IsDiagonalBrace(m_RailCount, NumberOfRows + 1 + m_RowCount) = False Then
                                 MaxSettingOut = True
                             End If
                         End If
@@ -1465,14 +1465,14 @@ Partial Public Class UltraSideRailAntiSag
                         ' Bays flagged by m_IsBottomCSK or m_IsTopCSK use the SRS brace data and
                         ' the "Side_SRS" kind.
                         If m_RailCount = 0 AndAlso m_IsBottomCSK Then
-                            m_IsDiagonalBrace(m_RailCount, m_RowCount) = CreatePRIRORASideDiagonalBrace(m_dbForSRSTS, RowSetOut(m_RailCount, m_RowCount), EaveDistance, RowSetOut(m_RailCount, m_RowCount + 1), "Side_SRS", False, False, LeftOpening, RightOpening, False)
+                            m_IsDiagonalBrace(m_RailCount, NumberOfRows + 1 + m_RowCount) = CreatePRIRORASideDiagonalBrace(m_dbForSRSTS, RowSetOut(m_RailCount, m_RowCount), EaveDistance, RowSetOut(m_RailCount, m_RowCount + 1), "Side_SRS", False, False, LeftOpening, RightOpening, False)
                         ElseIf m_RailCount = NumberOfRails - 2 AndAlso m_IsTopCSK Then
-                            m_IsDiagonalBrace(m_RailCount, m_RowCount) = CreatePRIRORASideDiagonalBrace(m_dbForSRSTS, RowSetOut(m_RailCount, m_RowCount), EaveDistance, RowSetOut(m_RailCount, m_RowCount + 1), "Side_SRS", False, False, LeftOpening, RightOpening, False)
+                            m_IsDiagonalBrace(m_RailCount, NumberOfRows + 1 + m_RowCount) = CreatePRIRORASideDiagonalBrace(m_dbForSRSTS, RowSetOut(m_RailCount, m_RowCount), EaveDistance, RowSetOut(m_RailCount, m_RowCount + 1), "Side_SRS", False, False, LeftOpening, RightOpening, False)
                         Else
-                            m_IsDiagonalBrace(m_RailCount, m_RowCount) = CreatePRIRORASideDiagonalBrace(m_DiagonalBrace, RowSetOut(m_RailCount, m_RowCount), EaveDistance, RowSetOut(m_RailCount, m_RowCount + 1), BraceSecKey, False, False, LeftOpening, RightOpening, False)
+                            m_IsDiagonalBrace(m_RailCount, NumberOfRows + 1 + m_RowCount) = CreatePRIRORASideDiagonalBrace(m_DiagonalBrace, RowSetOut(m_RailCount, m_RowCount), EaveDistance, RowSetOut(m_RailCount, m_RowCount + 1), BraceSecKey, False, False, LeftOpening, RightOpening, False)
                         End If
 
-                        If m_IsDiagonalBrace(m_RailCount, m_RowCount) = False Then
+                        If m_IsDiagonalBrace(m_RailCount, NumberOfRows + 1 + m_RowCount) = False Then
                             MaxSettingOut = True
                         End If
                     End If

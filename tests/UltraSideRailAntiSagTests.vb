@@ -147,6 +147,16 @@ Public Class UltraSideRailAntiSagTests
                      lines.Where(Function(l) l.Contains(",-200,7700)-(")))
     End Sub
 
+    ' Factory-assembled vertical-rail cleats are welded to the rail in the shop.
+    <Fact>
+    Public Sub FactoryAssembledVerticalRailCleatsAreShopWelded()
+        Dim lines As String() = Nothing
+        Dim joint = Build(Changed("side-wall.model", {"set SideRailStrutType Tubular", "set SideRailStrutType VerticalRail"}, "set FactoryAssembledVRCleats True"), lines)
+        Dim welds = joint.CreatedObjects.OfType(Of Weld)().ToArray()
+        Assert.Equal(8, welds.Length)
+        Assert.All(welds, Sub(w) Assert.Equal(eAssembleLocation.AS_SHOP_ASSEMBLY, w.AssemblyLocation))
+    End Sub
+
     ' Non-standard rail cleats: each brace ends at its side's cleat bolt and clears that cleat's thickness.
     ' Countersunk bolts of grade 10.9: the eaves-brace bolts' holes in the eaves beam are sunk.
     <Fact>
@@ -176,6 +186,18 @@ Public Class UltraSideRailAntiSagTests
         Assert.Equal(fixing, rule.SideRailCladdingFixingType)
         Assert.Equal({s1, s2, s3, s4}, {rule.SettingOut1, rule.SettingOut2, rule.SettingOut3, rule.SettingOut4}.Select(Function(v) CDbl(v)), New Tolerance)
         If message <> "" Then Assert.Contains(message, texts)
+    End Sub
+
+    ' HDS struts on a standard clip-fixed wall: no segment past 2500, so the 10500 bay split in halves
+    ' is respaced to four lines, each braced in the braced bay.
+    <Fact>
+    Public Sub HdsStrutsOnAClipFixedWallAreRespacedToSegmentsOf2500()
+        Dim lines As String() = Nothing, texts As List(Of String) = Nothing
+        Build(Changed("side-wall.model", {"7000 151.7", "10500 151.7", "7300", "10800", "set SideRailStrutType Tubular", "set SideRailStrutType HDS"},
+                      "set SideRailCladdingFixingType ClipFix"), lines, texts)
+        Assert.Equal({"The bay span is beyond the standard range, so the bay is split in two halves."}, texts)
+        Assert.Equal(12, Starting(lines, "StraightBeam SRS#10").Length)
+        Assert.Equal(4, Starting(lines, "StraightBeam DB#").Length)
     End Sub
 
     ' Rails more than 2500 apart are past the table's bands: a warning, then the struts of band "None".
@@ -223,6 +245,10 @@ Public Class UltraSideRailAntiSagTests
                      Starting(lines, "StraightBeam TS#90").Select(Function(l) l.Split(" "c).Last()))
         Assert.Equal(2, Starting(lines, "StraightBeam TS#91").Length)
         Assert.Empty(texts)
+        ' A respaced top bay's eaves hangers stand on its lines.
+        Build(Changed("side-wall.model", {}, "set MinAngleOfDiagonalBrace 45", "set DiagonalBraceRailLevels 3"), lines, texts)
+        Assert.Equal({"(1750,-162,6399.1)-(1750,-162,7660)", "(3500,-162,6399.1)-(3500,-162,7660)", "(5250,-162,6399.1)-(5250,-162,7660)"},
+                     Starting(lines, "StraightBeam TS#93").Select(Function(l) l.Split(" "c).Last()))
 
         Build(Changed("side-wall.model", {}, "set MaxAngleOfDiagonalBrace 35"), lines, texts)
         Assert.Equal(2, Starting(lines, "StraightBeam TS#90").Length)
