@@ -135,8 +135,8 @@ Partial Public Class UltraVRatColumn
 				m_EavesBeam = m_LeftEavesBeam
 			End If
 			'Screw holes on each horizontal face
-			ReDim m_StrutFixingBoltsLeft(m_LeftSideRails.Count)
-			ReDim m_StrutFixingBoltsRight(m_RightSideRails.Count)
+			ReDim m_StrutFixingBoltsLeft(Math.Max(m_LeftSideRails.Count, m_RightSideRails.Count))
+			ReDim m_StrutFixingBoltsRight(Math.Max(m_LeftSideRails.Count, m_RightSideRails.Count))
 			'Check for restrictions on rail selections for cold rolled even
 			'though this check will be done through attributes
 			If Left(CStr(m_RailData.StandardKEY), 8) = "Ultra_BM" Then
@@ -229,9 +229,9 @@ Partial Public Class UltraVRatColumn
 		'Selecting the right bolt for either fin or shims for the flange fixing
 		If VRatColumnFixingMethod = "RailCleat" Then
 			For m_RailCount = 0 To numOfHorizontalRails - 1
-				'Fixing bolt used for PCR and PCS fixing
-				m_StrutFixingBoltsLeft(m_RailCount) = GetNearestBolt(m_LeftSideRails(m_RailCount), 33)
-				m_StrutFixingBoltsRight(m_RailCount) = GetNearestBolt(m_RightSideRails(m_RailCount), 33, , , , , True)
+				'Fixing bolt used for PCR and PCS fixing; a side with fewer rails has none past its last
+				If m_RailCount < NumberOfLeftRails Then m_StrutFixingBoltsLeft(m_RailCount) = GetNearestBolt(m_LeftSideRails(m_RailCount), 33)
+				If m_RailCount < NumberOfRightRails Then m_StrutFixingBoltsRight(m_RailCount) = GetNearestBolt(m_RightSideRails(m_RailCount), 33, , , , , True)
 				If m_StrutFixingBoltsLeft(m_RailCount) Is Nothing AndAlso m_StrutFixingBoltsRight(m_RailCount) Is Nothing Then
 					' m_RailCount + 1 reports the rail 1-based, so index 2 is shown as rail "3".
 					MsgBox(DatabaseUtilities.GetGUIString(83609) & " """ & CStr(m_RailCount + 1) & _

@@ -470,7 +470,7 @@ Partial Public Class UltraVRatColumn
             If IsCSection Then
                 Vec3d1.Multiply(D_thickness1 + StrutData.EndGap + StrutData.CSRotation)
             Else
-                Vec3d1.Multiply(D_thickness1 + D_EndClipThickness_Base + StrutData.EndGap * 2)
+                Vec3d1.Multiply(D_thickness1 + D_EndClipThickness_Base + StrutData.EndGap + StrutData.CSRotation)
             End If
         Else
 

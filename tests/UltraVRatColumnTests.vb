@@ -54,6 +54,17 @@ Public Class UltraVRatColumnTests
         Assert.Equal(0, lines.Count(Function(l) l.Contains("(-33,6400,")))
     End Sub
 
+    ' Fewer rails on the other side: this side's struts are as before, with through holes only at the rail both sides share.
+    <Fact>
+    Public Sub FewerRailsOnTheOtherSideBuildTheSameStruts()
+        Dim fewer = Path.GetTempFileName()
+        File.WriteAllText(fewer, File.ReadAllText(Model("vrat-column-pcr.model")).Replace("pick R1 R3 R2", "pick R1"))
+        Dim lines As String() = Nothing
+        Assert.Empty(MessageBoxes.Run(Sub() lines = Build(fewer)).Texts)
+        Assert.Equal(Build(Model("vrat-column-pcr.model")).Where(Function(l) l.StartsWith("StraightBeam")), lines.Where(Function(l) l.StartsWith("StraightBeam")))
+        Assert.Equal({"Hole Not_Visible D14 (-33,1500.7,107.5) (33,1500.7,107.5)"}, lines.Where(Function(l) l.StartsWith("Hole Not_Visible")))
+    End Sub
+
     <Fact>
     Public Sub ChangeOfHandingBuildsOnTheRightRailsAndTheirBolts()
         Dim lines = Build(EditedModel(Function(l) l, "set VRatColumnChangeHanding True"))
