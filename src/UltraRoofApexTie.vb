@@ -1189,7 +1189,7 @@ Public Class UltraRoofApexTie
     If MirrorApexTie Then cleatCS.RotateCSAroundX(-Math.PI / 2.0)
 
     ' Create the strut section points in the local coordinate system
-    m_ApexStrutRole = ConstructionHelpers.ConstructRole(ApexStrutCleatModelRoleName & "#2" & CStr(m_RowCount), eClassType.ClassBeam)
+    m_ApexStrutRole = ConstructionHelpers.ConstructRole(ApexStrutModelRoleName & "#2" & CStr(m_RowCount), eClassType.ClassBeam)
     RoofAntiSagBase1.EnableBeamAttributes(m_ApexStrutRole)
     Dim strut As StraightBeam = ThisJoint.CreateStraightBeam(m_ApexStrutData.TieClassName, m_ApexStrutData.TieSectionName, m_ApexStrutRole, cleat1EndPoint, cleat2EndPoint, cleatCS)
     strut.refAxis = eProfRefAxis.SECTION_REFAXIS_AUTO
@@ -1198,7 +1198,7 @@ Public Class UltraRoofApexTie
     strut.Material = ApexStrutMaterial
     strut.Coating = ApexStrutCoating
     strut.Denotation = ApexStrutName
-    strut.Note = ApexStrutName
+    strut.Note = ApexStrutOthers
     If ApexStrutCommodity <> "" Then strut.ItemNumber = ApexStrutCommodity
     ' The strut is the main part and carries the prefix and assembly.
     strut.IsMainPart = True

@@ -48,10 +48,13 @@ Public Class UltraRoofApexTieTests
         ' Non-restraining cladding: an angle strut bolted to a cleat on each purlin, per row.
         Dim angle = Build("models/roof-apex.model", Sub(rule) rule.CladdingType = "NonRestrained")
         Assert.Equal(3 * 12, angle.Length)
-        Assert.Equal(3, angle.Count(Function(l) l.StartsWith("StraightBeam ASC#2") AndAlso l.Contains("L 50x50x5")))
+        Assert.Equal(3, angle.Count(Function(l) l.StartsWith("StraightBeam AS#2") AndAlso l.Contains("L 50x50x5")))
         Assert.Equal(6, angle.Count(Function(l) l.StartsWith("StraightBeam ASC#") AndAlso l.Contains("L 75x75x6")))
         Assert.Equal(18, angle.Count(Function(l) l.StartsWith("Bolt Bolt#5")))
         Assert.Contains("Weld Weld#6 a6 (2300,-199.2,35.8)", angle)
+        ' The angle struts carry the user's others text.
+        Dim joint = Program.Start(ProgId, Roof(9000, 10, "pick P1", "pick P2", "set CladdingType NonRestrained", "set ApexStrutOthers Site"))
+        Assert.Equal(3, joint.CreatedObjects.OfType(Of StraightBeam)().Count(Function(b) b.Note = "Site"))
         ' Tiled steel deck: a tie between two stiffener cleats, mitred and welded.
         Dim trc = Build("models/roof-apex.model", Sub(rule) rule.CladdingType = "TiledSteelDeck")
         Assert.Contains("StraightBeam AT#10 L 50x50x5 (2980,-129.1,-51.5)-(2980,129.1,-51.5)", trc)
