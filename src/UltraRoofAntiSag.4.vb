@@ -384,9 +384,9 @@ Partial Public Class UltraRoofAntiSag
         resObjes.Add(notch)
 
         Dim plane As New planeClass
-        ' The trim plane passes through the notch's first vertex, normal to the tie axis, so the
-        ' tie ends at the hook tab's tip and keeps the tab.
-        plane.CreateFromPointAndNormal(ptd, cs.XAxis)
+        ' The trim plane passes through the notch's near edge (pte to ptf), normal to the tie axis,
+        ' so the tie keeps the hook tab that rises beyond the throat between ptd and pts.
+        plane.CreateFromPointAndNormal(pte, cs.XAxis)
         Dim axs As BeamShortening = tie.addBeamShortening(bEnd, plane)
 
 

@@ -55,8 +55,8 @@ Public Class UltraRoofAntiSagTests
         Assert.Equal(2, lines.Count(Function(l) l.StartsWith("Bolt Bolt#1 ")))
         Assert.Equal(2, lines.Count(Function(l) l.StartsWith("Bolt Bolt#2 M12x1 ")))
         Assert.Equal(2, lines.Count(Function(l) l.StartsWith("BeamMultiContourNotch Not_Visible PT#4230")))
-        ' The tie is trimmed at its notch's first vertex, so it keeps the hook tab.
-        Assert.Contains("BeamShortening PT#4230 start (3500,5505.4,1011.5)n(0,1,0.2)", lines)
+        ' The tie is trimmed at its notch's near edge, so it keeps the hook tab.
+        Assert.Contains("BeamShortening PT#4230 start (3500,5500.2,1023.1)n(0,1,0.2)", lines)
         Assert.Contains("Hole Hole D14 (3500,7280.3,1320.9) (3500,7258.6,1444)", lines)
         ' Eaves braces without picked cleats get new web bolts; the diagonal braces run from the braced bay to the rafters.
         Assert.Equal(4, lines.Count(Function(l) l.StartsWith("Bolt Bolt#4 ")))
