@@ -260,10 +260,12 @@ Partial Public Class UltraRoofAntiSag
         ' LocalVector was scaled by the start shortening and must be a unit vector again before
         ' the end value is applied.
         LocalVector.Normalize()
+        ' Other braces are bolted at the top point, so their end plane lies ShortenAtEnd beyond it:
+        ' the brace runs past its bolt by that end distance.
         If IsMiddle AndAlso Not IsRolled Then
             LocalVector.Multiply(-m_DiagonalBrace.ShortenAtStart - 10)
         Else
-            LocalVector.Multiply(-m_DiagonalBrace.ShortenAtEnd)
+            LocalVector.Multiply(m_DiagonalBrace.ShortenAtEnd)
         End If
 
         LocalPoint.SetFrom(TopAnchorPoint)

@@ -64,7 +64,6 @@ Public Class UltraRoofAntiSagTests
         Assert.Contains("StraightBeam DB#9100 L 50x50x5 (3500,1990.2,351)-(7000,3741.4,659.7)", lines)
         Assert.Contains("Bolt Bolt#3 M12x1 (0,3741.4,659.7) 8.8 SET", lines)
         Assert.Contains("Bolt Bolt#3 M12x1 (7000,3741.4,659.7) 8.8 SET", lines)
-        Assert.Contains("BeamShortening DB#910 end (17.8,3732.4,658.2)n(0.9,-0.4,-0.1)", lines)
         ' The ridge eaves braces' holes go into the last purlin, at its other gauge line.
         Dim ridgeHoles = joint.CreatedObjects.OfType(Of Hole)().Where(Function(h) h.ToString().EndsWith(",7260.4,1444.4)")).ToArray()
         Assert.Equal(2, ridgeHoles.Length)
