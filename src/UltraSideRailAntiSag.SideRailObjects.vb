@@ -21,11 +21,11 @@ Partial Public Class UltraSideRailAntiSag
         Dim StrutSectionNameKey As String
         Dim IntCladdingNCase As Integer
         Dim TubularSectionKey As String
-        Dim IsLeftSupportModified As Boolean
-        Dim IsRightSupportModified As Boolean
-        Dim StrutSecName As ColdRolledStrut
-        Dim LeftOpening As Boolean
-        Dim RightOpening As Boolean
+        Dim IsBelowMinAngle As Boolean
+        Dim IsAboveMaxAngle As Boolean
+        Dim SRSStrutData As ColdRolledStrut
+        Dim BraceBelowMinAngle As Boolean
+        Dim BraceAboveMaxAngle As Boolean
 
         'let,s verify if supports can be fixed to the columns
         If RailData.Height > 200.0# OrElse BaySpan >= 7500.0# Then
@@ -38,20 +38,20 @@ Partial Public Class UltraSideRailAntiSag
         BaySpan = Fix(BaySpan)
 
         Dim TotalRailLength As Double = 0.0#
-        Dim MaxDiagonalBracePerRail As Integer = 0
-        Dim MaxDiagonalBraceLength As Integer = 0
+        Dim BraceGroupCount As Integer = 0
+        Dim RailsPerBraceGroup As Integer = 0
         Dim interI As Integer = 0
         Dim FormVDDiagonalBraceLevels As String = ""
         Dim MaxBraceHeightPerDiagonal As Double = 0.0#
 
         Dim StartPoint As Point3d = New Point3d
         Dim EndPoint As Point3d = New Point3d
-        Dim apexyAxis As Double = 0.0#
-        Dim MaxRowLevel As Double = 0.0R
+        Dim BottomRailHeight As Double = 0.0#
+        Dim TopRailHeight As Double = 0.0R
         ' Heights are measured between END_AT_END cross-section centres: first the bottom rail,
         ' then either the top rail or the eaves beam axis.
         StartPoint = CrossSectionCentre(SideRails(0), eBeamEnd.END_AT_END)
-        apexyAxis = SideRails(0).getProfType().getGeometricalData(eProfCommonData.COMMON_PROF_HEIGHT)
+        BottomRailHeight = SideRails(0).getProfType().getGeometricalData(eProfCommonData.COMMON_PROF_HEIGHT)
         Dim dYs() As Double
         Dim objStrutDiagonalBraceAndCleat As OdbcTable
         Dim int_Results As Object
@@ -69,15 +69,15 @@ Partial Public Class UltraSideRailAntiSag
         Dim DBSectionName As String
 
         ' With an eaves hanger the top end is taken from the eaves beam reference axis, and
-        ' MaxRowLevel stays 0 so no half profile height is added above it.
+        ' TopRailHeight stays 0 so no half profile height is added above it.
         If IsEavesBeam AndAlso SideRailSupportHanger Then
             Dim Direct As Vector3d = New Vector3d
             Call EavesBeam.getRefAxisWCS(eProfRefAxis.AXIS_REF_DEFAULT, EndPoint, Direct)
-            MaxRowLevel = 0
+            TopRailHeight = 0
         Else
             EndPoint = CrossSectionCentre(SideRails(NumberOfRails - 1), eBeamEnd.END_AT_END)
 
-            MaxRowLevel = SideRails(NumberOfRails - 1).getProfType().getGeometricalData(eProfCommonData.COMMON_PROF_HEIGHT)
+            TopRailHeight = SideRails(NumberOfRails - 1).getProfType().getGeometricalData(eProfCommonData.COMMON_PROF_HEIGHT)
         End If
 
         'to calculte the distance between the top rail to bottom rail
@@ -86,7 +86,7 @@ Partial Public Class UltraSideRailAntiSag
         ' Both points were mapped into SystemCS, so only the wall's Y component counts. The result
         ' runs from outer face to outer face: centres at y = 0 and y = 6000 with two 200 deep
         ' rails give 6000 + 100 + 100 = 6200. With a hanger only the bottom 100 is added.
-        TotalRailLength = EndPoint.y - StartPoint.y + apexyAxis / 2.0# + MaxRowLevel / 2.0#
+        TotalRailLength = EndPoint.y - StartPoint.y + BottomRailHeight / 2.0# + TopRailHeight / 2.0#
 
         ' ReDim sets the upper bound, so dYs has NumberOfRails + 1 slots. Gaps between
         ' neighbouring rails go to 0 .. NumberOfRails - 2, and the top rail to eaves beam gap goes
@@ -95,10 +95,10 @@ Partial Public Class UltraSideRailAntiSag
 
         'to check ortherail length
         For interI = 0 To (NumberOfRails - 2) Step 1
-            Rail = CType(SideRails(interI), StraightBeam)
-            StartPoint = CType(Rail.StartPoint, Point3d)
-            Rail = CType(SideRails(interI + 1), StraightBeam)
-            EndPoint = CType(Rail.StartPoint, Point3d)
+            Rail = SideRails(interI)
+            StartPoint = Rail.StartPoint
+            Rail = SideRails(interI + 1)
+            EndPoint = Rail.StartPoint
 
             StartPoint.TransformBy(SystemCS.Matrix3d.Inverse)
             EndPoint.TransformBy(SystemCS.Matrix3d.Inverse)
@@ -116,12 +116,12 @@ Partial Public Class UltraSideRailAntiSag
 
         If IsEavesBeam Then
             If NumberOfRails = 1 Then
-                Rail = CType(SideRails(0), StraightBeam)
+                Rail = SideRails(0)
             End If
             ' Rail still holds the top rail from the last pass of the loop above (or the only
             ' rail). interI has its loop exit value NumberOfRails - 1, so the top rail to eaves
             ' beam gap goes into the last used slot.
-            StartPoint = CType(Rail.StartPoint, Point3d)
+            StartPoint = Rail.StartPoint
             Rail = EavesBeam
             Dim Direction As Vector3d = New Vector3d
             Call Rail.getRefAxisWCS(eProfRefAxis.AXIS_REF_DEFAULT, EndPoint, Direction)
@@ -134,7 +134,7 @@ Partial Public Class UltraSideRailAntiSag
             End If
         End If
 
-        Rail = CType(SideRails(0), StraightBeam)
+        Rail = SideRails(0)
         If SideRailCladdingFixingType = "ClipFix" Then
             ' Clip fixing needs a rail thickness of at least 1.8; a thinner rail falls back to
             ' screw fixing with a warning.
@@ -154,7 +154,7 @@ Partial Public Class UltraSideRailAntiSag
             SideRailSupportHanger = 0
         End If
         Dim IntRailSection As Integer = 0
-        Dim setOutSidc(4) As Double
+        Dim BaySettingOuts(4) As Double
         ' Setting-outs are worked out only for the Standard system; for other systems SettingOut1
         ' to SettingOut4 keep the values they already hold.
         If SideRailSystemType = "Standard" Then 'Standard system
@@ -214,23 +214,23 @@ Partial Public Class UltraSideRailAntiSag
             End If
         End If
         ' Slot 4 is never set, so it stays 0 and only rounds out the compaction loop below.
-        setOutSidc(0) = SettingOut1          'setout sidc brailArray
-        setOutSidc(1) = SettingOut2          'setout sidc brailArray
-        setOutSidc(2) = SettingOut3          'setout sidc brailArray
-        setOutSidc(3) = SettingOut4          'setout sidc brailArray
+        BaySettingOuts(0) = SettingOut1          'bay setting-out array
+        BaySettingOuts(1) = SettingOut2          'bay setting-out array
+        BaySettingOuts(2) = SettingOut3          'bay setting-out array
+        BaySettingOuts(3) = SettingOut4          'bay setting-out array
         'declare setting out array depends on how many locations have been choosen
         ReDim m_SettingOut(4)
         'initial count is zero
         NumberOfRows = 0
 
-        Dim SidISetting As Integer = 0
+        Dim SettingOutIndex As Integer = 0
         ' Zero setting-outs are dropped and the rest packed to the front of m_SettingOut, so a
         ' two-part bay fills slots 0 and 1 only.
         For interI = 0 To 4           'assign values for setout array
-            If setOutSidc(interI) > 0# Then
-                m_SettingOut(SidISetting) = setOutSidc(interI)
+            If BaySettingOuts(interI) > 0# Then
+                m_SettingOut(SettingOutIndex) = BaySettingOuts(interI)
                 'increment setoutcount by 1
-                SidISetting += 1
+                SettingOutIndex += 1
                 NumberOfRows += 1
             End If
         Next interI
@@ -254,20 +254,20 @@ Partial Public Class UltraSideRailAntiSag
             IsCSection = False
         End If
         'to get the refenrece of the sliderail
-        Dim SideRail As StraightBeam = CType(SideRails(0), StraightBeam)
+        Dim SideRail As StraightBeam = SideRails(0)
 
         ' YPos is the spacing between the bottom two rails; with a single rail it is 0 and falls
         ' in the "CEN_1.8" band.
         If NumberOfRails = 1 Then
-            Rail1 = CType(SideRails(0), StraightBeam)
+            Rail1 = SideRails(0)
         Else
-            Rail1 = CType(SideRails(1), StraightBeam)
+            Rail1 = SideRails(1)
         End If
 
         Dim CurrentPoint As Point3d = New Point3d
         Dim OtherPoint As Point3d = New Point3d
-        CurrentPoint = CType(SideRail.StartPoint, Point3d)
-        OtherPoint = CType(Rail1.StartPoint, Point3d)
+        CurrentPoint = SideRail.StartPoint
+        OtherPoint = Rail1.StartPoint
 
         CurrentPoint.TransformBy(SystemCS.Matrix3d.Inverse)
         OtherPoint.TransformBy(SystemCS.Matrix3d.Inverse)
@@ -624,8 +624,8 @@ Partial Public Class UltraSideRailAntiSag
         Dim EaveDistance As Double = 0.0#
         m_RailCount = 0
         m_RowCount = 0
-        Dim tmpSideBracket As Double = 0.0#
-        Dim FoundTmpSideBracket As Boolean = False
+        Dim FirstGroupHeight As Double = 0.0#
+        Dim HasFirstGroupHeight As Boolean = False
         Dim StoredRailLength As Double = TotalRailLength
         ' With the design rule on, MaxBraceHeightPerDiagonal is the most wall height one brace
         ' group may cover. It is picked by strut type, cladding weight, fixing, bay span and rail
@@ -728,8 +728,8 @@ Partial Public Class UltraSideRailAntiSag
             If TubularSectionKey = "Side_Tubular" OrElse TubularSectionKey = "Side_SRS" Then
                 If SideRailCladdingFixingType = "ScrewFix" Then
                     If IsEavesBeam AndAlso SideRailSupportHanger Then
-                        tmpSideBracket = 10000
-                        FoundTmpSideBracket = True
+                        FirstGroupHeight = 10000
+                        HasFirstGroupHeight = True
                         Resolve = False
                     End If
                 End If
@@ -860,12 +860,12 @@ Partial Public Class UltraSideRailAntiSag
 
                     db = db & "," & (NumberOfRails - 1).ToString()
                     DiagonalBraceRailLevels = db
-                ElseIf FoundTmpSideBracket Then
+                ElseIf HasFirstGroupHeight Then
 
                     ' Walks down the gaps from index SideRails.Count - 1 and prepends each level,
                     ' so the string ends up in ascending order. The first cut comes after 10000
                     ' and each later one after MaxBraceHeightPerDiagonal.
-                    Dim TempDistance As Double = tmpSideBracket
+                    Dim TempDistance As Double = FirstGroupHeight
                     Dim Lastlength As Double = 0.0
                     Dim lengthCount As Double = 0.0
                     For tempEs As Integer = (SideRails.Count - 1) To 0 Step -1
@@ -892,11 +892,11 @@ Partial Public Class UltraSideRailAntiSag
                     ' Without Resolve, the groups are spread evenly. CInt rounds to the nearest
                     ' whole number with halves to even, so 20500 / 10000 gives 2 groups. With 11
                     ' rails the step is 10 / 2 = 5, giving levels 5 and 10.
-                    MaxDiagonalBracePerRail = CInt(TotalRailLength / MaxBraceHeightPerDiagonal)
+                    BraceGroupCount = CInt(TotalRailLength / MaxBraceHeightPerDiagonal)
                     'if the brace count is not 0 assign the number of rails between braces
-                    If MaxDiagonalBracePerRail > 0 Then MaxDiagonalBraceLength = (SideRails.Count - 1) / MaxDiagonalBracePerRail
-                    For interI = 1 To MaxDiagonalBracePerRail Step 1
-                        db = db & (MaxDiagonalBraceLength * interI).ToString() & ","
+                    If BraceGroupCount > 0 Then RailsPerBraceGroup = (SideRails.Count - 1) / BraceGroupCount
+                    For interI = 1 To BraceGroupCount Step 1
+                        db = db & (RailsPerBraceGroup * interI).ToString() & ","
                     Next
 
                     'If db string ends with "," remove it
@@ -962,7 +962,7 @@ Partial Public Class UltraSideRailAntiSag
 
         TotalRailLength = StoredRailLength
         Dim VerticalBraceWCS As Boolean = False
-        Dim SsideRailVR As Boolean = True
+        Dim SideRailVR As Boolean = True
         If SideRailStrutType = "VerticalRail" AndAlso VerticalRailFixingFace = "Wide" Then
             VerticalBraceWCS = True
         End If
@@ -1022,15 +1022,15 @@ Partial Public Class UltraSideRailAntiSag
                     ' Wide-face vertical rails with three strut lines pass EaveDistance and the
                     ' remainder BaySpan - EaveDistance in place of the neighbouring setting-outs.
                     If NumberOfRows = 3 AndAlso VerticalBraceWCS Then
-                        m_IsDiagonalBrace(m_RailCount, m_RowCount) = CreatePRIRORASideDiagonalBrace(m_DiagonalBrace, EaveDistance, EaveDistance, BaySpan - EaveDistance, TubularSectionKey, False, True, IsLeftSupportModified, IsRightSupportModified, False)
-                        If IsLeftSupportModified OrElse IsRightSupportModified Then
-                            ' Clearing SsideRailVR turns off the three-line PCR pattern in the
+                        m_IsDiagonalBrace(m_RailCount, m_RowCount) = CreatePRIRORASideDiagonalBrace(m_DiagonalBrace, EaveDistance, EaveDistance, BaySpan - EaveDistance, TubularSectionKey, False, True, IsBelowMinAngle, IsAboveMaxAngle, False)
+                        If IsBelowMinAngle OrElse IsAboveMaxAngle Then
+                            ' Clearing SideRailVR turns off the three-line PCR pattern in the
                             ' placement loops below.
-                            SsideRailVR = False
+                            SideRailVR = False
                         End If
                     Else
-                        m_IsDiagonalBrace(m_RailCount, m_RowCount) = CreatePRIRORASideDiagonalBrace(m_DiagonalBrace, m_SettingOut(m_RowCount), EaveDistance, m_SettingOut(m_RowCount + 1), TubularSectionKey, False, True, IsLeftSupportModified, IsRightSupportModified, False)
-                        SsideRailVR = False
+                        m_IsDiagonalBrace(m_RailCount, m_RowCount) = CreatePRIRORASideDiagonalBrace(m_DiagonalBrace, m_SettingOut(m_RowCount), EaveDistance, m_SettingOut(m_RowCount + 1), TubularSectionKey, False, True, IsBelowMinAngle, IsAboveMaxAngle, False)
+                        SideRailVR = False
                     End If
 
                     If m_IsDiagonalBrace(m_RailCount, m_RowCount) = False Then
@@ -1041,10 +1041,10 @@ Partial Public Class UltraSideRailAntiSag
 
             If m_IsDiagonalBrace(m_RailCount, NumberOfRows) Then
                 If MaxSettingOut Then
-                    ' A failed brace on a standard screw-fixed bay with a modified left support
-                    ' gets one more strut line and equal spacing. For example, 9000 with two lines
+                    ' A brace that failed below the minimum angle on a standard screw-fixed bay
+                    ' gives the bay one more strut line and equal spacing. For example, 9000 with two lines
                     ' becomes three lines at 2250, 4500 and 6750.
-                    If IsLeftSupportModified AndAlso SideRailSystemType = "Standard" AndAlso SideRailCladdingFixingType = "ScrewFix" AndAlso Not SideRailStrutType = "VerticalRail" Then
+                    If IsBelowMinAngle AndAlso SideRailSystemType = "Standard" AndAlso SideRailCladdingFixingType = "ScrewFix" AndAlso Not SideRailStrutType = "VerticalRail" Then
                         m_RowSetoutCount(m_RailCount) += 1
                         For m_RowCount = 0 To m_RowSetoutCount(m_RailCount)
 
@@ -1083,11 +1083,11 @@ Partial Public Class UltraSideRailAntiSag
             End If
         End If
 
-        Dim IsSoleRailLeft As Boolean = False
-        Dim IsSoleRailRight As Boolean = True
+        Dim IsSoleRailBottom As Boolean = False
+        Dim IsSoleRailTop As Boolean = True
 
-        Rail = CType(SideRails(0), StraightBeam)
-        Rail1 = CType(SideRails(NumberOfRails - 1), StraightBeam)
+        Rail = SideRails(0)
+        Rail1 = SideRails(NumberOfRails - 1)
 
 
         StartPoint1 = New Point3d
@@ -1116,12 +1116,12 @@ Partial Public Class UltraSideRailAntiSag
 
         ' Both rails are probed at a point 1000 along X and Y from the SystemCS origin and
         ' GaugeLine1 + GaugeLine2 / 2 along Z. StartPoint2 is a copy, so each check gets its own
-        ' point. IsSoleRailLeft comes from the bottom rail and IsSoleRailRight from the top rail.
+        ' point. IsSoleRailBottom comes from the bottom rail and IsSoleRailTop from the top rail.
         If Not CheckRailFlange(TempCS, Rail, StartPoint2, (RailData.Height - (RailData.GaugeLine1 + RailData.GaugeLine2 / 2.0#) - 3.0#), 3.0#) Then
-            IsSoleRailLeft = True
+            IsSoleRailBottom = True
         End If
         If CheckRailFlange(TempCS, Rail1, StartPoint1, (RailData.Height - (RailData.GaugeLine1 + RailData.GaugeLine2 / 2.0#) - 3.0#), 3.0#) Then
-            IsSoleRailRight = False
+            IsSoleRailTop = False
         End If
 
         m_IsBottomCSK = False
@@ -1130,7 +1130,7 @@ Partial Public Class UltraSideRailAntiSag
         ' m_IsBottomCSK needs the bottom check to fail and a flush web of Both or Bottom.
         ' Otherwise Bottom is removed from SideRailFlushWeb, and the property stays changed after
         ' this run.
-        If IsSoleRailLeft Then
+        If IsSoleRailBottom Then
             If SideRailFlushWeb = "Both" OrElse SideRailFlushWeb = "Bottom" Then
                 m_IsBottomCSK = True
             End If
@@ -1143,7 +1143,7 @@ Partial Public Class UltraSideRailAntiSag
         End If
         ' The top flag also needs no eaves hanger; otherwise Top is removed from SideRailFlushWeb
         ' in the same way.
-        If IsSoleRailRight AndAlso (Not IsEavesBeam OrElse Not SideRailSupportHanger) Then
+        If IsSoleRailTop AndAlso (Not IsEavesBeam OrElse Not SideRailSupportHanger) Then
             If SideRailFlushWeb = "Both" OrElse SideRailFlushWeb = "Top" Then
                 m_IsTopCSK = True
             End If
@@ -1173,8 +1173,8 @@ Partial Public Class UltraSideRailAntiSag
             End If
             SymbolName = objStrutDiagonalBraceAndCleat.GetAt(5)
             'initialise the strut section names
-            StrutSecName = New ColdRolledStrut
-            Call GetStrutData(SymbolName, StrutSecName)
+            SRSStrutData = New ColdRolledStrut
+            Call GetStrutData(SymbolName, SRSStrutData)
 
             m_dbForSRSTS = New DiagonalBrace
             'set the table to current
@@ -1231,9 +1231,9 @@ Partial Public Class UltraSideRailAntiSag
                 EaveDistance += RowSetOut(m_RailCount, m_RowCount)
                 If DBSectionName = "Side_Tubular" Then
                     If m_RailCount = 0 AndAlso m_IsBottomCSK Then
-                        CreateUltraSideSRSStrut(EaveDistance, StrutSecName, Header, False)
+                        CreateUltraSideSRSStrut(EaveDistance, SRSStrutData, Header, False)
                     ElseIf m_RailCount = (NumberOfRails - 2) AndAlso m_IsTopCSK Then
-                        CreateUltraSideSRSStrut(EaveDistance, StrutSecName, Header, False)
+                        CreateUltraSideSRSStrut(EaveDistance, SRSStrutData, Header, False)
                     Else
                         CreateUltraSideTubularStrut(EaveDistance, TempStrutRot, False, True)
                     End If
@@ -1258,9 +1258,9 @@ Partial Public Class UltraSideRailAntiSag
                         IsMoreThan3050 = True
                     End If
                     If VerticalRailFixingFace = "Wide" Then          'if the vertical rail fixing face is bigger(wincase)
-                        ' With three strut lines and SsideRailVR still set, the middle line
+                        ' With three strut lines and SideRailVR still set, the middle line
                         ' (m_RowCount 1) is a vertical rail and the outer two use the PCR section.
-                        If m_RowSetoutCount(m_RailCount) = 3 AndAlso SsideRailVR Then
+                        If m_RowSetoutCount(m_RailCount) = 3 AndAlso SideRailVR Then
                             If ((m_RowCount + 1) Mod 2) = 0 Then
                                 CreateUltraSideVerticalRail(EaveDistance, TempStrutRot, True, False)
                             Else
@@ -1271,7 +1271,7 @@ Partial Public Class UltraSideRailAntiSag
                         End If
 
                     ElseIf VerticalRailFixingFace = "Narrow" Then          'if the vertical rail fixing face is narrow(ncase)
-                        If m_RowSetoutCount(m_RailCount) = 3 AndAlso SsideRailVR Then
+                        If m_RowSetoutCount(m_RailCount) = 3 AndAlso SideRailVR Then
                             If ((m_RowCount + 1) Mod 2) = 0 Then
                                 CreateUltraSideVerticalRail(EaveDistance, TempStrutRot, False, False)
                             Else
@@ -1286,7 +1286,7 @@ Partial Public Class UltraSideRailAntiSag
                         ' first.
                         If SwapFirstType Then
                             If (m_RowCount Mod 2) = 0 Then
-                                If m_RowSetoutCount(m_RailCount) = 3 AndAlso SsideRailVR Then
+                                If m_RowSetoutCount(m_RailCount) = 3 AndAlso SideRailVR Then
                                     If ((m_RowCount + 1) Mod 2) = 0 Then
                                         CreateUltraSideVerticalRail(EaveDistance, m_AltStrutData, True, False)
                                     Else
@@ -1297,7 +1297,7 @@ Partial Public Class UltraSideRailAntiSag
 
                                 End If
                             Else
-                                If m_RowSetoutCount(m_RailCount) = 3 AndAlso SsideRailVR Then
+                                If m_RowSetoutCount(m_RailCount) = 3 AndAlso SideRailVR Then
                                     If ((m_RowCount + 1) Mod 2) = 0 Then
                                         CreateUltraSideVerticalRail(EaveDistance, TempStrutRot, False, False)
                                     Else
@@ -1310,7 +1310,7 @@ Partial Public Class UltraSideRailAntiSag
                             End If
                         Else
                             If (m_RowCount Mod 2) = 0 Then
-                                If m_RowSetoutCount(m_RailCount) = 3 AndAlso SsideRailVR Then
+                                If m_RowSetoutCount(m_RailCount) = 3 AndAlso SideRailVR Then
                                     If ((m_RowCount + 1) Mod 2) = 0 Then
                                         CreateUltraSideVerticalRail(EaveDistance, TempStrutRot, False, False)
                                     Else
@@ -1320,7 +1320,7 @@ Partial Public Class UltraSideRailAntiSag
                                     CreateUltraSideVerticalRail(EaveDistance, TempStrutRot, False, False)
                                 End If
                             Else
-                                If m_RowSetoutCount(m_RailCount) = 3 AndAlso SsideRailVR Then
+                                If m_RowSetoutCount(m_RailCount) = 3 AndAlso SideRailVR Then
                                     If ((m_RowCount + 1) Mod 2) = 0 Then
                                         CreateUltraSideVerticalRail(EaveDistance, m_AltStrutData, True, False)
                                     Else
@@ -1371,7 +1371,7 @@ Partial Public Class UltraSideRailAntiSag
                     CreateEavesStifferners(EaveDistance)            'creates the eaves brace stiffner if the eaves hangers are created
                 ElseIf DBSectionName = "Side_VR" Then
                     If VerticalRailFixingFace = "Wide" Then          'creates the sidrail wcase w'spliceplate
-                        If m_RowSetoutCount(m_RailCount) = 3 AndAlso SsideRailVR Then
+                        If m_RowSetoutCount(m_RailCount) = 3 AndAlso SideRailVR Then
                             If ((m_RowCount + 1) Mod 2) = 0 Then
                                 CreateUltraSideVerticalRail(EaveDistance, TempStrutRot, True, True)
                             Else
@@ -1381,7 +1381,7 @@ Partial Public Class UltraSideRailAntiSag
                             CreateUltraSideVerticalRail(EaveDistance, TempStrutRot, True, True)
                         End If
                     ElseIf VerticalRailFixingFace = "Narrow" Then          'creates the sidrail narrow case with joint
-                        If m_RowSetoutCount(m_RailCount) = 3 AndAlso SsideRailVR Then
+                        If m_RowSetoutCount(m_RailCount) = 3 AndAlso SideRailVR Then
                             If ((m_RowCount + 1) Mod 2) = 0 Then
                                 CreateUltraSideVerticalRail(EaveDistance, TempStrutRot, False, True)
                             Else
@@ -1393,7 +1393,7 @@ Partial Public Class UltraSideRailAntiSag
                     Else          'takes both 'w' and 'n' case
                         If SwapFirstType Then
                             If (m_RowCount Mod 2) = 0 Then
-                                If m_RowSetoutCount(m_RailCount) = 3 AndAlso SsideRailVR Then
+                                If m_RowSetoutCount(m_RailCount) = 3 AndAlso SideRailVR Then
                                     If ((m_RowCount + 1) Mod 2) = 0 Then
                                         CreateUltraSideVerticalRail(EaveDistance, m_AltStrutData, True, True)
                                     Else
@@ -1403,7 +1403,7 @@ Partial Public Class UltraSideRailAntiSag
                                     CreateUltraSideVerticalRail(EaveDistance, m_AltStrutData, True, True)
                                 End If
                             Else
-                                If m_RowSetoutCount(m_RailCount) = 3 AndAlso SsideRailVR Then
+                                If m_RowSetoutCount(m_RailCount) = 3 AndAlso SideRailVR Then
                                     If ((m_RowCount + 1) Mod 2) = 0 Then
                                         CreateUltraSideVerticalRail(EaveDistance, TempStrutRot, False, True)
                                     Else
@@ -1415,7 +1415,7 @@ Partial Public Class UltraSideRailAntiSag
                             End If
                         Else
                             If (m_RowCount Mod 2) = 0 Then
-                                If m_RowSetoutCount(m_RailCount) = 3 AndAlso SsideRailVR Then
+                                If m_RowSetoutCount(m_RailCount) = 3 AndAlso SideRailVR Then
                                     If ((m_RowCount + 1) Mod 2) = 0 Then
                                         CreateUltraSideVerticalRail(EaveDistance, TempStrutRot, False, True)
                                     Else
@@ -1425,7 +1425,7 @@ Partial Public Class UltraSideRailAntiSag
                                     CreateUltraSideVerticalRail(EaveDistance, TempStrutRot, False, True)
                                 End If
                             Else
-                                If m_RowSetoutCount(m_RailCount) = 3 AndAlso SsideRailVR Then
+                                If m_RowSetoutCount(m_RailCount) = 3 AndAlso SideRailVR Then
                                     If ((m_RowCount + 1) Mod 2) = 0 Then
                                         CreateUltraSideVerticalRail(EaveDistance, m_AltStrutData, True, True)
                                     Else
@@ -1452,9 +1452,9 @@ Partial Public Class UltraSideRailAntiSag
                 EaveDistance += RowSetOut(m_RailCount, m_RowCount)
                 If m_IsDiagonalBrace(m_RailCount, NumberOfRows) Then
                     m_IsDiagonalBrace(m_RailCount, NumberOfRows + 1 + m_RowCount) = False
-                    If m_RowSetoutCount(m_RailCount) = 3 AndAlso SsideRailVR Then
+                    If m_RowSetoutCount(m_RailCount) = 3 AndAlso SideRailVR Then
                         If m_RowCount = 1 Then
-                            m_IsDiagonalBrace(m_RailCount, NumberOfRows + 1 + m_RowCount) = CreatePRIRORASideDiagonalBrace(m_DiagonalBrace, EaveDistance, EaveDistance, BaySpan - EaveDistance, BraceSecKey, False, False, LeftOpening, RightOpening, True)
+                            m_IsDiagonalBrace(m_RailCount, NumberOfRows + 1 + m_RowCount) = CreatePRIRORASideDiagonalBrace(m_DiagonalBrace, EaveDistance, EaveDistance, BaySpan - EaveDistance, BraceSecKey, False, False, BraceBelowMinAngle, BraceAboveMaxAngle, True)
 
 
                             If m_IsDiagonalBrace(m_RailCount, NumberOfRows + 1 + m_RowCount) = False Then
@@ -1465,11 +1465,11 @@ Partial Public Class UltraSideRailAntiSag
                         ' Bays flagged by m_IsBottomCSK or m_IsTopCSK use the SRS brace data and
                         ' the "Side_SRS" kind.
                         If m_RailCount = 0 AndAlso m_IsBottomCSK Then
-                            m_IsDiagonalBrace(m_RailCount, NumberOfRows + 1 + m_RowCount) = CreatePRIRORASideDiagonalBrace(m_dbForSRSTS, RowSetOut(m_RailCount, m_RowCount), EaveDistance, RowSetOut(m_RailCount, m_RowCount + 1), "Side_SRS", False, False, LeftOpening, RightOpening, False)
+                            m_IsDiagonalBrace(m_RailCount, NumberOfRows + 1 + m_RowCount) = CreatePRIRORASideDiagonalBrace(m_dbForSRSTS, RowSetOut(m_RailCount, m_RowCount), EaveDistance, RowSetOut(m_RailCount, m_RowCount + 1), "Side_SRS", False, False, BraceBelowMinAngle, BraceAboveMaxAngle, False)
                         ElseIf m_RailCount = NumberOfRails - 2 AndAlso m_IsTopCSK Then
-                            m_IsDiagonalBrace(m_RailCount, NumberOfRows + 1 + m_RowCount) = CreatePRIRORASideDiagonalBrace(m_dbForSRSTS, RowSetOut(m_RailCount, m_RowCount), EaveDistance, RowSetOut(m_RailCount, m_RowCount + 1), "Side_SRS", False, False, LeftOpening, RightOpening, False)
+                            m_IsDiagonalBrace(m_RailCount, NumberOfRows + 1 + m_RowCount) = CreatePRIRORASideDiagonalBrace(m_dbForSRSTS, RowSetOut(m_RailCount, m_RowCount), EaveDistance, RowSetOut(m_RailCount, m_RowCount + 1), "Side_SRS", False, False, BraceBelowMinAngle, BraceAboveMaxAngle, False)
                         Else
-                            m_IsDiagonalBrace(m_RailCount, NumberOfRows + 1 + m_RowCount) = CreatePRIRORASideDiagonalBrace(m_DiagonalBrace, RowSetOut(m_RailCount, m_RowCount), EaveDistance, RowSetOut(m_RailCount, m_RowCount + 1), BraceSecKey, False, False, LeftOpening, RightOpening, False)
+                            m_IsDiagonalBrace(m_RailCount, NumberOfRows + 1 + m_RowCount) = CreatePRIRORASideDiagonalBrace(m_DiagonalBrace, RowSetOut(m_RailCount, m_RowCount), EaveDistance, RowSetOut(m_RailCount, m_RowCount + 1), BraceSecKey, False, False, BraceBelowMinAngle, BraceAboveMaxAngle, False)
                         End If
 
                         If m_IsDiagonalBrace(m_RailCount, NumberOfRows + 1 + m_RowCount) = False Then
