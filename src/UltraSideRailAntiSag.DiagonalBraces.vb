@@ -76,19 +76,19 @@ Partial Public Class UltraSideRailAntiSag
         Dim sup1HalfThick As Double = 0
         Dim sup2HalfThick As Double = 0
         If SideDiagonalBraceTopFixingLeft = "ColumnFixing" OrElse SideDiagonalBraceTopFixingRight = "ColumnFixing" Then
-            Dim douDimension As Double = Support1.getProfType().getGeometricalData(eProfCommonData.PCD_WebThickness)
+            Dim WebThickness As Double = Support1.getProfType().getGeometricalData(eProfCommonData.PCD_WebThickness)
             pntOrigin = CrossSectionCentre(Support1, eBeamEnd.BE_Start)
             pntOrigin.TransformBy(cs.Matrix3d.Inverse)
             'Half distance between outerflange and webcenterline
             'Brace end connected to webcenterline.Hence need to less thickness of cleat in case of PCR &hence line is drawn in system negative z direction.
-            sup1HalfThick = Math.Abs(pntOrigin.z) - douDimension / 2
+            sup1HalfThick = Math.Abs(pntOrigin.z) - WebThickness / 2
 
-            douDimension = Support2.getProfType().getGeometricalData(eProfCommonData.PCD_WebThickness)
+            WebThickness = Support2.getProfType().getGeometricalData(eProfCommonData.PCD_WebThickness)
             pntOrigin = CrossSectionCentre(Support2, eBeamEnd.BE_Start)
             pntOrigin.TransformBy(cs.Matrix3d.Inverse)
             'Half distance between outerflange and web center line
             'Brace end connected to webcenterline.Hence need to less thickness of cleat in case of PCR &hence line is drawn in system negative z direction.
-            sup2HalfThick = Math.Abs(pntOrigin.z) - douDimension / 2
+            sup2HalfThick = Math.Abs(pntOrigin.z) - WebThickness / 2
 
             'For Upper diagonal(First diagonal brace) is placed at other and second diagonal brace is placed at web.That is  braces are unsymmetric 
             dir.setFrom(cs.ZAxis)
@@ -100,7 +100,7 @@ Partial Public Class UltraSideRailAntiSag
         End If
 
         Dim pntBraceBottom As Point3d
-        Dim railcleatdouDimension As Double
+        Dim RailCleatThickness As Double
         Dim preSettingoutApplied As Boolean
         Dim suffixApplied As Boolean
         Dim postSettingoutValue As Double
@@ -144,11 +144,11 @@ Partial Public Class UltraSideRailAntiSag
 
                         ' If no bolt is found, the thickness keeps its earlier value: zero on
                         ' the left side, or the left side's value on the right side.
-                        If strBolt IsNot Nothing Then railcleatdouDimension = GetRailCleatThickness(strBolt, pntOrigin, preSettingoutApplied, suffixApplied, postSettingoutValue)
+                        If strBolt IsNot Nothing Then RailCleatThickness = GetRailCleatThickness(strBolt, pntOrigin, preSettingoutApplied, suffixApplied, postSettingoutValue)
                         trDirection.setFrom(cs.YAxis)
                         trDirection.Normalize()
                         ' The brace end is offset in negative system Y by the cleat thickness.
-                        trDirection.Multiply(-railcleatdouDimension)
+                        trDirection.Multiply(-RailCleatThickness)
                         If IsCSection = True Then
                             If returnsuffix <> True Then
                                 pntP2.Add(trDirection)
@@ -175,10 +175,10 @@ Partial Public Class UltraSideRailAntiSag
                             strBolt = GetNearestBolt(spBeamRail2, 33, pntOrigin, False, Nothing, Nothing, True)
                         End If
 
-                        If strBolt IsNot Nothing Then railcleatdouDimension = GetRailCleatThickness(strBolt, pntOrigin, preSettingoutApplied, suffixApplied, postSettingoutValue)
+                        If strBolt IsNot Nothing Then RailCleatThickness = GetRailCleatThickness(strBolt, pntOrigin, preSettingoutApplied, suffixApplied, postSettingoutValue)
                         trDirection.setFrom(cs.YAxis)
                         trDirection.Normalize()
-                        trDirection.Multiply(-railcleatdouDimension)
+                        trDirection.Multiply(-RailCleatThickness)
                         If IsCSection = True Then
                             If returnsuffix <> True Then
                                 pntBraceBottom.Add(trDirection)

@@ -26,7 +26,7 @@ Partial Public Class UltraSideRailAntiSag
         ' bolted.
         If strutType = "Side_Tubular" OrElse strutType = "Side_SRS" Then IsSRS = True
         Dim V3D As New Vector3d
-        Dim ACylinder As StraightBeam
+        Dim BraceBeam As StraightBeam
         Dim CSys As New CS3d
         CSys.setFrom(SystemCS)
         Dim Pt1 As New Point3dClass
@@ -35,11 +35,11 @@ Partial Public Class UltraSideRailAntiSag
         If multiFactor < 0 Then
             ' The left side adds "1" to the role suffix. With rail 3 and row 4 the suffix is
             ' "#2134" for the left side and "#234" for the right.
-            m_DiagonalBraceRole = ConstructionHelpers.ConstructRole(CStr(DiagonalBraceModelRoleName & "#" & "21" & CStr(m_RailCount) & CStr(m_RowCount)), eClassType.StraightBeam, False)
+            m_DiagonalBraceRole = ConstructionHelpers.ConstructRole(DiagonalBraceModelRoleName & "#" & "21" & CStr(m_RailCount) & CStr(m_RowCount), eClassType.StraightBeam, False)
             RoofAntiSagBase1.EnableBeamAttributes(m_DiagonalBraceRole)
         Else
 
-            m_DiagonalBraceRole = ConstructionHelpers.ConstructRole(CStr(DiagonalBraceModelRoleName & "#" & "2" & CStr(m_RailCount) & CStr(m_RowCount)), eClassType.StraightBeam, False)
+            m_DiagonalBraceRole = ConstructionHelpers.ConstructRole(DiagonalBraceModelRoleName & "#" & "2" & CStr(m_RailCount) & CStr(m_RowCount), eClassType.StraightBeam, False)
             RoofAntiSagBase1.EnableBeamAttributes(m_DiagonalBraceRole)
 
         End If
@@ -155,7 +155,7 @@ Partial Public Class UltraSideRailAntiSag
             V3D.Multiply(OffSetX)
             Pt2.Add(V3D)
         End If
-        Dim currentHoleArrangerAngle As Double = 0
+        Dim BraceAngle As Double = 0
         Dim [Class] As String = dbData.ClassName
         Dim Section As String = dbData.SectionName
         ' Middle SRS braces use the double section.
@@ -164,15 +164,15 @@ Partial Public Class UltraSideRailAntiSag
         ' mode.
         If Not forEaves Then
             V3D = Pt2.Subtract(Pt1)
-            currentHoleArrangerAngle = V3D.GetAngle(SystemCS.XAxis)
-            currentHoleArrangerAngle = currentHoleArrangerAngle * 180 / Math.PI
+            BraceAngle = V3D.GetAngle(SystemCS.XAxis)
+            BraceAngle = BraceAngle * 180 / Math.PI
             ' This folds the angle to 0..90 degrees from the X axis, so 120 becomes 60.
-            If currentHoleArrangerAngle > 90 Then currentHoleArrangerAngle = 180 - currentHoleArrangerAngle
+            If BraceAngle > 90 Then BraceAngle = 180 - BraceAngle
             ' There is a 0.5 degree tolerance. With a minimum of 30, an angle of 29.6 still
             ' passes.
-            If (currentHoleArrangerAngle + 0.5 < MinAngleOfDiagonalBrace) OrElse (currentHoleArrangerAngle - 0.5 > MaxAngleOfDiagonalBrace) Then
-                If currentHoleArrangerAngle < MinAngleOfDiagonalBrace Then LessThanMinAng = True
-                If currentHoleArrangerAngle > MinAngleOfDiagonalBrace Then GreaterThanMaxAng = True
+            If (BraceAngle + 0.5 < MinAngleOfDiagonalBrace) OrElse (BraceAngle - 0.5 > MaxAngleOfDiagonalBrace) Then
+                If BraceAngle < MinAngleOfDiagonalBrace Then LessThanMinAng = True
+                If BraceAngle > MinAngleOfDiagonalBrace Then GreaterThanMaxAng = True
                 If IsTest Then
                     Return False
                 Else
@@ -193,17 +193,17 @@ Partial Public Class UltraSideRailAntiSag
         Dim cent1 As New Point3dClass
         Dim cent2 As New Point3dClass
 
-        ACylinder = ThisJoint.CreateStraightBeam([Class], Section, CurrentRole, Pt1, Pt2, CSys)
-        ACylinder.Material = DiagonalBraceMaterial
-        ACylinder.Coating = DiagonalBraceCoating
-        ACylinder.Denotation = DiagonalBraceName
-        ACylinder.Note = DiagonalBraceOthers
+        BraceBeam = ThisJoint.CreateStraightBeam([Class], Section, CurrentRole, Pt1, Pt2, CSys)
+        BraceBeam.Material = DiagonalBraceMaterial
+        BraceBeam.Coating = DiagonalBraceCoating
+        BraceBeam.Denotation = DiagonalBraceName
+        BraceBeam.Note = DiagonalBraceOthers
         ' An empty commodity leaves the item number unset.
-        If DiagonalBraceCommodity <> "" Then ACylinder.ItemNumber = DiagonalBraceCommodity
-        ACylinder.IsMainPart = True
-        ACylinder.MainPartPrefix = DiagonalBracePrefix
-        ACylinder.Assembly = LotOrPhase
-        ResultObjects.Add(ACylinder)
+        If DiagonalBraceCommodity <> "" Then BraceBeam.ItemNumber = DiagonalBraceCommodity
+        BraceBeam.IsMainPart = True
+        BraceBeam.MainPartPrefix = DiagonalBracePrefix
+        BraceBeam.Assembly = LotOrPhase
+        ResultObjects.Add(BraceBeam)
         Dim BeamShortening As BeamShortening
         Dim ShorteningPlane As New planeClass
         Dim Pt As New Point3dClass
@@ -216,19 +216,19 @@ Partial Public Class UltraSideRailAntiSag
         Pt.setFrom(Pt1)
         Pt.Add(V3D)
         ShorteningPlane.CreateFromPointAndNormal(Pt, V3D)
-        BeamShortening = ACylinder.addBeamShortening(eBeamEnd.eStart, ShorteningPlane)
+        BeamShortening = BraceBeam.addBeamShortening(eBeamEnd.eStart, ShorteningPlane)
         ResultObjects.Add(BeamShortening)
         ' Only bolted braces get an end cut. V3D still points from Pt1 to Pt2, so a positive
         ' ShortenAtEnd places the plane beyond Pt2.
         If Not IsSRS Then
-            ACylinder.SetBeamRefAxis(eProfRefAxis.eMiddle)
-            ACylinder.BeamOffsetX = (-dbData.OffsetZ)
+            BraceBeam.SetBeamRefAxis(eProfRefAxis.eMiddle)
+            BraceBeam.BeamOffsetX = (-dbData.OffsetZ)
             V3D.Normalize()
             V3D.Multiply(dbData.ShortenAtEnd)
             Pt.setFrom(Pt2)
             Pt.Add(V3D)
             ShorteningPlane.CreateFromPointAndNormal(Pt, V3D)
-            BeamShortening = ACylinder.addBeamShortening(eBeamEnd.eEnd, ShorteningPlane)
+            BeamShortening = BraceBeam.addBeamShortening(eBeamEnd.eEnd, ShorteningPlane)
             ResultObjects.Add(BeamShortening)
         End If
 
@@ -241,9 +241,9 @@ Partial Public Class UltraSideRailAntiSag
         If multiFactor < 0 Then
             ' End cleat roles follow the same left/right suffix rule as the brace role, with "61"
             ' and "6".
-            m_DBEndCleatRole = ConstructionHelpers.ConstructRole(CStr(DiagonalBraceEndCleatModelRoleName & "#" & "61" & CStr(m_RailCount) & CStr(m_RowCount)), eClassType.StraightBeam, False) : RoofAntiSagBase1.EnableBeamAttributes(m_DBEndCleatRole)
+            m_DBEndCleatRole = ConstructionHelpers.ConstructRole(DiagonalBraceEndCleatModelRoleName & "#" & "61" & CStr(m_RailCount) & CStr(m_RowCount), eClassType.StraightBeam, False) : RoofAntiSagBase1.EnableBeamAttributes(m_DBEndCleatRole)
         Else
-            m_DBEndCleatRole = ConstructionHelpers.ConstructRole(CStr(DiagonalBraceEndCleatModelRoleName & "#" & "6" & CStr(m_RailCount) & CStr(m_RowCount)), eClassType.StraightBeam, False) : RoofAntiSagBase1.EnableBeamAttributes(m_DBEndCleatRole)
+            m_DBEndCleatRole = ConstructionHelpers.ConstructRole(DiagonalBraceEndCleatModelRoleName & "#" & "6" & CStr(m_RailCount) & CStr(m_RowCount), eClassType.StraightBeam, False) : RoofAntiSagBase1.EnableBeamAttributes(m_DBEndCleatRole)
         End If
         ' Middle SRS braces get no cleat, so endPlate stays Nothing for the weld below.
         If IsSRS Then
@@ -434,7 +434,7 @@ Partial Public Class UltraSideRailAntiSag
 
                     ' This role name has no rail or row suffix, so every shoulder plate shares it.
                     ' The cover attributes are zeroed.
-                    Dim Role_ShoulderAuxiliaryRole As Role = ConstructionHelpers.ConstructRole(CStr(DiagonalBraceEndCleatModelRoleName & "#" & "51"), eClassType.SteelAssemblerPart, True)
+                    Dim Role_ShoulderAuxiliaryRole As Role = ConstructionHelpers.ConstructRole(DiagonalBraceEndCleatModelRoleName & "#" & "51", eClassType.SteelAssemblerPart, True)
                     Role_ShoulderAuxiliaryRole.Attribute(eAttributeCodes.eAC_SteelCover_Steel_CC) = 0
                     Role_ShoulderAuxiliaryRole.Attribute(eAttributeCodes.eAC_SteelCover_CC) = 0
                     Role_ShoulderAuxiliaryRole.Attribute(eAttributeCodes.eAC_SteelCover_Steel_H) = 0
@@ -447,9 +447,9 @@ Partial Public Class UltraSideRailAntiSag
                     ShoulderPart.UseBlockNameAsDennotation = True
                     ShoulderPart.Material = DiagonalBraceEndCleatMaterial
                     ShoulderPart.Coating = DiagonalBraceEndCleatCoating
-                    ShoulderPart.Denotation = CStr(dbData.DoubleSectionName)
+                    ShoulderPart.Denotation = dbData.DoubleSectionName
                     ShoulderPart.Note = DiagonalBraceEndCleatOthers
-                    If CStr(dbData.DoubleSectionName) <> "" Then ShoulderPart.ItemNumber = dbData.DoubleSectionName
+                    If dbData.DoubleSectionName <> "" Then ShoulderPart.ItemNumber = dbData.DoubleSectionName
                     ShoulderPart.Weight = 0.061
                     ShoulderPart.IsMainPart = False
                     ResultObjects.Add(ShoulderPart)
@@ -472,7 +472,7 @@ Partial Public Class UltraSideRailAntiSag
                 ' specify relation between the weld head and the connected objects.
                 Dim MyObjectsArr1 As AstObjectsArr
                 MyObjectsArr1 = ThisJoint.CreateObjectsArray()
-                MyObjectsArr1.Add(ACylinder)
+                MyObjectsArr1.Add(BraceBeam)
                 ' Only the parts actually created are joined; the cleat and the shoulder plate can
                 ' each be Nothing.
                 If Not endPlate Is Nothing Then
@@ -553,7 +553,7 @@ Partial Public Class UltraSideRailAntiSag
             Else
                 If multiFactor < 0 Then MyObjectsArr1.Add(Support1) Else MyObjectsArr1.Add(Support2)
             End If
-            MyObjectsArr1.Add(ACylinder)
+            MyObjectsArr1.Add(BraceBeam)
             CSysBolt.setFrom(CSys)
             CSysBolt.Origin = Pt
             Dim Bolt As Bolt = ThisJoint.CreateBoltInfinitMid(m_BoltsRole, BoltsGrade, BoltsType, 0, 0, 1, 1, dbData.BoltsDiameter, CSysBolt)
