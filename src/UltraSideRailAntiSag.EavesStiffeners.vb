@@ -21,7 +21,7 @@ Partial Public Class UltraSideRailAntiSag
     ''' Creates the eaves brace with cleats, stiffeners and packing plates
     ''' </summary>
     ''' <param name="settingOut">The setting out distance from the eaves beam (m)</param>
-    Private Sub CreateEavesStifferners(settingOut As Double)
+    Private Sub CreateEavesStiffeners(settingOut As Double)
         Dim cs1 As DSCGEOMCOMLib.CS3d = New DSCGEOMCOMLib.CS3dClass()
         cs1.setFrom(SystemCS)
 

@@ -319,18 +319,18 @@ Partial Public Class UltraSideRailAntiSag
 
         Dim UpperWeld As Weld
         Dim ArrayOfWeldObj As AstObjectsArr
-        Dim CorssSectionLocationOfWeld As Point3d = New Point3dClass
+        Dim CrossSectionLocationOfWeld As Point3d = New Point3dClass
 
         ' The single weld sits at the upper cut plane and joins the strut and both cleats as one
         ' factory connection.
-        CorssSectionLocationOfWeld.setFrom(LocationPoint)
+        CrossSectionLocationOfWeld.setFrom(LocationPoint)
 
         ArrayOfWeldObj = ThisJoint.CreateObjectsArray()
         ArrayOfWeldObj.Add(SRSBeam)
         ArrayOfWeldObj.Add(Cleat)
         ArrayOfWeldObj.Add(Cleat2)
 
-        UpperWeld = ThisJoint.CreateWeld(m_WeldsRole, UpperWeldType, UpperWeldSize, CorssSectionLocationOfWeld, StrutCS)
+        UpperWeld = ThisJoint.CreateWeld(m_WeldsRole, UpperWeldType, UpperWeldSize, CrossSectionLocationOfWeld, StrutCS)
         UpperWeld.AssemblyLocation = eAssembleLocation.AS_FACTORY_LOC
 
         UpperWeld.ChangeSeamType(eWeldSeam.AS_UPPER_WELD, UpperWeldType, UpperWeldSurfaceShape, UpperWeldPreparation, UpperWeldSize, LowerWeldDistanceFromUpper)
@@ -348,7 +348,7 @@ Partial Public Class UltraSideRailAntiSag
         ArrayOfObj.Add(Cleat)
 
         Dim Bolt As Bolt
-        Dim MulNumber As Integer = StrutData.NumberOfBolts_Y
+        Dim NumberOfBoltsY As Integer = StrutData.NumberOfBolts_Y
 
         CleatCS.setFrom(StrutCS)
         CleatCS.Origin = RailStartPoint
@@ -382,7 +382,7 @@ Partial Public Class UltraSideRailAntiSag
                     If SideRailFlushWeb = "Both" OrElse SideRailFlushWeb = "Bottom" Then
 
                         Bolt = ThisJoint.CreateBoltInfinitMid(m_CSKBoltRole, BoltsGrade, "CSK", StrutData.HolesPitch_X, RailData.GaugeLine2,
-                                                         StrutData.NumberOfBolts_X, MulNumber, StrutData.BoltDiameter, CleatCS)
+                                                         StrutData.NumberOfBolts_X, NumberOfBoltsY, StrutData.BoltDiameter, CleatCS)
 
                         Bolt.AssemblyLocation = eAssembleLocation.AS_SITE_LOC
                         Bolt.BoltSet = BoltsAssembly
@@ -405,7 +405,7 @@ Partial Public Class UltraSideRailAntiSag
             End If
 
             Bolt = ThisJoint.CreateBoltInfinitMid(m_BoltsRole, BoltsGrade, BoltsType, StrutData.HolesPitch_X, RailData.GaugeLine2,
-                                                         StrutData.NumberOfBolts_X, MulNumber, StrutData.BoltDiameter, CleatCS)
+                                                         StrutData.NumberOfBolts_X, NumberOfBoltsY, StrutData.BoltDiameter, CleatCS)
 
             Bolt.AssemblyLocation = eAssembleLocation.AS_SITE_LOC
             Bolt.BoltSet = BoltsAssembly
@@ -430,13 +430,13 @@ SecondRail:
 
         CleatCS.setFrom(StrutCS)
         CleatCS.Origin = RailEndPoint
-        MulNumber = StrutData.NumberOfBolts_Y
+        NumberOfBoltsY = StrutData.NumberOfBolts_Y
 
         ' A hanger-supported eaves rail gets one bolt row, shifted by half GaugeLine2 against Z.
         ' For example, GaugeLine2 60 moves it 30.
         If IsEavesBeam AndAlso SideRailSupportHanger Then
             If m_RailCount = NumberOfRails - 2 Then
-                MulNumber = 1
+                NumberOfBoltsY = 1
 
                 LocationVector.Create(0, 0, RailData.GaugeLine2 / -2)
 
@@ -452,7 +452,7 @@ SecondRail:
                     CleatCS.RotateCSAroundX(-1.5707963267948966)
 
                     Bolt = ThisJoint.CreateBoltInfinitMid(m_CSKBoltRole, BoltsGrade, "CSK", StrutData.HolesPitch_X, RailData.GaugeLine2,
-                    StrutData.NumberOfBolts_X, MulNumber, StrutData.BoltDiameter, CleatCS)
+                    StrutData.NumberOfBolts_X, NumberOfBoltsY, StrutData.BoltDiameter, CleatCS)
                     Bolt.AssemblyLocation = eAssembleLocation.AS_SITE_LOC
 
                     Bolt.BoltSet = BoltsAssembly
@@ -483,7 +483,7 @@ SecondRail:
         CleatCS.RotateCSAroundX(1.5707963267948966)
 
         Bolt = ThisJoint.CreateBoltInfinitMid(m_BoltsRole, BoltsGrade, BoltsType, StrutData.HolesPitch_X, RailData.GaugeLine2,
-        StrutData.NumberOfBolts_X, MulNumber, StrutData.BoltDiameter, CleatCS)
+        StrutData.NumberOfBolts_X, NumberOfBoltsY, StrutData.BoltDiameter, CleatCS)
 
         Bolt.AssemblyLocation = eAssembleLocation.AS_SITE_LOC
 

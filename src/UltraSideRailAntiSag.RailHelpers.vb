@@ -10,18 +10,18 @@ Partial Public Class UltraSideRailAntiSag
 
     Private Function CheckRailFlange(ByVal thisCS As CS3d, ByVal thisRail As StraightBeam,
                                      ByVal refPoint As Point3d, ByVal dist As Double, Optional EPS As Double = 3.0#) As Boolean
-        Dim PointsArr As Point3d
+        Dim IntersectPoint As Point3d
         Dim tMinDist As Double
         Dim tMinDist2 As Double
         Dim db1 As Vector3d
         Dim p1 As Point3d
         Dim Axis1 As Axis
         CheckRailFlange = True
-        PointsArr = New Point3d
+        IntersectPoint = New Point3d
         Axis1 = New Axis
         Axis1 = New Axis(thisCS.YAxis, refPoint)
-        Call Axis1.IntersectWithBeam(thisRail, PointsArr)
-        tMinDist = refPoint.DistanceTo(PointsArr)
+        Call Axis1.IntersectWithBeam(thisRail, IntersectPoint)
+        tMinDist = refPoint.DistanceTo(IntersectPoint)
         p1 = New Point3d
         p1.setFrom(refPoint)
         db1 = New Vector3d
@@ -30,8 +30,8 @@ Partial Public Class UltraSideRailAntiSag
         db1.Multiply(dist)
         p1.Add(db1)
         Axis1 = New Axis(thisCS.YAxis, p1)
-        Call Axis1.IntersectWithBeam(thisRail, PointsArr)
-        tMinDist2 = p1.DistanceTo(PointsArr)
+        Call Axis1.IntersectWithBeam(thisRail, IntersectPoint)
+        tMinDist2 = p1.DistanceTo(IntersectPoint)
         ' The flange counts as level when the Y-direction hit distances at refPoint and at dist
         ' along Z differ by less than EPS, e.g. 40 and 42 with EPS 3 pass.
         If System.Math.Abs(tMinDist - tMinDist2) < EPS Then

@@ -301,9 +301,9 @@ Partial Public Class UltraSideRailAntiSag
         '===================================================================================================================================
         '====================================Creating weld====================================================================================
         '===================================================================================================================================
-        Dim ReferencPoint As New Point3d
+        Dim ReferencePoint As New Point3d
         ' NewPoint still holds the upper cut point, which becomes the weld's reference.
-        ReferencPoint.setFrom(NewPoint)
+        ReferencePoint.setFrom(NewPoint)
         Dim Weld11 As Weld
         Dim Arr11 As AstObjectsArr
         Arr11 = ThisJoint.CreateObjectsArray
@@ -311,7 +311,7 @@ Partial Public Class UltraSideRailAntiSag
         Arr11.Add(Web)
         Arr11.Add(strut_cleat)
         Arr11.Add(strut_cleat2)
-        Weld11 = ThisJoint.CreateWeld(m_WeldsRole, UpperWeldType, UpperWeldSize, ReferencPoint, NewCS)
+        Weld11 = ThisJoint.CreateWeld(m_WeldsRole, UpperWeldType, UpperWeldSize, ReferencePoint, NewCS)
         Weld11.AssemblyLocation = eAssembleLocation.eAssemble_P2
         Weld11.ChangeSeamType(eWeldSeam.eWeldSeam_01, UpperWeldType, UpperWeldSurfaceShape, _
         UpperWeldPreparation, UpperWeldSize, _
@@ -335,11 +335,11 @@ Partial Public Class UltraSideRailAntiSag
         CleatSysCS.RotateCSAroundX(PI / 2)
         NewPoint.setFrom(CleatSysCS.Origin)
         NewPoint.TransformBy(SystemCS.Matrix3d.Inverse)
-        Dim StruBoltLocation As New Point3d
+        Dim StrutBoltLocation As New Point3d
         If Not (m_StrutFixingBolts(m_RowCount, m_RailCount) Is Nothing) Then
-            StruBoltLocation.setFrom(m_StrutFixingBolts(m_RowCount, m_RailCount).cs.Origin)
+            StrutBoltLocation.setFrom(m_StrutFixingBolts(m_RowCount, m_RailCount).cs.Origin)
         End If
-        StruBoltLocation.TransformBy(SystemCS.Matrix3d.Inverse)
+        StrutBoltLocation.TransformBy(SystemCS.Matrix3d.Inverse)
         Dim TmpCS As New CS3d
         Dim SRSRole As Role = ConstructionHelpers.ConstructRole("Hole", eClassType.SPR_HOLE, False)
         ' Tubular strut on the last span with a top countersink: the cleat gets one hole at

@@ -1362,13 +1362,13 @@ Partial Public Class UltraSideRailAntiSag
                 ' eaves stiffener.
                 If DBSectionName = "Side_Tubular" Then
                     CreateUltraSideTubularStrut(EaveDistance, m_EavesHangerStrut, True, True)
-                    CreateEavesStifferners(EaveDistance)            'creates the eaves brace stiffner
+                    CreateEavesStiffeners(EaveDistance)            'creates the eaves brace stiffner
                 ElseIf DBSectionName = "Side_SRS" Then
                     CreateUltraSideTubularStrut(EaveDistance, m_EavesHangerStrut, True, False)            'if the side rail cladding is screw fix and side rail smrs is true and side rails hide smrs also true then the eaves hanger will be ingle tubular
-                    CreateEavesStifferners(EaveDistance)            'creates the eaves stiffner if the eaves hangers are created
+                    CreateEavesStiffeners(EaveDistance)            'creates the eaves stiffner if the eaves hangers are created
                 ElseIf DBSectionName = "Side_HDS" Then
                     CreateUltraSideTubularStrut(EaveDistance, m_EavesHangerStrut, True, False)
-                    CreateEavesStifferners(EaveDistance)            'creates the eaves brace stiffner if the eaves hangers are created
+                    CreateEavesStiffeners(EaveDistance)            'creates the eaves brace stiffner if the eaves hangers are created
                 ElseIf DBSectionName = "Side_VR" Then
                     If VerticalRailFixingFace = "Wide" Then          'creates the sidrail wcase w'spliceplate
                         If m_RowSetoutCount(m_RailCount) = 3 AndAlso SideRailVR Then

@@ -143,12 +143,12 @@ SkipIt:
         Dim rPB As New Point3d
         ' The rail thickness offsets the lower cleat off the rail face along Y. It is reused later
         ' for the end shortening and the hole positions.
-        Dim dLVs As Double = SideAntiSagBase2.GetRailThickness(tmpConnectedBeam, ManufacturerName)
+        Dim RailThickness As Double = SideAntiSagBase2.GetRailThickness(tmpConnectedBeam, ManufacturerName)
         rPA.setFrom(rP1)
 
         tmpVector3d.setFrom(tmpCs3d.YAxis)
         tmpVector3d.Normalize()
-        tmpVector3d.Multiply(dLVs)
+        tmpVector3d.Multiply(RailThickness)
         rPA.Add(tmpVector3d)
 
         tmpVector3d.setFrom(tmpCs3d.XAxis)
@@ -293,7 +293,7 @@ SkipIt:
 #Region "Strut End Cleats Creation 2"
         'Start Straps for Eaves and Apex End Braces
         '+Bottom     -Bottom
-        Dim tmpSims As Double
+        Dim tmpCleatWebThickness As Double
         Dim tmpObjectsArray As AstObjectsArr
         ' The notches are cut only when SagBarPositionFac is positive, and only on a cleat whose
         ' rail is dropped. The upper one uses −15 in local Y so that it mirrors the lower one. Its
@@ -304,7 +304,7 @@ SkipIt:
             If IsRailDropped Then
                 tmpCS.setFrom(tmpCs3d)
                 tmpCS.Origin = rP1
-                tmpVector3d.Create(StrutData.Cleat.Offset, dLVs, StrutData.Cleat.Lenght - (RailData.GaugeLine2 / 2) - StrutData.BoltCSRotation)
+                tmpVector3d.Create(StrutData.Cleat.Offset, RailThickness, StrutData.Cleat.Lenght - (RailData.GaugeLine2 / 2) - StrutData.BoltCSRotation)
                 tmpCS.TranslateCS(tmpVector3d)
                 tmpCS.RotateCSAroundY(Math.PI / 2)
                 tmpPoint1.Create(0, 0, 0)
@@ -411,7 +411,7 @@ SkipIt:
         End If
         'End Top Angle for cleat
 
-        tmpSims = tmpLeftStrutEndCleat.getProfType.getGeometricalData(eProfCommonData.AS_WEB_THICKNESS)
+        tmpCleatWebThickness = tmpLeftStrutEndCleat.getProfType.getGeometricalData(eProfCommonData.AS_WEB_THICKNESS)
         ' Without IsWide the strut line sits Cleat.Offset minus the cleat web thickness along X;
         ' offset 50 with web 6 gives 44. Along Z it sits Height − GaugeLine1 − GaugeLine2 / 2 up;
         ' 200 − 40 − 30 gives 130.
@@ -420,7 +420,7 @@ SkipIt:
         If Not IsWide Then
             tmpVector3d.setFrom(tmpCs3d.XAxis)
             tmpVector3d.Normalize()
-            tmpVector3d.Multiply(StrutData.Cleat.Offset - tmpSims)
+            tmpVector3d.Multiply(StrutData.Cleat.Offset - tmpCleatWebThickness)
             tmpPoint1.Add(tmpVector3d)
             tmpPoint2.Add(tmpVector3d)
         End If
@@ -475,9 +475,9 @@ SkipIt:
         tmpVector3d.setFrom(tmpCs3d.YAxis)
         tmpVector3d.Normalize()
         If IsRailDropped Then
-            tmpVector3d.Multiply(dLVs + StrutData.EndGap + StrutData.CSRotation)
+            tmpVector3d.Multiply(RailThickness + StrutData.EndGap + StrutData.CSRotation)
         Else
-            tmpVector3d.Multiply(dLVs + StrutData.EndGap)
+            tmpVector3d.Multiply(RailThickness + StrutData.EndGap)
         End If
         tmpPoint3.setFrom(tmpWStrut.EndPoint)
         tmpPoint3.Add(tmpVector3d)
@@ -759,9 +759,9 @@ SkipIt1:
         tmpVector3d.setFrom(tmpCs3d.YAxis)
         tmpVector3d.Normalize()
         If IsRailDropped Then
-            tmpVector3d.Multiply(dLVs + StrutData.Offset + StrutData.CSRotation)
+            tmpVector3d.Multiply(RailThickness + StrutData.Offset + StrutData.CSRotation)
         Else
-            tmpVector3d.Multiply(dLVs + StrutData.Offset)
+            tmpVector3d.Multiply(RailThickness + StrutData.Offset)
         End If
         tmpPoint3.setFrom(rP1)
         tmpPoint3.Add(tmpVector3d)
