@@ -47,7 +47,7 @@ Partial Public Class UltraSideRailAntiSag
 
         ' If the line misses the eaves beam, the rule is cancelled rather than building parts at
         ' an undefined point.
-        If Not ins_axis.IntersectWithBeam(EavesBeam, ipoint, CType(0, eBodyContext), True, False) Then
+        If Not ins_axis.IntersectWithBeam(EavesBeam, ipoint, eBodyContext.eBodyContext_Undefined, True, False) Then
             Throw New CancelRuleException("No intersection point was found.")
         End If
         insertionPoint.setFrom(ipoint)

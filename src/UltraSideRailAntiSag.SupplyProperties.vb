@@ -293,17 +293,17 @@ Partial Public Class UltraSideRailAntiSag
             .Add("VerticalRailPCRSection", "", ePersistency.Persistent, , , True, True)
             ' This is the only setting in this block with a non-zero default, 1; the other
             ' settings start empty or at 0.
-            .Add("SwapFirstType", CType(1, Integer), ePersistency.Persistent, , , True, True)
+            .Add("SwapFirstType", 1, ePersistency.Persistent, , , True, True)
 
-            .Add("FactoryAssembledVRCleats", CType(0, Integer), ePersistency.Persistent, , , True, True)
-            .Add("SideRailSupportHanger", CType(0, Integer), ePersistency.Persistent, , , True, True)
-            .Add("EavesBraceCleat", CType(0, Integer), ePersistency.Persistent, , , True, True)
-            .Add("CounterSunkBolts", CType(0, Integer), ePersistency.Persistent, , , True, True)
-            .Add("EavesBraceCleatChangeHand", CType(0, Integer), ePersistency.Persistent, , , False, False)
+            .Add("FactoryAssembledVRCleats", 0, ePersistency.Persistent, , , True, True)
+            .Add("SideRailSupportHanger", 0, ePersistency.Persistent, , , True, True)
+            .Add("EavesBraceCleat", 0, ePersistency.Persistent, , , True, True)
+            .Add("CounterSunkBolts", 0, ePersistency.Persistent, , , True, True)
+            .Add("EavesBraceCleatChangeHand", 0, ePersistency.Persistent, , , False, False)
 
             ' The key's spelling is part of the stored data. Changing it here or in any lookup
             ' breaks the link to values already saved under this name.
-            .Add("DiagonalBraceUseDesingRule", CType(0, Integer), ePersistency.Persistent, , , True, True)
+            .Add("DiagonalBraceUseDesingRule", 0, ePersistency.Persistent, , , True, True)
             .Add("DiagonalBraceRailLevels", "", ePersistency.Persistent, , , True, True)
 
             .Add("SideDiagonalBraceTopFixingLeft", "RailCleatStandard", ePersistency.Persistent, ePropertyKind.Enum, , True, True)
@@ -322,8 +322,8 @@ Partial Public Class UltraSideRailAntiSag
 
             ' Both limits start at 0.0 and are registered with the second flag False, unlike most
             ' of the joint settings above.
-            .Add("MinAngleOfDiagonalBrace", CType(0.0, Double), ePersistency.Persistent, , , True, False)
-            .Add("MaxAngleOfDiagonalBrace", CType(0.0, Double), ePersistency.Persistent, , , True, False)
+            .Add("MinAngleOfDiagonalBrace", 0.0, ePersistency.Persistent, , , True, False)
+            .Add("MaxAngleOfDiagonalBrace", 0.0, ePersistency.Persistent, , , True, False)
 
             .Add("LotOrPhase", "", ePersistency.Persistent, , , True, False)
             .Add("IsCSection", False, ePersistency.Persistent, , , False, False)

@@ -277,7 +277,7 @@ Partial Public Class UltraSideRailAntiSag
             ApplicableTorsionNotch.AppendVertices(TorsionalPointArray)
             Dim TopStrutEndBeamMultiContourNotch As BeamMultiContourNotch =
                 TopFlushStrutEndCleat.addBeamMultiContourNotch(NotVisibleRole,
-                                                               CType(0, eBeamEnd), ApplicableTorsionNotch)
+                                                               eBeamEnd.eNone, ApplicableTorsionNotch)
             'Add child to AstObject Array result w/t tagging
             ResultObjects.Add(TopStrutEndBeamMultiContourNotch)
         Else
@@ -461,7 +461,7 @@ Partial Public Class UltraSideRailAntiSag
                 ApplicableTorsionNotch.AppendVertices(TorsionalPointArray)
                 Dim StrutEndBeamMultiContourNotch As BeamMultiContourNotch =
                     BottomFlushStrutEndCleat.addBeamMultiContourNotch(
-                        NotVisibleRole, CType(0, eBeamEnd),
+                        NotVisibleRole, eBeamEnd.eNone,
                         ApplicableTorsionNotch)
                 'Add child to AstObject Array result w/t tagging
                 ResultObjects.Add(StrutEndBeamMultiContourNotch)
