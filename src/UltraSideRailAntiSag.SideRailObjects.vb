@@ -20,7 +20,7 @@ Partial Public Class UltraSideRailAntiSag
         Dim Rail As StraightBeam
         Dim StrutSectionNameKey As String
         Dim IntCladdingNCase As Integer
-        Dim TubularSectionKey As String
+        Dim StrutSecKey As String
         Dim IsBelowMinAngle As Boolean
         Dim IsAboveMaxAngle As Boolean
         Dim SRSStrutData As ColdRolledStrut
@@ -66,7 +66,7 @@ Partial Public Class UltraSideRailAntiSag
         Dim TempCS As CS3d
         Dim VecTor As Vector3d
         Dim TempStrutRot As ColdRolledStrut
-        Dim DBSectionName As String
+        Dim BayStrutKey As String
 
         ' With an eaves hanger the top end is taken from the eaves beam reference axis, and
         ' TopRailHeight stays 0 so no half profile height is added above it.
@@ -388,16 +388,16 @@ Partial Public Class UltraSideRailAntiSag
                 'add the search criteria
                 If SideRailStrutType = "Tubular" Then
                     'selection of strut type as tubular
-                    TubularSectionKey = "Side_Tubular"
+                    StrutSecKey = "Side_Tubular"
                 ElseIf SideRailStrutType = "SRS" Then
                     'selection of strut type as serpent
-                    TubularSectionKey = "Side_SRS"
+                    StrutSecKey = "Side_SRS"
                 ElseIf SideRailStrutType = "HDS" Then
                     'selection of strut type as Hd
-                    TubularSectionKey = "Side_HDS"
+                    StrutSecKey = "Side_HDS"
                 End If
                 'add the searching criteria
-                objStrutDiagonalBraceAndCleat.AddSearchCriteria(3, TubularSectionKey)
+                objStrutDiagonalBraceAndCleat.AddSearchCriteria(3, StrutSecKey)
                 TestResult = objStrutDiagonalBraceAndCleat.Search()
                 'check testresult has got any values
                 If IsNumeric(TestResult) Then
@@ -412,17 +412,17 @@ Partial Public Class UltraSideRailAntiSag
             DBSymbolName = objStrutDiagonalBraceAndCleat.GetAt(6)
             ' Column 9 is the strut kind and column 10 the brace kind. They can differ, which is
             ' why struts and braces branch separately below.
-            TubularSectionKey = objStrutDiagonalBraceAndCleat.GetAt(9)
+            StrutSecKey = objStrutDiagonalBraceAndCleat.GetAt(9)
             BraceSecKey = objStrutDiagonalBraceAndCleat.GetAt(10)
 
-            If TubularSectionKey = "Side_Tubular" Then
+            If StrutSecKey = "Side_Tubular" Then
                 'a tubular strut is kept unless the user selected SRS or HDS
                 If (Not SideRailStrutType = "SRS") AndAlso (Not SideRailStrutType = "HDS") Then
                     Exit Do
                 Else
                     ExcludeSides = True
                 End If
-            ElseIf TubularSectionKey = "Side_SRS" Then
+            ElseIf StrutSecKey = "Side_SRS" Then
                 'check user wants to change the selection to SRS and selection of SRS
                 If SideRailStrutType = "Tubular" Then
                     SideRailStrutType = "SRS"
@@ -438,7 +438,7 @@ Partial Public Class UltraSideRailAntiSag
                 End If
             Else
                 'check user wants to change the selection to HDS selection of HDS
-                If TubularSectionKey = "Side_HDS" Then
+                If StrutSecKey = "Side_HDS" Then
                     If Not SideRailStrutType = "Tubular" AndAlso Not SideRailStrutType = "SRS" Then
                         Exit Do
                     End If
@@ -450,7 +450,7 @@ Partial Public Class UltraSideRailAntiSag
                     End If
                     Exit Do
                     'if no value is been returned from the databse
-                ElseIf TubularSectionKey = "NA" Then
+                ElseIf StrutSecKey = "NA" Then
                     'gives the defualt strternun
                     SideRailStrutType = "HDS"
                     'carry on the lop
@@ -541,7 +541,7 @@ Partial Public Class UltraSideRailAntiSag
 
         ' With tubular or SRS struts, a diagonal brace top fixed to the column is moved to a rail
         ' cleat on each side.
-        If TubularSectionKey = "Side_Tubular" OrElse TubularSectionKey = "Side_SRS" Then          'if the selected strut type is tubular
+        If StrutSecKey = "Side_Tubular" OrElse StrutSecKey = "Side_SRS" Then          'if the selected strut type is tubular
             IsHDSDTB = False
             If SideDiagonalBraceTopFixingLeft = "ColumnFixing" Then          'default it is column fixing
                 SideDiagonalBraceTopFixingLeft = "RailCleatStandard"          'makes it as a rail cleat
@@ -562,7 +562,7 @@ Partial Public Class UltraSideRailAntiSag
         End If
 
         ' HDS struts never get an eaves hanger.
-        If TubularSectionKey = "Side_HDS" Then SideRailSupportHanger = False
+        If StrutSecKey = "Side_HDS" Then SideRailSupportHanger = False
 
 
         'To find the other values including section name which depend on it like class and size, for HDS
@@ -646,7 +646,7 @@ Partial Public Class UltraSideRailAntiSag
             ElseIf SideRailCladdingWt = "To0.12" AndAlso SideRailCladdingFixingType = "ScrewFix" Then
                 If BaySpan <= 6100 Then
                     If RailData.Height <= 200.0# Then
-                        If TubularSectionKey = "Side_Tubular" Then
+                        If StrutSecKey = "Side_Tubular" Then
                             MaxBraceHeightPerDiagonal = 8000
                         Else
                             MaxBraceHeightPerDiagonal = 20000
@@ -658,7 +658,7 @@ Partial Public Class UltraSideRailAntiSag
                     End If
                 ElseIf BaySpan <= 7500 Then
                     If RailData.Height <= 200.0# Then
-                        If TubularSectionKey = "Side_Tubular" Then
+                        If StrutSecKey = "Side_Tubular" Then
                             MaxBraceHeightPerDiagonal = 8000
                         Else
                             MaxBraceHeightPerDiagonal = 15000
@@ -725,7 +725,7 @@ Partial Public Class UltraSideRailAntiSag
 
             ' Tubular or SRS screw fixing with an eaves hanger measures its first group 10000 down
             ' from the top instead of bracing the bottom bay.
-            If TubularSectionKey = "Side_Tubular" OrElse TubularSectionKey = "Side_SRS" Then
+            If StrutSecKey = "Side_Tubular" OrElse StrutSecKey = "Side_SRS" Then
                 If SideRailCladdingFixingType = "ScrewFix" Then
                     If IsEavesBeam AndAlso SideRailSupportHanger Then
                         FirstGroupHeight = 10000
@@ -1022,14 +1022,14 @@ Partial Public Class UltraSideRailAntiSag
                     ' Wide-face vertical rails with three strut lines pass EaveDistance and the
                     ' remainder BaySpan - EaveDistance in place of the neighbouring setting-outs.
                     If NumberOfRows = 3 AndAlso VerticalBraceWCS Then
-                        m_IsDiagonalBrace(m_RailCount, m_RowCount) = CreatePRIRORASideDiagonalBrace(m_DiagonalBrace, EaveDistance, EaveDistance, BaySpan - EaveDistance, TubularSectionKey, False, True, IsBelowMinAngle, IsAboveMaxAngle, False)
+                        m_IsDiagonalBrace(m_RailCount, m_RowCount) = CreatePRIRORASideDiagonalBrace(m_DiagonalBrace, EaveDistance, EaveDistance, BaySpan - EaveDistance, StrutSecKey, False, True, IsBelowMinAngle, IsAboveMaxAngle, False)
                         If IsBelowMinAngle OrElse IsAboveMaxAngle Then
                             ' Clearing SideRailVR turns off the three-line PCR pattern in the
                             ' placement loops below.
                             SideRailVR = False
                         End If
                     Else
-                        m_IsDiagonalBrace(m_RailCount, m_RowCount) = CreatePRIRORASideDiagonalBrace(m_DiagonalBrace, m_SettingOut(m_RowCount), EaveDistance, m_SettingOut(m_RowCount + 1), TubularSectionKey, False, True, IsBelowMinAngle, IsAboveMaxAngle, False)
+                        m_IsDiagonalBrace(m_RailCount, m_RowCount) = CreatePRIRORASideDiagonalBrace(m_DiagonalBrace, m_SettingOut(m_RowCount), EaveDistance, m_SettingOut(m_RowCount + 1), StrutSecKey, False, True, IsBelowMinAngle, IsAboveMaxAngle, False)
                         SideRailVR = False
                     End If
 
@@ -1061,9 +1061,9 @@ Partial Public Class UltraSideRailAntiSag
         ' HDS on standard clip-fixed walls respaces struts so no segment exceeds 2500. A span of
         ' 9000 needs Ceiling(3.6) = 4 parts, so 3 lines at 2250 spacing. With HDS braces but other
         ' struts only braced bays are respaced; with HDS struts every rail is.
-        If TubularSectionKey = "Side_HDS" OrElse BraceSecKey = "Side_HDS" Then
+        If StrutSecKey = "Side_HDS" OrElse BraceSecKey = "Side_HDS" Then
             If SideRailSystemType = "Standard" AndAlso SideRailCladdingFixingType = "ClipFix" Then
-                If Not TubularSectionKey = "Side_HDS" Then
+                If Not StrutSecKey = "Side_HDS" Then
                     For m_RailCount = 0 To NumberOfRails - 1
                         If m_IsDiagonalBrace(m_RailCount, NumberOfRows) Then
                             m_RowSetoutCount(m_RailCount) = Math.Ceiling(BaySpan / 2500) - 1
@@ -1215,43 +1215,43 @@ Partial Public Class UltraSideRailAntiSag
         End If
 
         Dim IsMoreThan3050 As Boolean = False
-        DBSectionName = TubularSectionKey
+        BayStrutKey = StrutSecKey
 
         TempStrutRot = New ColdRolledStrut
         TempStrutRot = m_StrutData
-        ' Header is 1 for the first strut line of each bay and -1 after it; only SRS struts take
+        ' OrientationSign is 1 for the first strut line of each bay and -1 after it; only SRS struts take
         ' it.
-        Dim Header As Integer = 1
+        Dim OrientationSign As Integer = 1
         For m_RailCount = 0 To NumberOfRails - 2
             EaveDistance = 0
             TempStrutRot = m_StrutData
-            DBSectionName = TubularSectionKey
-            Header = 1
+            BayStrutKey = StrutSecKey
+            OrientationSign = 1
             For m_RowCount = 0 To m_RowSetoutCount(m_RailCount) - 1
                 EaveDistance += RowSetOut(m_RailCount, m_RowCount)
-                If DBSectionName = "Side_Tubular" Then
+                If BayStrutKey = "Side_Tubular" Then
                     If m_RailCount = 0 AndAlso m_IsBottomCSK Then
-                        CreateUltraSideSRSStrut(EaveDistance, SRSStrutData, Header, False)
+                        CreateUltraSideSRSStrut(EaveDistance, SRSStrutData, OrientationSign, False)
                     ElseIf m_RailCount = (NumberOfRails - 2) AndAlso m_IsTopCSK Then
-                        CreateUltraSideSRSStrut(EaveDistance, SRSStrutData, Header, False)
+                        CreateUltraSideSRSStrut(EaveDistance, SRSStrutData, OrientationSign, False)
                     Else
                         CreateUltraSideTubularStrut(EaveDistance, TempStrutRot, False, True)
                     End If
-                ElseIf DBSectionName = "Side_SRS" Then
+                ElseIf BayStrutKey = "Side_SRS" Then
                     ' On braced bays, SRS struts stay SRS only with SRS braces; otherwise the HDS
                     ' section from column 6 is used.
                     If m_IsDiagonalBrace(m_RailCount, m_NumberOfRows) Then
                         If BraceSecKey = "Side_SRS" Then
-                            CreateUltraSideSRSStrut(EaveDistance, TempStrutRot, Header, False)
+                            CreateUltraSideSRSStrut(EaveDistance, TempStrutRot, OrientationSign, False)
                         Else
                             CreateUltraSideHDSStrut(EaveDistance, m_DBStrutData)
                         End If
                     Else
-                        CreateUltraSideSRSStrut(EaveDistance, TempStrutRot, Header, False)
+                        CreateUltraSideSRSStrut(EaveDistance, TempStrutRot, OrientationSign, False)
                     End If
-                ElseIf DBSectionName = "Side_HDS" Then
+                ElseIf BayStrutKey = "Side_HDS" Then
                     CreateUltraSideHDSStrut(EaveDistance, TempStrutRot)
-                ElseIf DBSectionName = "Side_VR" Then
+                ElseIf BayStrutKey = "Side_VR" Then
                     ' Any vertical rail spacing over 3050 raises a single warning after all bays
                     ' are placed.
                     If RowSetOut(m_RailCount, m_RowCount) > 3050.0# Then
@@ -1334,7 +1334,7 @@ Partial Public Class UltraSideRailAntiSag
                         End If
                     End If
                 End If
-                Header = -1
+                OrientationSign = -1
             Next m_RowCount
         Next
 
@@ -1357,19 +1357,19 @@ Partial Public Class UltraSideRailAntiSag
             EaveDistance = 0
             For m_RowCount = 0 To m_RowSetoutCount(EavesBraceRailNumber) - 1
                 EaveDistance += RowSetOut(EavesBraceRailNumber, m_RowCount)
-                ' DBSectionName still holds TubularSectionKey from the last bay. Tubular hangers
+                ' BayStrutKey still holds StrutSecKey from the last bay. Tubular hangers
                 ' pass True as the last argument, unlike SRS and HDS, and every hanger gets an
                 ' eaves stiffener.
-                If DBSectionName = "Side_Tubular" Then
+                If BayStrutKey = "Side_Tubular" Then
                     CreateUltraSideTubularStrut(EaveDistance, m_EavesHangerStrut, True, True)
                     CreateEavesStiffeners(EaveDistance)            'creates the eaves brace stiffner
-                ElseIf DBSectionName = "Side_SRS" Then
+                ElseIf BayStrutKey = "Side_SRS" Then
                     CreateUltraSideTubularStrut(EaveDistance, m_EavesHangerStrut, True, False)            'if the side rail cladding is screw fix and side rail smrs is true and side rails hide smrs also true then the eaves hanger will be ingle tubular
                     CreateEavesStiffeners(EaveDistance)            'creates the eaves stiffner if the eaves hangers are created
-                ElseIf DBSectionName = "Side_HDS" Then
+                ElseIf BayStrutKey = "Side_HDS" Then
                     CreateUltraSideTubularStrut(EaveDistance, m_EavesHangerStrut, True, False)
                     CreateEavesStiffeners(EaveDistance)            'creates the eaves brace stiffner if the eaves hangers are created
-                ElseIf DBSectionName = "Side_VR" Then
+                ElseIf BayStrutKey = "Side_VR" Then
                     If VerticalRailFixingFace = "Wide" Then          'creates the sidrail wcase w'spliceplate
                         If m_RowSetoutCount(m_RailCount) = 3 AndAlso SideRailVR Then
                             If ((m_RowCount + 1) Mod 2) = 0 Then
