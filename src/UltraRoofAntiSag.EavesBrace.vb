@@ -837,7 +837,7 @@ Partial Public Class UltraRoofAntiSag
             CSBSStart.TranslateCS(tmpVctr)
             CSBSStart.RotateCSAroundX(Math.PI / 2)
             Dim sRL1 As Role = ConstructRole("Hole", eClassType.Hole, False)
-            Dim holes1 As Hole = CType(CType(Purlins(If(IsRidge, Purlins.Count - 1, 0)), StraightBeam), StraightBeam).CreateHolePattern(sRL1, eHoleType.PseudoCircularHole, ePatternArranger.RectangularArranger, m_StrutData.BoltDiameter + 2, eBeamEnd.NoneEnd, CSBSStart)
+            Dim holes1 As Hole = CType(Purlins(If(IsRidge, Purlins.Count - 1, 0)), StraightBeam).CreateHolePattern(sRL1, eHoleType.PseudoCircularHole, ePatternArranger.RectangularArranger, m_StrutData.BoltDiameter + 2, eBeamEnd.NoneEnd, CSBSStart)
             holes1.SetRectangularArrangerInfo(0, PurlinData.GaugeLine2, 1, 1)
             ResultObjects.Add(holes1)
 

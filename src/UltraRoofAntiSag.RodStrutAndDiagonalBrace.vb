@@ -195,7 +195,7 @@ Partial Public Class UltraRoofAntiSag
                 If IsHotRolledEaves Then
                     ' On hot-rolled eaves, the hole takes its orientation from the beam's mid
                     ' system.
-                    braceCS3d.setFrom(CType(RidgeEavesBeam.getSysCSMid, CS3d))
+                    braceCS3d.setFrom(RidgeEavesBeam.getSysCSMid)
                     braceCS3d.Origin = pntStrutEnd
                     braceCS3d.RotateCSAroundX(Math.PI / 2)
                 Else

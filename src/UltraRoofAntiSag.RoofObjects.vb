@@ -82,8 +82,8 @@ Partial Public Class UltraRoofAntiSag
 
         For v_Count = 0 To Me.NumberOfPurlins - 2
 
-            v_point1 = CType(CType(Me.Purlins.Item(v_Count), StraightBeam).StartPoint, Point3d)
-            v_point2 = CType(CType(Me.Purlins.Item(v_Count + 1), StraightBeam).StartPoint, Point3d)
+            v_point1 = CType(Me.Purlins.Item(v_Count), StraightBeam).StartPoint
+            v_point2 = CType(Me.Purlins.Item(v_Count + 1), StraightBeam).StartPoint
 
 
             v_point1.TransformBy(Me.SystemCS.Matrix3d.Inverse)
@@ -481,7 +481,7 @@ Partial Public Class UltraRoofAntiSag
         For v_Count = 0 To Me.NumberOfLowerEbCleats - 1
             v_TotalImpValues += Me.m_SettingOutLower(v_Count)
             If v_Count < Me.NumberOfLowerEbCleats Then
-                v_CS = CType(CType(Me.LowerEavesBraceCleats.Item(v_Count), StraightBeam).getSysCSMid, CS3d)
+                v_CS = CType(Me.LowerEavesBraceCleats.Item(v_Count), StraightBeam).getSysCSMid
                 v_point2.setFrom(v_CS.Origin)
                 v_point2.TransformBy(Me.SystemCS.Matrix3d.Inverse)
 
@@ -502,7 +502,7 @@ Partial Public Class UltraRoofAntiSag
         For v_Count = 0 To Me.NumberOfUpperEbCleats - 1
             v_TotalImpValues += Me.m_SettingOutUpper(v_Count)
             If v_Count < Me.NumberOfUpperEbCleats Then
-                v_CS = CType(CType(Me.UpperEavesBraceCleats.Item(v_Count), StraightBeam).getSysCSMid, CS3d)
+                v_CS = CType(Me.UpperEavesBraceCleats.Item(v_Count), StraightBeam).getSysCSMid
                 v_point2.setFrom(v_CS.Origin)
                 v_point2.TransformBy(Me.SystemCS.Matrix3d.Inverse)
 

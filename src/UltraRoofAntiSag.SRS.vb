@@ -290,7 +290,7 @@ Partial Public Class UltraRoofAntiSag
 
         'Bolts between purlin and cleat
         Dim bolts As AstSTEELAUTOMATIONLib.Bolt
-        Dim numBolts As Integer = CInt(StrutData.NumberOfBolts_Y)
+        Dim numBolts As Integer = StrutData.NumberOfBolts_Y
 
         'Rotate CS to prepare for creating hole
         NewCleatCS.setFrom(SRSCS)
@@ -366,7 +366,7 @@ Partial Public Class UltraRoofAntiSag
         NewCleatCS.Origin = EndPoint
         NewCleatCS.RotateCSAroundX(Math.PI / 2.0#)
         ' Reset because the bottom end may have reduced numBolts to 1.
-        numBolts = CInt(StrutData.NumberOfBolts_Y)
+        numBolts = StrutData.NumberOfBolts_Y
 
         If m_MainStrutType = "ROOF_PURLINTIE" Then
             ' The upper end drops to one bolt only when a brace exists here, this is not the last
