@@ -79,11 +79,11 @@ Partial Public Class UltraRoofAntiSag
         TempCS.setFrom(Csu)
         TempCS.RotateCSAroundY(PI / 2)
         TempCS.RotateCSAroundX(-PI / 2)
-        m_StrutEndCleatRole = ConstructRole(SRSEndCleatModelRoleName & "#8" & m_PurlinCount & m_RowCount, CType(203, eClassType), False)
+        m_StrutEndCleatRole = ConstructRole(SRSEndCleatModelRoleName & "#8" & m_PurlinCount & m_RowCount, eClassType.BEAM, False)
         EnableBeamAttributes(m_StrutEndCleatRole)
         Dim TempSRS As StraightBeam
         TempSRS = ThisJoint.CreateStraightBeam(StrutData.Cleat.ClassName, StrutData.Cleat.SectionName, m_StrutEndCleatRole, TempStPoint1, TempStPoint2, TempCS)
-        TempSRS.SetBeamRefAxis(6)
+        TempSRS.SetBeamRefAxis(eProfRefAxis.AS_RA_right)
         TempSRS.Material = SRSEndCleatEndCleatMaterial
         TempSRS.Coating = SRSEndCleatCoating
         TempSRS.Denotation = SRSEndCleatName
@@ -102,14 +102,14 @@ Partial Public Class UltraRoofAntiSag
         TempStPoint2.orthoProject(stPlane)
         TempCS.setFrom(Csu)
         ' The extra m_RowCount keeps this role name different from the upper cleat's.
-        m_StrutEndCleatRole = ConstructRole(SRSEndCleatModelRoleName & "#8" & m_PurlinCount & m_RowCount & m_RowCount, CType(203, eClassType), False)
+        m_StrutEndCleatRole = ConstructRole(SRSEndCleatModelRoleName & "#8" & m_PurlinCount & m_RowCount & m_RowCount, eClassType.BEAM, False)
         EnableBeamAttributes(m_StrutEndCleatRole)
         TempCS.RotateCSAroundZ(-PI / 2)
         Dim TempSTL As StraightBeam
         ' Start and end are swapped relative to the upper cleat, together with the different CS
         ' rotation.
         TempSTL = ThisJoint.CreateStraightBeam(StrutData.Cleat.ClassName, StrutData.Cleat.SectionName, m_StrutEndCleatRole, TempStPoint2, TempStPoint1, TempCS)
-        TempSTL.SetBeamRefAxis(6)
+        TempSTL.SetBeamRefAxis(eProfRefAxis.AS_RA_right)
         TempSTL.Material = SRSEndCleatEndCleatMaterial
         TempSTL.Coating = SRSEndCleatCoating
         TempSTL.Denotation = SRSEndCleatName
@@ -141,7 +141,7 @@ Partial Public Class UltraRoofAntiSag
         'Construct the Strut
         TempCS.setFrom(Csu)
         TempCS.RotateCSAroundZ(PI / 2)
-        m_StrutRole = ConstructRole(SRSModelRoleName & "#31" & m_PurlinCount & m_RowCount, CType(203, eClassType), False)
+        m_StrutRole = ConstructRole(SRSModelRoleName & "#31" & m_PurlinCount & m_RowCount, eClassType.BEAM, False)
         EnableBeamAttributes(m_StrutRole)
         Dim stStartBeamShortening As BeamShortening
         Dim stEndBeamSHortening As BeamShortening
@@ -295,7 +295,7 @@ Partial Public Class UltraRoofAntiSag
         ' TempCS is rotated once here, and the lower hole patterns change only the origin, so they
         ' keep this orientation.
         TempCS.RotateCSAroundY(PI / 2)
-        TempHoleRole = ConstructRole("Hole", CType(1001, eClassType), False)
+        TempHoleRole = ConstructRole("Hole", eClassType.HOLE, False)
         TempCompHole = TempSTR.CreateHolePattern(TempHoleRole, eHoleType.eCIRCULAR, ePatternArranger.eRECTANGULAR, StrutData.BoltDiameter + 2, eBeamEnd.eSTARTBeam, TempCS)
         ' All four patterns use the same arranger values, so change them together.
         TempCompHole.SetRectangularArrangerInfo(StrutData.Cleat.Rotation, 0, 2, 1)

@@ -245,13 +245,13 @@ Partial Public Class UltraRoofAntiSag
 
             ' Each role name is the configured model role name plus a fixed suffix. The rod, strut
             ' and bolt roles are all set before CreateUltraRoofObjects runs.
-            m_ThreadedRodRole = ConstructionHelpers.ConstructRole(ThreadedRodModelRoleName & "#3", CType(203, eClassType), False)
+            m_ThreadedRodRole = ConstructionHelpers.ConstructRole(ThreadedRodModelRoleName & "#3", eClassType.BEAM, False)
             Call RoofAntiSagBase1.EnableBeamAttributes(m_ThreadedRodRole)
 
-            m_TubularStrutRole = ConstructionHelpers.ConstructRole(TubularStrutModelRoleName & "#4", CType(203, eClassType), False)
+            m_TubularStrutRole = ConstructionHelpers.ConstructRole(TubularStrutModelRoleName & "#4", eClassType.BEAM, False)
             Call RoofAntiSagBase1.EnableBeamAttributes(m_TubularStrutRole)
 
-            m_TSBoltsRole = ConstructionHelpers.ConstructRole(BoltRoleName & "#1", CType(406, eClassType), False)
+            m_TSBoltsRole = ConstructionHelpers.ConstructRole(BoltRoleName & "#1", eClassType.MinorBolt, False)
             Call RoofAntiSagBase1.EnableBoltAttributes(m_TSBoltsRole)
 
             ' ReDim without Preserve drops whatever an earlier run stored, so every rebuild starts

@@ -205,7 +205,7 @@ Partial Public Class UltraRoofAntiSag
         m_SagBarRole = ConstructRole(PurlinTieModelRoleName & "#42" & m_PurlinCount & m_RowCount, eClassType.SAG_BAR_CLASS, False)
         EnableBeamAttributes(m_SagBarRole)
         BlondeTie = ThisJoint.CreateStraightBeam(StrutData.ClassName, StrutData.SectionName, m_SagBarRole, PurlinTieFrontPnt1, PurlinTieFrontPnt2, PurlinTieCS)
-        BlondeTie.SetBeamRefAxis(2 + 1)
+        BlondeTie.SetBeamRefAxis(eProfRefAxis.RRightBottom)
         BlondeTie.BeamOffsetX = StrutData.Offset * -1
 
         BlondeTie.Material = PurlinTieMaterial
