@@ -31,7 +31,7 @@ Partial Public Class UltraRoofAntiSag
 
         Dim v_Distance As Double
         Dim v_Count, v_Count1 As Int32
-        Dim v_DiagonalBraceName As String = ""
+        Dim v_DiagonalBraceLevels As String = ""
         Dim v_MidY As Double = 0
 
 
@@ -193,9 +193,9 @@ Partial Public Class UltraRoofAntiSag
             If v_Distance >= v_DiagonalBraceAllowance Then
 
                 Dim v_String As String = ""
-                Dim v_LastPurlinIndex As Int32 = 0
+                Dim v_FirstLevel As Int32 = 0
 
-                Dim v_LastPurlinInsertPoint As Int32 = Me.NumberOfPurlins - 1
+                Dim v_LastLevel As Int32 = Me.NumberOfPurlins - 1
 
                 Dim v_DiagonalBracePurlinLevelsArray As String() = Nothing
 
@@ -230,43 +230,43 @@ Partial Public Class UltraRoofAntiSag
 
                     If v_DiagonalBracePurlinLevelsArray IsNot Nothing AndAlso v_DiagonalBracePurlinLevelsArray.Length > 0 Then
                         If IsNumeric(v_DiagonalBracePurlinLevelsArray(0)) Then
-                            v_LastPurlinIndex = CInt(v_DiagonalBracePurlinLevelsArray(0))
+                            v_FirstLevel = CInt(v_DiagonalBracePurlinLevelsArray(0))
                         End If
                         If IsNumeric(v_DiagonalBracePurlinLevelsArray(v_DiagonalBracePurlinLevelsArray.GetUpperBound(0))) Then
-                            v_LastPurlinInsertPoint = CInt(v_DiagonalBracePurlinLevelsArray(v_DiagonalBracePurlinLevelsArray.GetUpperBound(0)))
+                            v_LastLevel = CInt(v_DiagonalBracePurlinLevelsArray(v_DiagonalBracePurlinLevelsArray.GetUpperBound(0)))
                         End If
                     End If
 
-                    Dim v_StartLevel As Int32
-                    Dim v_EndLevel As Int32
-                    Dim v_DiffNext As Int32
+                    Dim v_BaysAboveLastLevel As Int32
+                    Dim v_BaysBelowFirstLevel As Int32
+                    Dim v_ShiftedLevel As Int32
                     Dim v_ReductionAmount As Int32
 
                     ' Bays left between the last level and the ridge bay NumberOfPurlins-1.
-                    v_StartLevel = Me.NumberOfPurlins - 1 - v_LastPurlinInsertPoint
-                    If v_StartLevel < 0 Then
-                        v_StartLevel = 0
+                    v_BaysAboveLastLevel = Me.NumberOfPurlins - 1 - v_LastLevel
+                    If v_BaysAboveLastLevel < 0 Then
+                        v_BaysAboveLastLevel = 0
                     End If
 
                     ' Bays left below the first level.
-                    v_EndLevel = (v_LastPurlinIndex - 1)
-                    If v_EndLevel < 0 Then
-                        v_EndLevel = 0
+                    v_BaysBelowFirstLevel = (v_FirstLevel - 1)
+                    If v_BaysBelowFirstLevel < 0 Then
+                        v_BaysBelowFirstLevel = 0
                     End If
 
                     ' Shift every level by half the difference so the spare bays are shared
                     ' between the eaves end and the ridge end. The Int32 assignment rounds half to
                     ' even, so -0.5 becomes 0 and 2.5 becomes 2. Example: levels 6,12 on 13
-                    ' purlins give start 0 and end 5, so the reduction is 2 and the levels become
-                    ' 4,10.
-                    v_ReductionAmount = v_EndLevel - v_StartLevel
+                    ' purlins leave 0 bays above the last level and 5 below the first, so the
+                    ' reduction is 2 and the levels become 4,10.
+                    v_ReductionAmount = v_BaysBelowFirstLevel - v_BaysAboveLastLevel
                     v_ReductionAmount = v_ReductionAmount / 2
 
                     v_String = ""
                     If v_DiagonalBracePurlinLevelsArray IsNot Nothing Then
                         For v_Count = v_DiagonalBracePurlinLevelsArray.GetLowerBound(0) To v_DiagonalBracePurlinLevelsArray.GetUpperBound(0)
-                            v_DiffNext = CInt(v_DiagonalBracePurlinLevelsArray(v_Count) - v_ReductionAmount)
-                            v_String &= v_DiffNext.ToString & ","
+                            v_ShiftedLevel = CInt(v_DiagonalBracePurlinLevelsArray(v_Count) - v_ReductionAmount)
+                            v_String &= v_ShiftedLevel.ToString & ","
                         Next
                     End If
 
@@ -349,45 +349,45 @@ Partial Public Class UltraRoofAntiSag
 
                     If v_DiagonalBracePurlinLevelsArray IsNot Nothing AndAlso v_DiagonalBracePurlinLevelsArray.Length > 0 Then
                         If IsNumeric(v_DiagonalBracePurlinLevelsArray(0)) Then
-                            v_LastPurlinIndex = CInt(v_DiagonalBracePurlinLevelsArray(0))
+                            v_FirstLevel = CInt(v_DiagonalBracePurlinLevelsArray(0))
                         End If
                         If IsNumeric(v_DiagonalBracePurlinLevelsArray(v_DiagonalBracePurlinLevelsArray.GetUpperBound(0))) Then
-                            v_LastPurlinInsertPoint = CInt(v_DiagonalBracePurlinLevelsArray(v_DiagonalBracePurlinLevelsArray.GetUpperBound(0)))
+                            v_LastLevel = CInt(v_DiagonalBracePurlinLevelsArray(v_DiagonalBracePurlinLevelsArray.GetUpperBound(0)))
                         End If
                     End If
 
-                    Dim v_StartLevel As Int32
-                    Dim v_EndLevel As Int32
-                    Dim v_DiffNext As Int32
+                    Dim v_BaysAboveLastLevel As Int32
+                    Dim v_BaysBelowFirstLevel As Int32
+                    Dim v_ShiftedLevel As Int32
                     Dim v_ReductionAmount As Int32
 
-                    v_StartLevel = Me.NumberOfPurlins - 1 - v_LastPurlinInsertPoint
-                    If v_StartLevel < 0 Then
-                        v_StartLevel = 0
+                    v_BaysAboveLastLevel = Me.NumberOfPurlins - 1 - v_LastLevel
+                    If v_BaysAboveLastLevel < 0 Then
+                        v_BaysAboveLastLevel = 0
                     End If
 
-                    v_EndLevel = (v_LastPurlinIndex - 1)
-                    If v_EndLevel < 0 Then
-                        v_EndLevel = 0
+                    v_BaysBelowFirstLevel = (v_FirstLevel - 1)
+                    If v_BaysBelowFirstLevel < 0 Then
+                        v_BaysBelowFirstLevel = 0
                     End If
 
-                    v_ReductionAmount = v_EndLevel - v_StartLevel
+                    v_ReductionAmount = v_BaysBelowFirstLevel - v_BaysAboveLastLevel
                     v_ReductionAmount = v_ReductionAmount / 2
 
                     v_String = ""
                     If v_DiagonalBracePurlinLevelsArray IsNot Nothing Then
                         For v_Count = v_DiagonalBracePurlinLevelsArray.GetLowerBound(0) To v_DiagonalBracePurlinLevelsArray.GetUpperBound(0)
-                            v_DiffNext = CInt(v_DiagonalBracePurlinLevelsArray(v_Count) - v_ReductionAmount)
-                            v_String &= v_DiffNext.ToString & ","
+                            v_ShiftedLevel = CInt(v_DiagonalBracePurlinLevelsArray(v_Count) - v_ReductionAmount)
+                            v_String &= v_ShiftedLevel.ToString & ","
                         Next
                     End If
 
                 End If
 
-                ' v_DiagonalBraceName is still empty here, so this stores whichever branch string
+                ' v_DiagonalBraceLevels is still empty here, so this stores whichever branch string
                 ' was built last.
-                v_DiagonalBraceName &= v_String
-                Me.DiagonalBracePurlinLevels = v_DiagonalBraceName
+                v_DiagonalBraceLevels &= v_String
+                Me.DiagonalBracePurlinLevels = v_DiagonalBraceLevels
 
             Else
                 ' Short run: no intermediate levels, only the eaves bay and/or the ridge bay,
@@ -564,14 +564,14 @@ Partial Public Class UltraRoofAntiSag
         ' Snapshot the user's setting-outs before the design tables overwrite them. They are
         ' restored below when the roof or eaves system is not Standard, or when the roof is a
         ' cantilever.
-        Dim SettingOutUpper1, SettingOutUpper2, SettingOutUpper3, SettingOutUpper4, SettingOutUpper5 As Double
+        Dim v_EavesBraceSettingOut1, v_EavesBraceSettingOut2, v_EavesBraceSettingOut3, v_EavesBraceSettingOut4, v_EavesBraceSettingOut5 As Double
         Dim v_SettingOut1, v_SettingOut2, v_SettingOut3, v_SettingOut4, v_SettingOut5 As Double
 
-        SettingOutUpper1 = Me.EavesBraceSettingOut1
-        SettingOutUpper2 = Me.EavesBraceSettingOut2
-        SettingOutUpper3 = Me.EavesBraceSettingOut3
-        SettingOutUpper4 = Me.EavesBraceSettingOut4
-        SettingOutUpper5 = Me.EavesBraceSettingOut5
+        v_EavesBraceSettingOut1 = Me.EavesBraceSettingOut1
+        v_EavesBraceSettingOut2 = Me.EavesBraceSettingOut2
+        v_EavesBraceSettingOut3 = Me.EavesBraceSettingOut3
+        v_EavesBraceSettingOut4 = Me.EavesBraceSettingOut4
+        v_EavesBraceSettingOut5 = Me.EavesBraceSettingOut5
 
         v_SettingOut1 = Me.SettingOut1
         v_SettingOut2 = Me.SettingOut2
@@ -1334,11 +1334,11 @@ Partial Public Class UltraRoofAntiSag
         ' Lower cleats or a non-Standard eaves brace system restore the user's eaves brace spacing
         ' over the table values.
         If Me.NumberOfLowerEbCleats > 0 OrElse Me.EavesBraceSystemType <> "Standard" Then
-            Me.EavesBraceSettingOut1 = SettingOutUpper1
-            Me.EavesBraceSettingOut2 = SettingOutUpper2
-            Me.EavesBraceSettingOut3 = SettingOutUpper3
-            Me.EavesBraceSettingOut4 = SettingOutUpper4
-            Me.EavesBraceSettingOut5 = SettingOutUpper5
+            Me.EavesBraceSettingOut1 = v_EavesBraceSettingOut1
+            Me.EavesBraceSettingOut2 = v_EavesBraceSettingOut2
+            Me.EavesBraceSettingOut3 = v_EavesBraceSettingOut3
+            Me.EavesBraceSettingOut4 = v_EavesBraceSettingOut4
+            Me.EavesBraceSettingOut5 = v_EavesBraceSettingOut5
 
         End If
 
@@ -1523,11 +1523,11 @@ Partial Public Class UltraRoofAntiSag
             Me.m_NumberOfFirstRows = 0
         End If
 
-        Dim v_MainStrutDataSec01 As String
+        Dim v_AdjacentStrutType As String
         If Me.SagbarTypeAdjacentToSRS = "Tubularstrut" Then
-            v_MainStrutDataSec01 = "ROOF_TUBULAR"
+            v_AdjacentStrutType = "ROOF_TUBULAR"
         Else
-            v_MainStrutDataSec01 = "ROOF_THREADED"
+            v_AdjacentStrutType = "ROOF_THREADED"
 
         End If
 
@@ -1567,7 +1567,7 @@ Partial Public Class UltraRoofAntiSag
         v_Table.SetCurrent("AstorRules.UK_SPT_CR_Accessories_Stds")
 
         v_Table.AddSearchCriteria(1, Me.PurlinData.StandardKEY)
-        v_Table.AddSearchCriteria(2, v_MainStrutDataSec01)
+        v_Table.AddSearchCriteria(2, v_AdjacentStrutType)
 
         v_Table.Search()
 
@@ -1624,14 +1624,14 @@ Partial Public Class UltraRoofAntiSag
         Me.m_DiagonalBrace.DoubleSectionName = v_TableSections.GetAt(1)
         Me.m_DiagonalBrace.DoubleClassName = v_TableSections.GetAt(2)
 
-        Dim v_Temp As String
-        v_Temp = Me.m_MainStrutType
+        Dim v_StrutType As String
+        v_StrutType = Me.m_MainStrutType
 
         ' No main rows at all: one notional mid-span row is used. Under NoAntiSag, struts go only
         ' into braced bays.
         If Me.NumberOfRows = 0 Then
             Me.NumberOfRows = 1
-            v_Temp = "NoAntiSag"
+            v_StrutType = "NoAntiSag"
 
             Me.m_SettingOut(0) = Me.RoofBaySpan / 2
             Me.m_SettingOut(1) = Me.RoofBaySpan / 2
@@ -1651,8 +1651,8 @@ Partial Public Class UltraRoofAntiSag
         ReDim m_IsDiagonalBrace(Me.NumberOfPurlins - 1, Me.NumberOfRows + 1)
 
         Dim v_PurlinLevelsArray As String() = Nothing
-        v_DiagonalBraceName = Me.DiagonalBracePurlinLevels
-        v_PurlinLevelsArray = v_DiagonalBraceName.Split(",")
+        v_DiagonalBraceLevels = Me.DiagonalBracePurlinLevels
+        v_PurlinLevelsArray = v_DiagonalBraceLevels.Split(",")
 
         For Me.m_PurlinCount = 0 To Me.NumberOfPurlins - 2
 
@@ -1673,13 +1673,13 @@ Partial Public Class UltraRoofAntiSag
         Dim v_CheckConditionForNextPurlin As Boolean = False
         Dim v_CheckConditionForPreviousPurlin As Boolean = False
         Dim v_CheckConditionForCurrentPurlin As Boolean = False
-        Dim v_CounterIncrement As Int32 = 0
+        Dim v_FirstBay As Int32 = 0
 
         ' The first-row pass covers only bay 0, with its own gaps and strut data.
-        ' v_CounterIncrement makes the main loops skip bay 0.
+        ' v_FirstBay makes the main loops skip bay 0.
         If Me.m_IsFirstRowDifferent = True Then
 
-            v_CounterIncrement = 1
+            v_FirstBay = 1
 
             Me.m_PurlinCount = 0
             v_MidY = 0
@@ -1694,7 +1694,7 @@ Partial Public Class UltraRoofAntiSag
             Next Me.m_RowCount
         End If
 
-        For Me.m_PurlinCount = v_CounterIncrement To Me.NumberOfPurlins - 2
+        For Me.m_PurlinCount = v_FirstBay To Me.NumberOfPurlins - 2
             v_MidY = 0
             v_CheckConditionForCurrentPurlin = m_IsDiagonalBrace(Me.m_PurlinCount, Me.NumberOfRows)
             v_CheckConditionForPreviousPurlin = False
@@ -1718,7 +1718,7 @@ Partial Public Class UltraRoofAntiSag
                 ' Purlin-tie layout: a braced bay gets an SRS, and a bay next to a braced bay gets
                 ' a rod strut. When there is an under-purlin eaves brace, bay 0 also gets a rod
                 ' strut. All other bays get a plain purlin tie.
-                If v_Temp = "ROOF_PURLINTIE" Then
+                If v_StrutType = "ROOF_PURLINTIE" Then
                     If v_CheckConditionForCurrentPurlin = True Then
                         CreateUltraSRS(v_MidY, Me.m_DBStrutData, v_CheckConditionForCurrentPurlin, v_CheckConditionForPreviousPurlin, v_CheckConditionForNextPurlin)
                     Else
@@ -1726,16 +1726,16 @@ Partial Public Class UltraRoofAntiSag
                         ' Next to a braced bay, bay 1 gets the rod strut only when m_IsSRSOffset
                         ' is False for this row.
                         If (v_CheckConditionForNextPurlin = True OrElse v_CheckConditionForPreviousPurlin = True) AndAlso (m_IsSRSOffset(m_RowCount) = False OrElse Me.m_PurlinCount <> 1) Then
-                            CreateUltraRodStrut(v_MidY, Me.m_AdjDbStrutData, v_MainStrutDataSec01, False)
+                            CreateUltraRodStrut(v_MidY, Me.m_AdjDbStrutData, v_AdjacentStrutType, False)
 
                         ElseIf Me.m_PurlinCount = 0 AndAlso IsEavesBeam = True AndAlso EavesBraceType = "UnderPurlin" Then
-                            CreateUltraRodStrut(v_MidY, Me.m_AdjDbStrutData, v_MainStrutDataSec01, False)
+                            CreateUltraRodStrut(v_MidY, Me.m_AdjDbStrutData, v_AdjacentStrutType, False)
                         Else
                             CreateUltraPurlinTie(v_MidY, Me.m_StrutData)
                         End If
                     End If
 
-                ElseIf v_Temp = "ROOF_SRS" Then
+                ElseIf v_StrutType = "ROOF_SRS" Then
 
                     ' Steep tiled roofs without a steel deck use the heavy strut in braced bays.
                     If Me.CladdingType = "TiledNoSteelDeck" AndAlso Me.RoofSlope > 30 Then
@@ -1750,10 +1750,10 @@ Partial Public Class UltraRoofAntiSag
                         CreateUltraSRS(v_MidY, Me.m_StrutData, False, False, False)
                     End If
 
-                ElseIf v_Temp = "ROOF_HDSRS" Then
+                ElseIf v_StrutType = "ROOF_HDSRS" Then
 
                     CreateUltraRoofHDSStrut(v_MidY, Me.m_StrutData)
-                ElseIf v_Temp = "NoAntiSag" Then
+                ElseIf v_StrutType = "NoAntiSag" Then
                     If v_CheckConditionForCurrentPurlin Then
                         CreateUltraSRS(v_MidY, Me.m_DBStrutData, v_CheckConditionForCurrentPurlin, v_CheckConditionForPreviousPurlin, v_CheckConditionForNextPurlin)
                     End If
@@ -1804,7 +1804,7 @@ Partial Public Class UltraRoofAntiSag
             v_MidY = 0
         End If
 
-        For Me.m_PurlinCount = v_CounterIncrement To Me.NumberOfPurlins - 2
+        For Me.m_PurlinCount = v_FirstBay To Me.NumberOfPurlins - 2
 
             v_IsDiagonalBraceApplied = False
             v_IsRowAvailable = False
@@ -1840,25 +1840,25 @@ Partial Public Class UltraRoofAntiSag
         v_IsDiagonalBraceApplied = False
 
 
-        Dim v_EavesBraceLenght As String
+        Dim v_EavesBraceKey As String
 
-        v_EavesBraceLenght = Me.EavesBraceType
+        v_EavesBraceKey = Me.EavesBraceType
         ' Cold-rolled eaves beam: the brace key gets _2 for heavy-duty SRS and _1 otherwise. A
         ' non-Standard type uses DroppedEavesTie and passes True as the fourth argument.
         If Me.IsEavesBeam = True AndAlso Me.IsBottomEavesHotRolled = False Then
 
             If Me.EavesBraceType = "Standard" Then
                 If Me.m_MainStrutType = "ROOF_HDSRS" Then
-                    v_EavesBraceLenght &= "_2"
+                    v_EavesBraceKey &= "_2"
                 Else
-                    v_EavesBraceLenght &= "_1"
+                    v_EavesBraceKey &= "_1"
                 End If
             Else
-                v_EavesBraceLenght = "DroppedEavesTie"
+                v_EavesBraceKey = "DroppedEavesTie"
                 v_IsDiagonalBraceApplied = True
             End If
 
-            GetEavesBraceData(m_EavesBrace, v_EavesBraceLenght)
+            GetEavesBraceData(m_EavesBrace, v_EavesBraceKey)
 
             For Me.m_RowCount = 0 To v_EavesBraceSettingOutsCount - 1
 
@@ -1872,22 +1872,22 @@ Partial Public Class UltraRoofAntiSag
 
         v_MidY = 0
 
-        v_EavesBraceLenght = Me.EavesBraceType
+        v_EavesBraceKey = Me.EavesBraceType
         ' Hot-rolled bottom eaves: the same key rule applies, with True passed as the fifth
         ' argument instead.
         If Me.IsBottomEavesHotRolled = True Then
             If Me.EavesBraceType = "Standard" Then
                 If Me.m_MainStrutType = "ROOF_HDSRS" Then
-                    v_EavesBraceLenght &= "_2"
+                    v_EavesBraceKey &= "_2"
                 Else
-                    v_EavesBraceLenght &= "_1"
+                    v_EavesBraceKey &= "_1"
                 End If
             Else
-                v_EavesBraceLenght = "DroppedEavesTie"
+                v_EavesBraceKey = "DroppedEavesTie"
 
             End If
 
-            GetEavesBraceData(m_EavesBrace, v_EavesBraceLenght)
+            GetEavesBraceData(m_EavesBrace, v_EavesBraceKey)
 
             For Me.m_RowCount = 0 To v_EavesBraceSettingOutsCount - 1
 
@@ -1900,19 +1900,19 @@ Partial Public Class UltraRoofAntiSag
 
         v_MidY = 0
 
-        v_EavesBraceLenght = Me.EavesBraceTopType
+        v_EavesBraceKey = Me.EavesBraceTopType
         If Me.IsRidgeEavesBeam = True Then
 
             ' A standard or cold-rolled ridge gets eaves braces at the upper gaps. A hot-rolled
             ' ridge of any other type gets threaded rod struts instead.
             If Me.EavesBraceTopType = "Standard" OrElse Not Me.IsRidgeHotRolled Then
                 If Me.m_MainStrutType = "ROOF_HDSRS" Then
-                    v_EavesBraceLenght &= "_2"
+                    v_EavesBraceKey &= "_2"
                 Else
-                    v_EavesBraceLenght &= "_1"
+                    v_EavesBraceKey &= "_1"
                 End If
 
-                GetEavesBraceData(m_RidgeEaves, v_EavesBraceLenght)
+                GetEavesBraceData(m_RidgeEaves, v_EavesBraceKey)
 
                 For Me.m_RowCount = 0 To v_SettingOutUpperCounter - 1
 
@@ -1923,12 +1923,12 @@ Partial Public Class UltraRoofAntiSag
                 Next Me.m_RowCount
             Else
 
-                v_MainStrutDataSec01 = "ROOF_THREADED"
+                v_AdjacentStrutType = "ROOF_THREADED"
 
                 v_Table.SetCurrent("AstorRules.UK_SPT_CR_Accessories_Stds")
 
                 v_Table.AddSearchCriteria(1, Me.PurlinData.StandardKEY)
-                v_Table.AddSearchCriteria(2, v_MainStrutDataSec01)
+                v_Table.AddSearchCriteria(2, v_AdjacentStrutType)
 
                 v_Table.Search()
 
@@ -1944,7 +1944,7 @@ Partial Public Class UltraRoofAntiSag
 
                     v_MidY = v_MidY + Me.m_SettingOutUpper(Me.m_RowCount)
 
-                    CreateUltraRodStrut(v_MidY, Me.m_AdjDbStrutData, v_MainStrutDataSec01, True)
+                    CreateUltraRodStrut(v_MidY, Me.m_AdjDbStrutData, v_AdjacentStrutType, True)
 
                 Next Me.m_RowCount
 
@@ -1955,14 +1955,14 @@ Partial Public Class UltraRoofAntiSag
 
         ' Rebuild the level list from the bay flags. The result is ascending, 1-based and
         ' comma-terminated, and it holds only bays 1 to NumberOfPurlins-1.
-        v_DiagonalBraceName = ""
+        v_DiagonalBraceLevels = ""
         For Me.m_PurlinCount = 0 To Me.NumberOfPurlins - 2
             If m_IsDiagonalBrace(Me.m_PurlinCount, Me.NumberOfRows) Then
-                v_DiagonalBraceName &= (Me.m_PurlinCount + 1).ToString() & ","
+                v_DiagonalBraceLevels &= (Me.m_PurlinCount + 1).ToString() & ","
             End If
         Next
 
-        Me.DiagonalBracePurlinLevels = v_DiagonalBraceName
+        Me.DiagonalBracePurlinLevels = v_DiagonalBraceLevels
 
     End Sub
 
