@@ -68,16 +68,16 @@ Partial Public Class UltraRoofAntiSag
         l_count = 0
 
         Dim child As IAstObject
-        Dim clatbolt As Bolt
+        Dim cleatBolt As Bolt
         Dim bcs As New DSCGEOMCOMLib.CS3d
         For l_count = 0 To cleatchilds.Count - 1
             child = cleatchilds(l_count)
             ' The first match in connected-object order wins, so with several web bolts the result
             ' depends on that order.
             If child.IsKindOf(eClassType.BOLT_CLASS) OrElse child.IsKindOf(eClassType.BOLTGROUP_CLASS) OrElse child.IsKindOf(eClassType.HOLE_CLASS) Then
-                clatbolt = child
-                If clatbolt.cs.ZAxis.IsParallelWith(EAxisBeamCS.YAxis) Then
-                    CleatWebBolt = clatbolt
+                cleatBolt = child
+                If cleatBolt.cs.ZAxis.IsParallelWith(EAxisBeamCS.YAxis) Then
+                    CleatWebBolt = cleatBolt
 
                     Return CleatWebBolt
                 End If
@@ -111,19 +111,19 @@ Partial Public Class UltraRoofAntiSag
         l_count = 0
 
         Dim child As IAstObject
-        Dim clatbolt As Bolt
+        Dim cleatBolt As Bolt
 
         Dim bcs As New DSCGEOMCOMLib.CS3d
 
         For l_count = 0 To cleatchilds.Count - 1
             child = cleatchilds(l_count)
             If child.IsKindOf(eClassType.BOLT_CLASS) OrElse child.IsKindOf(eClassType.BOLTGROUP_CLASS) OrElse child.IsKindOf(eClassType.HOLE_CLASS) Then
-                clatbolt = child
+                cleatBolt = child
 
-                bcs.setFrom(clatbolt.cs)
+                bcs.setFrom(cleatBolt.cs)
 
                 If bcs.ZAxis.IsParallelWith(EAxisBeamCS.YAxis) Then
-                    CleatWebBolt = clatbolt
+                    CleatWebBolt = cleatBolt
                     Return CleatWebBolt
                 End If
             End If
@@ -138,7 +138,7 @@ Partial Public Class UltraRoofAntiSag
     ''' SystemCS X, then drills the holes for it.
     ''' </summary>
     Private Sub CreateUltraPurlinTie(SettingOut As Double, StrutData As ColdRolledStrut)
-        Dim BlondeTie As StraightBeam
+        Dim PurlinTie As StraightBeam
 
         '-1 means, upside down, so that, ugly sag part which supports sling and clocking need not to design upside down
         'Actually for HookBolts, Purlin-Purlin directional sense changes, so we can do this with -1 multiplication.
@@ -150,15 +150,15 @@ Partial Public Class UltraRoofAntiSag
 
         Dim BraceLeftMostCS As New DSCGEOMCOMLib.CS3d
         Dim VecTransVect As New DSCGEOMCOMLib.Vector3d
-        Dim RoofCS As New DSCGEOMCOMLib.Point3d
+        Dim SettingOutPoint As New DSCGEOMCOMLib.Point3d
         BraceLeftMostCS.setFrom(SystemCS)
         VecTransVect.setFrom(BraceLeftMostCS.XAxis)
         VecTransVect.Normalize()
         VecTransVect.Multiply(SettingOut)
 
-        RoofCS.setFrom(BraceLeftMostCS.Origin)
-        RoofCS.Add(VecTransVect)
-        BraceLeftMostCS.Origin = RoofCS
+        SettingOutPoint.setFrom(BraceLeftMostCS.Origin)
+        SettingOutPoint.Add(VecTransVect)
+        BraceLeftMostCS.Origin = SettingOutPoint
         Dim Point1 As New Point3d
         Dim Point2 As New Point3d
         Dim ActualPurlinBefore As StraightBeam
@@ -204,25 +204,25 @@ Partial Public Class UltraRoofAntiSag
         ' The role name is built from the purlin and row counts, so each tie gets its own role.
         m_SagBarRole = ConstructRole(PurlinTieModelRoleName & "#42" & m_PurlinCount & m_RowCount, eClassType.SAG_BAR_CLASS, False)
         EnableBeamAttributes(m_SagBarRole)
-        BlondeTie = ThisJoint.CreateStraightBeam(StrutData.ClassName, StrutData.SectionName, m_SagBarRole, PurlinTieFrontPnt1, PurlinTieFrontPnt2, PurlinTieCS)
-        BlondeTie.SetBeamRefAxis(eProfRefAxis.RRightBottom)
-        BlondeTie.BeamOffsetX = StrutData.Offset * -1
+        PurlinTie = ThisJoint.CreateStraightBeam(StrutData.ClassName, StrutData.SectionName, m_SagBarRole, PurlinTieFrontPnt1, PurlinTieFrontPnt2, PurlinTieCS)
+        PurlinTie.SetBeamRefAxis(eProfRefAxis.RRightBottom)
+        PurlinTie.BeamOffsetX = StrutData.Offset * -1
 
-        BlondeTie.Material = PurlinTieMaterial
-        BlondeTie.Coating = PurlinTieCoating
-        BlondeTie.Denotation = PurlinTieName
-        BlondeTie.Note = PurlinTieOthers
+        PurlinTie.Material = PurlinTieMaterial
+        PurlinTie.Coating = PurlinTieCoating
+        PurlinTie.Denotation = PurlinTieName
+        PurlinTie.Note = PurlinTieOthers
         If PurlinTieCommodity <> "" Then
-            BlondeTie.ItemNumber = PurlinTieCommodity
+            PurlinTie.ItemNumber = PurlinTieCommodity
         End If
-        BlondeTie.IsMainPart = True
-        BlondeTie.MainPartPrefix = PurlinTiePrefix
+        PurlinTie.IsMainPart = True
+        PurlinTie.MainPartPrefix = PurlinTiePrefix
 
-        BlondeTie.Assembly = LotOrPhase
-        ResultObjects.Add(BlondeTie)
+        PurlinTie.Assembly = LotOrPhase
+        ResultObjects.Add(PurlinTie)
 
-        CreatePurlinTieNotch(BlondeTie, eBeamEnd.eBeamStartPt, SystemCS, ResultObjects)
-        CreatePurlinTieNotch(BlondeTie, eBeamEnd.eBeamEndPt, SystemCS, ResultObjects)
+        CreatePurlinTieNotch(PurlinTie, eBeamEnd.eBeamStartPt, SystemCS, ResultObjects)
+        CreatePurlinTieNotch(PurlinTie, eBeamEnd.eBeamEndPt, SystemCS, ResultObjects)
 
         PurlinTieCS.setFrom(BraceLeftMostCS)
         PurlinTieCS.Origin = Point1
@@ -233,7 +233,7 @@ Partial Public Class UltraRoofAntiSag
         Dim isSrsOffset As New Boolean
         isSrsOffset = False
         Dim SettingOutCount As Integer
-        Dim DislocOut As New Double
+        Dim RunningSettingOut As New Double
         ' m_PurlinCount > 1 keeps the index m_PurlinCount - 2 in range.
         If m_PurlinCount > 1 AndAlso m_IsDiagonalBrace(m_PurlinCount - 2, m_NumberOfRows) Then
             If Not (m_PurlinCount = 2 AndAlso m_IsSRSOffset(m_RowCount)) Then
@@ -242,12 +242,12 @@ Partial Public Class UltraRoofAntiSag
         End If
 
         If (m_PurlinCount = 0 AndAlso IsEavesBeam) Then
-            DislocOut = 0.0
+            RunningSettingOut = 0.0
             For SettingOutCount = 0 To 2
-                DislocOut = DislocOut + m_EavesBraceSettingOuts(SettingOutCount)
+                RunningSettingOut = RunningSettingOut + m_EavesBraceSettingOuts(SettingOutCount)
                 ' Within 2 of a running eaves setting-out counts as a brace position, so it uses a
                 ' single offset hole.
-                If Math.Abs(SettingOut - DislocOut) < 2 Then
+                If Math.Abs(SettingOut - RunningSettingOut) < 2 Then
                     isSrsOffset = True
                     Exit For
                 End If
@@ -286,10 +286,10 @@ Partial Public Class UltraRoofAntiSag
 
 
         If m_PurlinCount = NumberOfPurlins - 2 AndAlso IsRidgeEavesBeam Then
-            DislocOut = 0.0
+            RunningSettingOut = 0.0
             For SettingOutCount = 0 To 2
-                DislocOut = DislocOut + m_SettingOutUpper(SettingOutCount)
-                If Math.Abs(SettingOut - DislocOut) < 2 Then
+                RunningSettingOut = RunningSettingOut + m_SettingOutUpper(SettingOutCount)
+                If Math.Abs(SettingOut - RunningSettingOut) < 2 Then
                     isSrsOffset = True
                     Exit For
                 End If
@@ -387,10 +387,10 @@ Partial Public Class UltraRoofAntiSag
         ' The trim plane passes through the notch's near edge (pte to ptf), normal to the tie axis,
         ' so the tie keeps the hook tab that rises beyond the throat between ptd and pts.
         plane.CreateFromPointAndNormal(pte, cs.XAxis)
-        Dim axs As BeamShortening = tie.addBeamShortening(bEnd, plane)
+        Dim shortening As BeamShortening = tie.addBeamShortening(bEnd, plane)
 
 
-        resObjes.Add(axs)
+        resObjes.Add(shortening)
 
 
     End Sub

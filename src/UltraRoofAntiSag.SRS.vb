@@ -387,11 +387,11 @@ Partial Public Class UltraRoofAntiSag
                         FaceHoleCS.setFrom(NewCleatCS)
                         vecCrvNormToPurlin.Multiply(-2.0#)
                         FaceHoleCS.TranslateCS(vecCrvNormToPurlin)
-                        Dim TmdHole As AstSTEELAUTOMATIONLib.Hole
-                        TmdHole = SRSEndCleatTop.CreateHolePattern(HoleRole, AstSTEELAUTOMATIONLib.eHoleType.CIRCULAR, _
+                        Dim TmpHole As AstSTEELAUTOMATIONLib.Hole
+                        TmpHole = SRSEndCleatTop.CreateHolePattern(HoleRole, AstSTEELAUTOMATIONLib.eHoleType.CIRCULAR, _
                                                                 AstSTEELAUTOMATIONLib.ePatternArranger.RECTANGULAR_ARRANGER, StrutData.BoltDiameter + 2.0#, AstSTEELAUTOMATIONLib.eBeamEnd.MY_END, FaceHoleCS)
-                        TmdHole.SetRectangularArrangerInfo(0.0#, 0.0#, 1, 1)
-                        ResultObjects.Add(TmdHole)
+                        TmpHole.SetRectangularArrangerInfo(0.0#, 0.0#, 1, 1)
+                        ResultObjects.Add(TmpHole)
                     ElseIf Not m_TSEndBolts(m_PurlinCount + 1, m_RowCount) Is Nothing Then
                         Dim AObjsArr2 As AstSTEELAUTOMATIONLib.AstObjectsArr
                         AObjsArr2 = ThisJoint.CreateObjectsArray()
