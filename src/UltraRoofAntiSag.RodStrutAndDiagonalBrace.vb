@@ -16,9 +16,9 @@ Partial Public Class UltraRoofAntiSag
     Private Sub CreateUltraRodStrut(ByVal SettingOut As Double, ByVal StrutData As ColdRolledStrut, ByVal StrutType As String, Optional ByVal IsHotRolledEaves As Boolean = False)
         ' A sign of -1 for hook bolts flips every half-gauge Z offset below to the other gauge
         ' line.
-        Dim CladdingFixingIsHB As Integer = 1
+        Dim HookBoltSign As Integer = 1
         If CladdingFixing = "HookBolts" Then
-            CladdingFixingIsHB = -1
+            HookBoltSign = -1
         End If
 
         Dim sysCSSettingOut As New CS3d
@@ -34,14 +34,14 @@ Partial Public Class UltraRoofAntiSag
 
 
         Dim pntPurlinCentre As New Point3d
-        Dim pntRidgeEavesBeamCentre As New Point3d
+        Dim pntEndBeamCentre As New Point3d
 
         Dim PermPurlin As StraightBeam = Me.Purlins(CObj(m_PurlinCount))
-        Dim RidgeEavesBeam As StraightBeam
+        Dim EndBeam As StraightBeam
         If IsHotRolledEaves Then
-            RidgeEavesBeam = Me.RidgeEavesBeam
+            EndBeam = Me.RidgeEavesBeam
         Else
-            RidgeEavesBeam = Me.Purlins(CObj(m_PurlinCount + 1))
+            EndBeam = Me.Purlins(CObj(m_PurlinCount + 1))
         End If
 
         ' A Y of -999999 starts the search axis far before the purlin. Z = GaugeLine1 + GaugeLine2
@@ -62,28 +62,28 @@ Partial Public Class UltraRoofAntiSag
         End If
         pntPurlinCentre.setFrom(intersectionPoint)
 
-        Dim x As New plane
+        Dim cutPlane As New plane
         If IsHotRolledEaves Then
-            pntStrutCentre = CrossSectionCentre(RidgeEavesBeam, eBeamEnd.ebeBackOrMid)
+            pntStrutCentre = CrossSectionCentre(EndBeam, eBeamEnd.ebeBackOrMid)
             vecTranslate.setFrom(sysCSSettingOut.YAxis)
             vecTranslate.Normalize()
             ' Steps back half the profile height from the cross-section centre, to the face of the
             ' hot-rolled beam.
-            vecTranslate.Multiply((RidgeEavesBeam.getProfType().getGeometricalData(eProfCommonData.ebcd_Rep_H) / -2))
+            vecTranslate.Multiply((EndBeam.getProfType().getGeometricalData(eProfCommonData.ebcd_Rep_H) / -2))
             pntStrutCentre.Add(vecTranslate)
 
 
-            x.CreateFromPointAndNormal(pntPurlinCentre, sysCSSettingOut.XAxis)
+            cutPlane.CreateFromPointAndNormal(pntPurlinCentre, sysCSSettingOut.XAxis)
             ' Projection onto the plane through the purlin point, normal to X, keeps the end at
             ' the same setting-out position.
-            pntStrutCentre.orthoProject(x)
-            pntRidgeEavesBeamCentre.setFrom(pntStrutCentre)
+            pntStrutCentre.orthoProject(cutPlane)
+            pntEndBeamCentre.setFrom(pntStrutCentre)
         Else
-            If Not permPurlinAxis.IntersectWithBeam(RidgeEavesBeam, intersectionPoint, , , False) Then
+            If Not permPurlinAxis.IntersectWithBeam(EndBeam, intersectionPoint, , , False) Then
                 Throw New CancelRuleException("No intersection point was found.")
             End If
 
-            pntRidgeEavesBeamCentre.setFrom(intersectionPoint)
+            pntEndBeamCentre.setFrom(intersectionPoint)
         End If
 
         Dim pntStrutStart As New Point3d
@@ -94,10 +94,10 @@ Partial Public Class UltraRoofAntiSag
         vecTranslate.Normalize()
         ' The start drops half a gauge from mid-gauge onto GaugeLine1. For GaugeLine2 = 70 that is
         ' 35 down, or 35 up for hook bolts.
-        vecTranslate.Multiply(PurlinData.GaugeLine2 / -2 * CladdingFixingIsHB)
+        vecTranslate.Multiply(PurlinData.GaugeLine2 / -2 * HookBoltSign)
         pntStrutStart.Add(vecTranslate)
 
-        pntStrutEnd.setFrom(pntRidgeEavesBeamCentre)
+        pntStrutEnd.setFrom(pntEndBeamCentre)
 
         If Not IsHotRolledEaves = True Then
             ' The end takes the opposite half-gauge, so the rod runs from one gauge line to the
@@ -168,7 +168,7 @@ Partial Public Class UltraRoofAntiSag
                 braceCS3d.Origin = pntStrutEnd
                 braceCS3d.RotateCSAroundX(-Math.PI / 2)
                 ' The hole is 2 larger than the bolt, for example 14 for a 12 bolt.
-                Dim strut_hole As Hole = RidgeEavesBeam.CreateHolePattern(holeRole, eHoleType.eht_Circular, eArrangerType.Rectangular, StrutData.BoltDiameter + 2, eBeamEnd.ebeEnd, braceCS3d)
+                Dim strut_hole As Hole = EndBeam.CreateHolePattern(holeRole, eHoleType.eht_Circular, eArrangerType.Rectangular, StrutData.BoltDiameter + 2, eBeamEnd.ebeEnd, braceCS3d)
                 strut_hole.SetRectangularArrangerInfo(0, 0, 1, 1)
 
                 Me.ResultObjects.Add(strut_hole)
@@ -195,7 +195,7 @@ Partial Public Class UltraRoofAntiSag
                 If IsHotRolledEaves Then
                     ' On hot-rolled eaves, the hole takes its orientation from the beam's mid
                     ' system.
-                    braceCS3d.setFrom(RidgeEavesBeam.getSysCSMid)
+                    braceCS3d.setFrom(EndBeam.getSysCSMid)
                     braceCS3d.Origin = pntStrutEnd
                     braceCS3d.RotateCSAroundX(Math.PI / 2)
                 Else
@@ -203,7 +203,7 @@ Partial Public Class UltraRoofAntiSag
                     braceCS3d.Origin = pntStrutEnd
                     braceCS3d.RotateCSAroundX(Math.PI / 2)
                 End If
-                Dim endS_hole As Hole = RidgeEavesBeam.CreateHolePattern(holeRole, eHoleType.eht_Circular, eArrangerType.Rectangular, StrutData.BoltDiameter + 2, eBeamEnd.ebeEnd, braceCS3d)
+                Dim endS_hole As Hole = EndBeam.CreateHolePattern(holeRole, eHoleType.eht_Circular, eArrangerType.Rectangular, StrutData.BoltDiameter + 2, eBeamEnd.ebeEnd, braceCS3d)
                 endS_hole.SetRectangularArrangerInfo(0, 0, 1, 1)
 
                 Me.ResultObjects.Add(endS_hole)
@@ -219,9 +219,9 @@ Partial Public Class UltraRoofAntiSag
         pntStrutCentre.Add(vecTranslate)
 
         vecTranslate.Normalize()
-        x.CreateFromPointAndNormal(pntStrutCentre, vecTranslate)
+        cutPlane.CreateFromPointAndNormal(pntStrutCentre, vecTranslate)
 
-        Dim startMITCuts As BeamShortening = rodStrut.addBeamShortening(eBeamEnd.ebeStart, x)
+        Dim startMITCuts As BeamShortening = rodStrut.addBeamShortening(eBeamEnd.ebeStart, cutPlane)
         Me.ResultObjects.Add(startMITCuts)
 
 
@@ -235,12 +235,12 @@ Partial Public Class UltraRoofAntiSag
         pntStrutCentre.Add(vecTranslate)
 
         vecTranslate.Normalize()
-        x.CreateFromPointAndNormal(pntStrutCentre, vecTranslate)
+        cutPlane.CreateFromPointAndNormal(pntStrutCentre, vecTranslate)
 
-        Dim endMITCuts As BeamShortening = rodStrut.addBeamShortening(eBeamEnd.ebeEnd, x)
+        Dim endMITCuts As BeamShortening = rodStrut.addBeamShortening(eBeamEnd.ebeEnd, cutPlane)
         Me.ResultObjects.Add(endMITCuts)
 
-        Dim eBoltsRods As Boolean = False
+        Dim isAtEavesBrace As Boolean = False
 
         ' And binds tighter than OrElse, so this reads as (first purlin on an eaves beam) OrElse
         ' hot-rolled eaves.
@@ -256,7 +256,7 @@ Partial Public Class UltraRoofAntiSag
                     runningSettingOutCheck += m_EavesBraceSettingOuts(i)
                 End If
                 If Abs(SettingOut - runningSettingOutCheck) < 2 Then
-                    eBoltsRods = True
+                    isAtEavesBrace = True
                     Exit For
                 End If
             Next
@@ -264,7 +264,7 @@ Partial Public Class UltraRoofAntiSag
 
         ' Holes on the first purlin, offset half a gauge from mid-gauge and spaced GaugeLine2,
         ' only where no eaves brace was matched.
-        If Not eBoltsRods AndAlso m_PurlinCount = 0 Then
+        If Not isAtEavesBrace AndAlso m_PurlinCount = 0 Then
             braceCS3d.setFrom(sysCSSettingOut)
             braceCS3d.Origin = pntPurlinCentre
             vecTranslate.Create(0, 0, PurlinData.GaugeLine2 / 2)
@@ -281,7 +281,7 @@ Partial Public Class UltraRoofAntiSag
         End If
 
         ' Reset before the ridge-side check so the eaves result cannot suppress the ridge holes.
-        eBoltsRods = False
+        isAtEavesBrace = False
 
         ' The last purlin pair on a ridge/eaves beam is checked against the running sums of
         ' m_SettingOutUpper, with the same 2 mm tolerance.
@@ -290,7 +290,7 @@ Partial Public Class UltraRoofAntiSag
             For i As Integer = 0 To 2
                 runningSettingOutCheck += m_SettingOutUpper(i)
                 If Abs(SettingOut - runningSettingOutCheck) < 2 Then
-                    eBoltsRods = True
+                    isAtEavesBrace = True
                     Exit For
                 End If
             Next
@@ -298,7 +298,7 @@ Partial Public Class UltraRoofAntiSag
 
         ' Mirror of the first-purlin holes, with the opposite half-gauge offset. Never created for
         ' hot-rolled eaves.
-        If Not eBoltsRods AndAlso Not IsHotRolledEaves AndAlso m_PurlinCount = NumberOfPurlins - 2 Then
+        If Not isAtEavesBrace AndAlso Not IsHotRolledEaves AndAlso m_PurlinCount = NumberOfPurlins - 2 Then
             braceCS3d.setFrom(sysCSSettingOut)
             braceCS3d.Origin = pntPurlinCentre
             vecTranslate.Create(0, 0, PurlinData.GaugeLine2 / -2)
@@ -307,7 +307,7 @@ Partial Public Class UltraRoofAntiSag
             End If
             braceCS3d.TranslateCS(vecTranslate)
             braceCS3d.RotateCSAroundX(Math.PI / 2)
-            Dim second_hole As Hole = RidgeEavesBeam.CreateHolePattern(holeRole, eHoleType.eht_Circular, eArrangerType.Rectangular, StrutData.BoltDiameter + 2, eBeamEnd.ebeBackOrMid, braceCS3d)
+            Dim second_hole As Hole = EndBeam.CreateHolePattern(holeRole, eHoleType.eht_Circular, eArrangerType.Rectangular, StrutData.BoltDiameter + 2, eBeamEnd.ebeBackOrMid, braceCS3d)
             second_hole.SetRectangularArrangerInfo(0, PurlinData.GaugeLine2, 1, 1)
 
             Me.ResultObjects.Add(second_hole)
