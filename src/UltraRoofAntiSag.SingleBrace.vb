@@ -59,7 +59,7 @@ Partial Public Class UltraRoofAntiSag
         LocalVector.Multiply(-1)
         TopAnchorPoint.SetFrom(TopPoint)
 
-        Dim SectionD As String = m_DiagonalBrace.ClassName, SectionG As String = m_DiagonalBrace.SectionName
+        Dim BraceClassName As String = m_DiagonalBrace.ClassName, BraceSectionName As String = m_DiagonalBrace.SectionName
         '填充杆位于中间一行的时候
         If IsMiddle Then
             If IsRolled Then
@@ -106,8 +106,8 @@ Partial Public Class UltraRoofAntiSag
                 LocalVector.Multiply(settingOut * multiFactor)
                 TopAnchorPoint.Add(LocalVector)
                 ' A non-rolled middle brace uses the double section in place of the single one.
-                SectionD = m_DiagonalBrace.DoubleClassName
-                SectionG = m_DiagonalBrace.DoubleSectionName
+                BraceClassName = m_DiagonalBrace.DoubleClassName
+                BraceSectionName = m_DiagonalBrace.DoubleSectionName
             End If
         Else
             '端部为Cleat连接时，处理端点
@@ -192,14 +192,14 @@ Partial Public Class UltraRoofAntiSag
                 ' Outside a cantilever the brace is still created, with the unavailable section as
                 ' a visible marker, and the call reports False.
                 result = False
-                SectionD = "Ultra Purlin Cleat"
-                SectionG = "ULT-Unavailable"
+                BraceClassName = "Ultra Purlin Cleat"
+                BraceSectionName = "ULT-Unavailable"
             End If
         End If
 
         Dim DiagonalBraceLCS As New CS3d
         DiagonalBraceLCS.SetFrom(LocalCS)
-        Dim DiagonalBrace0 = ThisJoint.CreateStraightBeam(SectionD, SectionG, DiagonalRole, BottomAnchorPoint, TopAnchorPoint, DiagonalBraceLCS)
+        Dim DiagonalBrace0 = ThisJoint.CreateStraightBeam(BraceClassName, BraceSectionName, DiagonalRole, BottomAnchorPoint, TopAnchorPoint, DiagonalBraceLCS)
         DiagonalBrace0.SetBeamRefAxis(eProfRefAxis.STL_SHAFT_CENTER)
         DiagonalBrace0.BeamOffsetX = -m_DiagonalBrace.SupportOffsetX
         If m_MainStrutType = "ROOF_HDSRS" Then
@@ -310,16 +310,16 @@ Partial Public Class UltraRoofAntiSag
                 DiagonalBraceLCS.RotateCSAroundX(Math.PI / 2)
                 m_DiagonalBraceCleatRole = ConstructionHelpers.ConstructRole(DiagonalBraceEndCleatModelRoleName & "#11" & m_PurlinCount & m_RowCount, eClassType.STL_CLASSTYPE_SUB_PROFILE, False)
                 EnableBeamAttributes(m_DiagonalBraceCleatRole)
-                Dim cleatDigonal1 = ThisJoint.CreateStraightBeam(m_DiagonalBrace.Cleat.ClassName, m_DiagonalBrace.Cleat.SectionName, m_DiagonalBraceCleatRole, point00, point11, DiagonalBraceLCS)
-                cleatDigonal1.SetBeamRefAxis(eProfRefAxis.STL_SHAFT_CENTER)
-                cleatDigonal1.Material = DiagonalBraceEndCleatMaterial
-                cleatDigonal1.Coating = DiagonalBraceEndCleatCoating
-                cleatDigonal1.Denotation = DiagonalBraceEndCleatName
-                cleatDigonal1.Note = DiagonalBraceEndCleatOthers
+                Dim cleatDiagonal1 = ThisJoint.CreateStraightBeam(m_DiagonalBrace.Cleat.ClassName, m_DiagonalBrace.Cleat.SectionName, m_DiagonalBraceCleatRole, point00, point11, DiagonalBraceLCS)
+                cleatDiagonal1.SetBeamRefAxis(eProfRefAxis.STL_SHAFT_CENTER)
+                cleatDiagonal1.Material = DiagonalBraceEndCleatMaterial
+                cleatDiagonal1.Coating = DiagonalBraceEndCleatCoating
+                cleatDiagonal1.Denotation = DiagonalBraceEndCleatName
+                cleatDiagonal1.Note = DiagonalBraceEndCleatOthers
                 If DiagonalBraceEndCleatCommodity <> "" Then
-                    cleatDigonal1.ItemNumber = DiagonalBraceEndCleatCommodity
+                    cleatDiagonal1.ItemNumber = DiagonalBraceEndCleatCommodity
                 End If
-                ResultObjects.Add(cleatDigonal1)
+                ResultObjects.Add(cleatDiagonal1)
 
                 ' The LCS is reset because the cleat rotations above changed it.
                 DiagonalBraceLCS.SetFrom(LocalCS)
@@ -339,12 +339,12 @@ Partial Public Class UltraRoofAntiSag
                 DiagonalBraceLCS.TranslateCS(LocalVector)
                 ' The hole is 2 larger than the bolt, so a 12 bolt gets a 14 hole. A 1 by 1
                 ' pattern gives a single hole.
-                Dim HoleDigonal1 = cleatDigonal1.CreateHolePattern(ConstructionHelpers.ConstructRole("Hole", eClassType.STL_CLASSTYPE_FEATURE, False), eHoleType.STL_DRILL_HOLE, ePatternArranger.STL_RECTANGULAR_ARRANGER, m_DiagonalBrace.BoltsDiameter + 2, 0, DiagonalBraceLCS)
-                HoleDigonal1.SetRectangularArrangerInfo(0, 0, 1, 1)
-                ResultObjects.Add(HoleDigonal1)
+                Dim HoleDiagonal1 = cleatDiagonal1.CreateHolePattern(ConstructionHelpers.ConstructRole("Hole", eClassType.STL_CLASSTYPE_FEATURE, False), eHoleType.STL_DRILL_HOLE, ePatternArranger.STL_RECTANGULAR_ARRANGER, m_DiagonalBrace.BoltsDiameter + 2, 0, DiagonalBraceLCS)
+                HoleDiagonal1.SetRectangularArrangerInfo(0, 0, 1, 1)
+                ResultObjects.Add(HoleDiagonal1)
 
                 DiagonalAssembly.Add(DiagonalBrace0)
-                DiagonalAssembly.Add(cleatDigonal1)
+                DiagonalAssembly.Add(cleatDiagonal1)
             Else
                 ' Without a cleat, the bolt joins the brace directly to the rafter on its own
                 ' side.
