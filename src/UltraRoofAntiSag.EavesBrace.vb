@@ -101,7 +101,7 @@ Partial Public Class UltraRoofAntiSag
         End If
 
         Dim HasBsCleat As Boolean = False
-        Dim IsDataReversed As Boolean = False
+        Dim IsCleatReversed As Boolean = False
         'find alignment
         Dim CSBSStart As New CS3d
         CSBSStart.setFrom(OriginalEavesBeam.getSysCSStart)
@@ -111,7 +111,7 @@ Partial Public Class UltraRoofAntiSag
             ' A purlin cleat running opposite to the eaves beam is not used as the end cleat. It
             ' is reused as the bottom cleat instead, and no new bottom cleat is built.
             If Not PurlinCleat.getSysCSStart.XAxis.IsParallelWith(CSBSStart.XAxis) Then
-                IsDataReversed = True
+                IsCleatReversed = True
             End If
         End If
 
@@ -175,10 +175,10 @@ Partial Public Class UltraRoofAntiSag
             Dim TmpAx As New Axis(tmpVctr, tmpPnt)
             TmpAx.IntersectWithBeam(OriginalEavesBeam, tmpPnt, eBodyContext.kNormal, True, False)
             CSbs_m.Origin = tmpPnt
-            ' Hot-rolled beams always take the existing-cleat path with IsDataReversed cleared, so
+            ' Hot-rolled beams always take the existing-cleat path with IsCleatReversed cleared, so
             ' a fresh bottom cleat is always built for them.
             HasBsCleat = True
-            IsDataReversed = False
+            IsCleatReversed = False
         ElseIf IsRidge Then
             CSbs_m.RotateCSAroundZ(Math.PI)
         End If
@@ -197,7 +197,7 @@ Partial Public Class UltraRoofAntiSag
         Dim StiffBoltRole As Role = m_EavesStiffBoltsRole
 
         If HasBsCleat Then
-            If Not IsDataReversed Then
+            If Not IsCleatReversed Then
                 eBraceEndCleatBeam = PurlinCleat
             End If
 
@@ -344,7 +344,7 @@ Partial Public Class UltraRoofAntiSag
         Dim BottomCleat As StraightBeam
         ' The reused purlin cleat gets a fixed spacing of 6, or 6 plus the bend distance for
         ' countersunk bolts, in place of the web thickness.
-        If IsDataReversed Then
+        If IsCleatReversed Then
             BottomCleat = PurlinCleat
             If EavesBraceCSKBolt Then
                 WebThickness = eBrace.WebBendDistance + 6
@@ -579,9 +579,9 @@ Partial Public Class UltraRoofAntiSag
         BRSBeam.StartPoint = ptSBS
 
         'Save the start and end points for the purlin strut cleat creation
-        Dim ptBRSEnd As New Point3d
-        ' ptBRSEnd is only used as the weld point at the end of this method.
-        ptBRSEnd.setFrom(ptSBS)
+        Dim ptWeld As New Point3d
+        ' ptWeld is only used as the weld point at the end of this method.
+        ptWeld.setFrom(ptSBS)
 
         'Create the brace cleat at the top flange
         tmpVctr = ptSBE.Subtract(ptSBS)
@@ -749,10 +749,6 @@ Partial Public Class UltraRoofAntiSag
             bltCleatSide.Connect(wAstObjArr, eAssembleLocation.None_Assembly_Location)
             ResultObjects.Add(bltCleatSide)
 
-        End If
-
-        If IsRidge Then
-            Dim number As Integer = Purlins.Count - 1
         End If
 
         'Add uc beam to strut cleat array
@@ -968,18 +964,18 @@ Partial Public Class UltraRoofAntiSag
             CSBSStart.TranslateCS(tmpVctr)
         End If
 
-        Dim SRS1Role As Role = ThisJoint.CreateRole("Hole")
+        Dim SlotHoleRole As Role = ThisJoint.CreateRole("Hole")
         ' The hole is centred on the first bottom bolt with a circular radius of BottomHolesPitch,
         ' so the second bolt lies on the slot's arc. The slot length is the arc over 2π/4.5
         ' radians (80°) plus the hole diameter. For example, pitch 60 and diameter 12 give 60 ×
         ' 1.396 ≈ 83.8, plus 14, which is about 97.8.
-        Dim vHole1 As Hole = BottomCleat.CreateHolePattern(SRS1Role, eHoleType.SlottedHole, ePatternArranger.CircularArranger, eBrace.BottomBoltsDiameter + 2, eBeamEnd.EndE2, CSBSStart)
+        Dim vHole1 As Hole = BottomCleat.CreateHolePattern(SlotHoleRole, eHoleType.SlottedHole, ePatternArranger.CircularArranger, eBrace.BottomBoltsDiameter + 2, eBeamEnd.EndE2, CSBSStart)
         vHole1.SetCircularArrangerInfo(eBrace.BottomHolesPitch, 1)
         vHole1.SetHoleSlotLength(eBrace.BottomHolesPitch * Math.PI * 2 / 4.5 + eBrace.BottomBoltsDiameter + 2)
         ResultObjects.Add(vHole1)
 
         'Weld the brace beam to the Eaves Beam
-        Dim topWeld As Weld = ThisJoint.CreateWeld(m_WeldRole, eWeldType.Neck, UpperWeldSize, ptBRSEnd, SystemCS)
+        Dim topWeld As Weld = ThisJoint.CreateWeld(m_WeldRole, eWeldType.Neck, UpperWeldSize, ptWeld, SystemCS)
         AstOArr = ThisJoint.CreateObjectsArray
         AstOArr.Add(BRSBeam)
         AstOArr.Add(BottomCleat)
