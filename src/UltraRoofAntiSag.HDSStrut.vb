@@ -81,17 +81,17 @@ Partial Public Class UltraRoofAntiSag
         TempCS.RotateCSAroundX(-PI / 2)
         m_StrutEndCleatRole = ConstructRole(SRSEndCleatModelRoleName & "#8" & m_PurlinCount & m_RowCount, eClassType.BEAM, False)
         EnableBeamAttributes(m_StrutEndCleatRole)
-        Dim TempSRS As StraightBeam
-        TempSRS = ThisJoint.CreateStraightBeam(StrutData.Cleat.ClassName, StrutData.Cleat.SectionName, m_StrutEndCleatRole, TempStPoint1, TempStPoint2, TempCS)
-        TempSRS.SetBeamRefAxis(eProfRefAxis.AS_RA_right)
-        TempSRS.Material = SRSEndCleatEndCleatMaterial
-        TempSRS.Coating = SRSEndCleatCoating
-        TempSRS.Denotation = SRSEndCleatName
-        TempSRS.Note = SRSEndCleatOthers
+        Dim UpperCleat As StraightBeam
+        UpperCleat = ThisJoint.CreateStraightBeam(StrutData.Cleat.ClassName, StrutData.Cleat.SectionName, m_StrutEndCleatRole, TempStPoint1, TempStPoint2, TempCS)
+        UpperCleat.SetBeamRefAxis(eProfRefAxis.AS_RA_right)
+        UpperCleat.Material = SRSEndCleatEndCleatMaterial
+        UpperCleat.Coating = SRSEndCleatCoating
+        UpperCleat.Denotation = SRSEndCleatName
+        UpperCleat.Note = SRSEndCleatOthers
         ' An empty commodity leaves ItemNumber unchanged.
         If Not SRSEndCleatCommodity = "" Then _
-                TempSRS.ItemNumber = SRSEndCleatCommodity
-        ResultObjects.Add(TempSRS)
+                UpperCleat.ItemNumber = SRSEndCleatCommodity
+        ResultObjects.Add(UpperCleat)
 
         'SRS End Cleat for the SRS nearer the purlin below the anti-sag
         Dim stPlane As Plane = New plane
@@ -105,21 +105,21 @@ Partial Public Class UltraRoofAntiSag
         m_StrutEndCleatRole = ConstructRole(SRSEndCleatModelRoleName & "#8" & m_PurlinCount & m_RowCount & m_RowCount, eClassType.BEAM, False)
         EnableBeamAttributes(m_StrutEndCleatRole)
         TempCS.RotateCSAroundZ(-PI / 2)
-        Dim TempSTL As StraightBeam
+        Dim LowerCleat As StraightBeam
         ' Start and end are swapped relative to the upper cleat, together with the different CS
         ' rotation.
-        TempSTL = ThisJoint.CreateStraightBeam(StrutData.Cleat.ClassName, StrutData.Cleat.SectionName, m_StrutEndCleatRole, TempStPoint2, TempStPoint1, TempCS)
-        TempSTL.SetBeamRefAxis(eProfRefAxis.AS_RA_right)
-        TempSTL.Material = SRSEndCleatEndCleatMaterial
-        TempSTL.Coating = SRSEndCleatCoating
-        TempSTL.Denotation = SRSEndCleatName
-        TempSTL.Note = SRSEndCleatOthers
+        LowerCleat = ThisJoint.CreateStraightBeam(StrutData.Cleat.ClassName, StrutData.Cleat.SectionName, m_StrutEndCleatRole, TempStPoint2, TempStPoint1, TempCS)
+        LowerCleat.SetBeamRefAxis(eProfRefAxis.AS_RA_right)
+        LowerCleat.Material = SRSEndCleatEndCleatMaterial
+        LowerCleat.Coating = SRSEndCleatCoating
+        LowerCleat.Denotation = SRSEndCleatName
+        LowerCleat.Note = SRSEndCleatOthers
         If Not SRSEndCleatCommodity = "" Then _
-                TempSTL.ItemNumber = SRSEndCleatCommodity
-        ResultObjects.Add(TempSTL)
+                LowerCleat.ItemNumber = SRSEndCleatCommodity
+        ResultObjects.Add(LowerCleat)
 
         'Construct The Strut
-        Dim TempMemberThick As Double = TempSRS.getProfType().getGeometricalData(eProfCommonData.PROF_DATA_THICKNESS)
+        Dim TempMemberThick As Double = UpperCleat.getProfType().getGeometricalData(eProfCommonData.PROF_DATA_THICKNESS)
         TempStPoint1.setFrom(stPoint1)
         stVector.setFrom(Csu.XAxis)
         stVector.Normalize()
@@ -212,8 +212,8 @@ Partial Public Class UltraRoofAntiSag
         stTempPoint.setFrom(stPoint)
         TempJointsArr = ThisJoint.CreateObjectsArray
         TempJointsArr.Add(TempSTR)
-        TempJointsArr.Add(TempSRS)
-        TempJointsArr.Add(TempSTL)
+        TempJointsArr.Add(UpperCleat)
+        TempJointsArr.Add(LowerCleat)
         AstWeld = ThisJoint.CreateWeld(m_WeldRole, UpperWeldType, UpperWeldSize, stTempPoint, Csu)
         AstWeld.AssemblyLocation = eAssembleLocation.eTOP_ASSEMBLY
         AstWeld.ChangeSeamType(eWeldSeam.eUPPER_SEAM, UpperWeldType, UpperWeldShape, UpperWeldPreparation, UpperWeldSize, LowerWeldUpperDist)
@@ -224,7 +224,7 @@ Partial Public Class UltraRoofAntiSag
 
         'Create infinit mid bolts to fix the end cleats to the purlins.
         Dim TempBoltsCollection As AstObjectsArr = ThisJoint.CreateObjectsArray
-        TempBoltsCollection.Add(TempSRS)
+        TempBoltsCollection.Add(UpperCleat)
         Dim TempBolt As Bolt
         Dim TempNumOfYBolts As Integer = StrutData.NumberOfBolts_Y
 
@@ -268,7 +268,7 @@ Partial Public Class UltraRoofAntiSag
         TempBolt.BoltSet = BoltAssembly
         TempBolt.SetHoleTolerance(2, True)
         TempBoltsCollection = ThisJoint.CreateObjectsArray
-        TempBoltsCollection.Add (TempSTL)
+        TempBoltsCollection.Add (LowerCleat)
         TempBoltsCollection.Add (NPurlin)
         ' This group is stored under the lower purlin's index. A later call in this row whose
         ' upper purlin is m_PurlinCount + 1 then finds it and reuses it instead of placing a
@@ -300,7 +300,7 @@ Partial Public Class UltraRoofAntiSag
         ' All four patterns use the same arranger values, so change them together.
         TempCompHole.SetRectangularArrangerInfo(StrutData.Cleat.Rotation, 0, 2, 1)
         ResultObjects.Add(TempCompHole)
-        TempCompHole = TempSRS.CreateHolePattern(TempHoleRole, eHoleType.eCIRCULAR, ePatternArranger.eRECTANGULAR, StrutData.BoltDiameter + 2, eBeamEnd.eSTARTBeam, TempCS)
+        TempCompHole = UpperCleat.CreateHolePattern(TempHoleRole, eHoleType.eCIRCULAR, ePatternArranger.eRECTANGULAR, StrutData.BoltDiameter + 2, eBeamEnd.eSTARTBeam, TempCS)
         TempCompHole.SetRectangularArrangerInfo(StrutData.Cleat.Rotation, 0, 2, 1)
         ResultObjects.Add(TempCompHole)
 
@@ -317,7 +317,7 @@ Partial Public Class UltraRoofAntiSag
         TempCompHole = TempSTR.CreateHolePattern(TempHoleRole, eHoleType.eCIRCULAR, ePatternArranger.eRECTANGULAR, StrutData.BoltDiameter + 2, eBeamEnd.eSTARTBeam, TempCS)
         TempCompHole.SetRectangularArrangerInfo(StrutData.Cleat.Rotation, 0, 2, 1)
         ResultObjects.Add(TempCompHole)
-        TempCompHole = TempSTL.CreateHolePattern(TempHoleRole, eHoleType.eCIRCULAR, ePatternArranger.eRECTANGULAR, StrutData.BoltDiameter + 2, eBeamEnd.eSTARTBeam, TempCS)
+        TempCompHole = LowerCleat.CreateHolePattern(TempHoleRole, eHoleType.eCIRCULAR, ePatternArranger.eRECTANGULAR, StrutData.BoltDiameter + 2, eBeamEnd.eSTARTBeam, TempCS)
         TempCompHole.SetRectangularArrangerInfo(StrutData.Cleat.Rotation, 0, 2, 1)
         ResultObjects.Add(TempCompHole)
     End Sub
