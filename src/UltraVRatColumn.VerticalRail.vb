@@ -787,16 +787,16 @@ Partial Public Class UltraVRatColumn
         Dim HolesWithinStrutRole As Role
         Dim WebsEndBolt As Bolt
         Dim CleatBoltHole As Hole
-        Dim BoltWeld As Weld
+        Dim CleatWeld As Weld
         Dim BuildingRailAR As AstObjectsArr
         Dim VRPoint As Point3d
         Dim HoleDefinition As BoltHoleDefinition
         Dim FlangesEndBolt As Bolt
         Dim FlangesSecondBolt As Bolt
         Dim VRBoltCleatHole As Hole
-        Dim SagBarHole As Hole
-        Dim SagBar As Bolt
-        Dim SecondEndFinPlateHole As Hole
+        Dim RailHole As Hole
+        Dim EndCleatBolt As Bolt
+        Dim SecondEndCleatHole As Hole
 
         If VRatColumnFixingMethod = "RailCleat" Then
 
@@ -810,13 +810,13 @@ Partial Public Class UltraVRatColumn
                 BuildingRailAR.Add(VerticalR)
                 BuildingRailAR.Add(EndCleatBeam)
                 BuildingRailAR.Add(OtherCleat)
-                BoltWeld = ThisJoint.CreateWeld(m_WeldsRole, UpperWeldType, UpperWeldSize, VRPoint, SideCS)
-                BoltWeld.AssemblyLocation = eAssembleLocation.eSecondary
-                BoltWeld.ChangeSeamType(eWeldSeam.eFirstSeam, UpperWeldType, UpperWeldSurfaceShape, UpperWeldPreparation, UpperWeldSize, LowerWeldDistanceFromUpper)
-                BoltWeld.ChangeSeamType(eWeldSeam.eSecondSeam, LowerWeldType, LowerWeldSurfaceShape, LowerWeldPreparation, LowerWeldSize, LowerWeldDistanceFromUpper)
-                BoltWeld.ChangeWeldInfos(WeldSingleLength, WeldContinuous, WeldText)
-                BoltWeld.Connect(BuildingRailAR, eAssembleLocation.eSecondary)
-                m_ResultObjects.Add(BoltWeld)
+                CleatWeld = ThisJoint.CreateWeld(m_WeldsRole, UpperWeldType, UpperWeldSize, VRPoint, SideCS)
+                CleatWeld.AssemblyLocation = eAssembleLocation.eSecondary
+                CleatWeld.ChangeSeamType(eWeldSeam.eFirstSeam, UpperWeldType, UpperWeldSurfaceShape, UpperWeldPreparation, UpperWeldSize, LowerWeldDistanceFromUpper)
+                CleatWeld.ChangeSeamType(eWeldSeam.eSecondSeam, LowerWeldType, LowerWeldSurfaceShape, LowerWeldPreparation, LowerWeldSize, LowerWeldDistanceFromUpper)
+                CleatWeld.ChangeWeldInfos(WeldSingleLength, WeldContinuous, WeldText)
+                CleatWeld.Connect(BuildingRailAR, eAssembleLocation.eSecondary)
+                m_ResultObjects.Add(CleatWeld)
             End If
 
             BoltsAR = ThisJoint.CreateObjectsArray
@@ -1030,22 +1030,22 @@ Partial Public Class UltraVRatColumn
             ' already connects cleat and rail. Otherwise a two-bolt group joins them. Holes use
             ' BoltDiameter + 2 to match the bolt hole tolerance of 2.
             If FactoryAssembledVRCleats = True Then
-                SagBarHole = VerticalR.CreateHolePattern(HolesWithinStrutRole, eHoleType.eRound, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eBeginExtremity, CleatsCS)
+                RailHole = VerticalR.CreateHolePattern(HolesWithinStrutRole, eHoleType.eRound, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eBeginExtremity, CleatsCS)
 
-                SagBarHole.SetRectangularArrangerInfo(StrutData.Cleat.Rotation, 0, 2, 1)
+                RailHole.SetRectangularArrangerInfo(StrutData.Cleat.Rotation, 0, 2, 1)
 
-                m_ResultObjects.Add(SagBarHole)
+                m_ResultObjects.Add(RailHole)
             Else
-                SagBar = ThisJoint.CreateBoltInfinitMid(m_BoltsRole, BoltsGrade, BoltsType, StrutData.Cleat.Rotation, 0, 2, 1, StrutData.BoltDiameter, CleatsCS)
-                SagBar.AssemblyLocation = eAssembleLocation.eSelected
-                SagBar.BoltSet = BoltsAssembly
-                SagBar.SetHoleTolerance(2, True)
+                EndCleatBolt = ThisJoint.CreateBoltInfinitMid(m_BoltsRole, BoltsGrade, BoltsType, StrutData.Cleat.Rotation, 0, 2, 1, StrutData.BoltDiameter, CleatsCS)
+                EndCleatBolt.AssemblyLocation = eAssembleLocation.eSelected
+                EndCleatBolt.BoltSet = BoltsAssembly
+                EndCleatBolt.SetHoleTolerance(2, True)
 
                 BoltsAR = ThisJoint.CreateObjectsArray
                 BoltsAR.Add(EndCleatBeam)
                 BoltsAR.Add(VerticalR)
-                SagBar.Connect(BoltsAR, eAssembleLocation.eSelected)
-                m_ResultObjects.Add(SagBar)
+                EndCleatBolt.Connect(BoltsAR, eAssembleLocation.eSelected)
+                m_ResultObjects.Add(EndCleatBolt)
             End If
 
             If IsGapNeeded = True Then
@@ -1122,15 +1122,15 @@ Partial Public Class UltraVRatColumn
 
                     m_ResultObjects.Add(OtherHole)
                 Else
-                    Dim FinPlateCleatBolt As Bolt = ThisJoint.CreateBoltInfinitMid(m_BoltsRole, BoltsGrade, BoltsType, StrutData.Cleat.Rotation, 0, 2, 1, StrutData.BoltDiameter, CleatsCS)
-                    FinPlateCleatBolt.AssemblyLocation = eAssembleLocation.eSelected
-                    FinPlateCleatBolt.BoltSet = BoltsAssembly
-                    FinPlateCleatBolt.SetHoleTolerance(2, True)
+                    Dim OtherCleatBolt As Bolt = ThisJoint.CreateBoltInfinitMid(m_BoltsRole, BoltsGrade, BoltsType, StrutData.Cleat.Rotation, 0, 2, 1, StrutData.BoltDiameter, CleatsCS)
+                    OtherCleatBolt.AssemblyLocation = eAssembleLocation.eSelected
+                    OtherCleatBolt.BoltSet = BoltsAssembly
+                    OtherCleatBolt.SetHoleTolerance(2, True)
                     BoltsAR = ThisJoint.CreateObjectsArray
                     BoltsAR.Add(OtherCleat)
                     BoltsAR.Add(VerticalR)
-                    FinPlateCleatBolt.Connect(BoltsAR, eAssembleLocation.eSelected)
-                    m_ResultObjects.Add(FinPlateCleatBolt)
+                    OtherCleatBolt.Connect(BoltsAR, eAssembleLocation.eSelected)
+                    m_ResultObjects.Add(OtherCleatBolt)
                 End If
 
                 ' This mirrors the first end, with +Y shifts because the second cleat faces back
@@ -1143,25 +1143,25 @@ Partial Public Class UltraVRatColumn
                         OriginPnt.setFrom(CleatsCS.Origin)
                         OriginPnt.Add(TansVect)
                         CleatsCS.Origin = OriginPnt
-                        SecondEndFinPlateHole = OtherCleat.CreateHolePattern(HolesWithinStrutRole, eHoleType.eRound, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eBeginExtremity, CleatsCS)
-                        SecondEndFinPlateHole.SetRectangularArrangerInfo(StrutData.Cleat.Rotation, StrutData.CSRotation, 2, 2)
+                        SecondEndCleatHole = OtherCleat.CreateHolePattern(HolesWithinStrutRole, eHoleType.eRound, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eBeginExtremity, CleatsCS)
+                        SecondEndCleatHole.SetRectangularArrangerInfo(StrutData.Cleat.Rotation, StrutData.CSRotation, 2, 2)
                     Else
                         TansVect.Multiply(StrutData.CSRotation)
                         OriginPnt.setFrom(CleatsCS.Origin)
                         OriginPnt.Add(TansVect)
                         CleatsCS.Origin = OriginPnt
-                        SecondEndFinPlateHole = OtherCleat.CreateHolePattern(HolesWithinStrutRole, eHoleType.eRound, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eBeginExtremity, CleatsCS)
-                        SecondEndFinPlateHole.SetRectangularArrangerInfo(StrutData.Cleat.Rotation, 0, 2, 1)
+                        SecondEndCleatHole = OtherCleat.CreateHolePattern(HolesWithinStrutRole, eHoleType.eRound, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eBeginExtremity, CleatsCS)
+                        SecondEndCleatHole.SetRectangularArrangerInfo(StrutData.Cleat.Rotation, 0, 2, 1)
                     End If
 
                 ElseIf FactoryAssembledVRCleats = True Then
-                    SecondEndFinPlateHole = OtherCleat.CreateHolePattern(HolesWithinStrutRole, eHoleType.eRound, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eBeginExtremity, CleatsCS)
-                    SecondEndFinPlateHole.SetRectangularArrangerInfo(StrutData.Cleat.Rotation, 0, 2, 1)
+                    SecondEndCleatHole = OtherCleat.CreateHolePattern(HolesWithinStrutRole, eHoleType.eRound, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eBeginExtremity, CleatsCS)
+                    SecondEndCleatHole.SetRectangularArrangerInfo(StrutData.Cleat.Rotation, 0, 2, 1)
                 End If
                 ' This stays Nothing when the second end has no gap and the cleats are not factory
                 ' assembled.
-                If (Not SecondEndFinPlateHole Is Nothing) Then
-                    m_ResultObjects.Add(SecondEndFinPlateHole)
+                If (Not SecondEndCleatHole Is Nothing) Then
+                    m_ResultObjects.Add(SecondEndCleatHole)
                 End If
             End If
         Else

@@ -73,20 +73,20 @@ Partial Public Class UltraVRatColumn
             Arm_Start.Add(Vec3d1)
             Arm_End.Add(Vec3d1)
         End If
-        ' Despite its name, True does not skip Cleat1. It selects the dropped cleat section with a
-        ' notch, and adds D_thickness1 to PointB and to the shortening instead of to Arm_Start.
+        ' True selects the dropped cleat section for Cleat1, with a notch, and adds D_thickness1
+        ' to PointB and to the shortening instead of to Arm_Start.
         ' False selects the standard cleat. Check depth example: Height 200, GaugeLine1 50,
         ' GaugeLine2 60 gives 200 - 50 - 30 - 3 = 117.
-        Dim b_DoNotCreateCleat1 As Boolean = False
+        Dim b_DroppedCleat1 As Boolean = False
         ' Opposite default to the first flag: it starts True and is cleared for an eaves hanger or
         ' when the NextRail flange check passes. True selects the dropped cleat at the NextRail
         ' end.
-        Dim b_DoNotCreateCleat2 As Boolean = True
+        Dim b_DroppedCleat2 As Boolean = True
         If Not CheckRailFlange(CS, Rail, Arm_End, m_RailData.Height - m_RailData.GaugeLine1 - (m_RailData.GaugeLine2 / 2) - 3, 3) Then
-            b_DoNotCreateCleat1 = True
+            b_DroppedCleat1 = True
         End If
         If IsEavesHanger OrElse CheckRailFlange(CS, NextRail, Arm_Start, m_RailData.Height - m_RailData.GaugeLine1 - (m_RailData.GaugeLine2 / 2) - 3, 3) Then
-            b_DoNotCreateCleat2 = False
+            b_DroppedCleat2 = False
         End If
         ' Both stay False throughout, so a dropped cleat is always created whenever one is
         ' selected.
@@ -95,14 +95,14 @@ Partial Public Class UltraVRatColumn
         Dim D_thickness1 As Double = GetRailThickness(Rail, m_ManufacturerName)
         Dim D_thickness2 As Double = GetRailThickness(NextRail, m_ManufacturerName)
 
-        If b_DoNotCreateCleat1 = False Then
+        If b_DroppedCleat1 = False Then
             Vec3d1.setFrom(CS.YAxis)
             ' With the standard cleat the strut end moves off Rail by the rail thickness here; the
             ' dropped case adds it to PointB and to the shortening instead.
             Vec3d1.Multiply(D_thickness1)
             Arm_Start.Add(Vec3d1)
         End If
-        If b_DoNotCreateCleat2 Then
+        If b_DroppedCleat2 Then
             Vec3d1.setFrom(CS.YAxis)
             Vec3d1.Normalize()
             Vec3d1.Multiply(D_thickness2)
@@ -144,7 +144,7 @@ Partial Public Class UltraVRatColumn
         Dim PointE As New Point3d
         PointB.setFrom(Arm_Start)
 
-        If b_DoNotCreateCleat1 Then
+        If b_DroppedCleat1 Then
 
             Vec3d1.setFrom(CS.YAxis)
             Vec3d1.Normalize()
@@ -187,7 +187,7 @@ Partial Public Class UltraVRatColumn
         RoofAntiSagBase1.EnableBeamAttributes(m_LeftStrutEndCleatRole)
         m_RightStrutEndCleatRole = ConstructRole(EndCleatModelRoleName & "#8" & CStr(m_RailCount), eClassType.StraightBeam, False)
         RoofAntiSagBase1.EnableBeamAttributes(m_RightStrutEndCleatRole)
-        If b_DoNotCreateCleat1 Then
+        If b_DroppedCleat1 Then
             If b_DoNotCreateEndClip1 = False Then
                 If IsCSection = False Then
                     Vec3d1.setFrom(CS.YAxis)
@@ -275,7 +275,7 @@ Partial Public Class UltraVRatColumn
 
         Dim Plane1 As New plane
         Point3d1.setFrom(Arm_End)
-        If b_DoNotCreateCleat2 Then
+        If b_DroppedCleat2 Then
 
             Vec3d1.setFrom(CS.YAxis)
             Vec3d1.Normalize()
@@ -347,7 +347,7 @@ Partial Public Class UltraVRatColumn
 
             ' Cleat2 is only assigned in this non-eaves branch, so every later use of Cleat2 has
             ' to stay behind IsEavesHanger = False.
-            If b_DoNotCreateCleat2 Then
+            If b_DroppedCleat2 Then
                 If b_DoNotCreateEndClip2 = False Then
                     If IsCSection = False Then
                         Vec3d1.setFrom(CS.YAxis)
@@ -466,7 +466,7 @@ Partial Public Class UltraVRatColumn
         ' cleat, non-C section, EndGap 5 puts the plane 10 past the EndPoint.
         Vec3d1.setFrom(CS.YAxis)
         Vec3d1.Normalize()
-        If b_DoNotCreateCleat1 Then
+        If b_DroppedCleat1 Then
             If IsCSection Then
                 Vec3d1.Multiply(D_thickness1 + StrutData.EndGap + StrutData.CSRotation)
             Else
@@ -498,7 +498,7 @@ Partial Public Class UltraVRatColumn
             Vec3d1.Multiply(-StrutData.Cleat.Rotation)
         Else
 
-            If b_DoNotCreateCleat2 Then
+            If b_DroppedCleat2 Then
                 If IsCSection = True Then
                     Vec3d1.Multiply(-(D_thickness2 + StrutData.EndGap + StrutData.CSRotation))
                 Else
@@ -584,7 +584,7 @@ Partial Public Class UltraVRatColumn
         CS_Cleat1.setFrom(CS)
         CS_Cleat1.Origin = Arm_Start
 
-        If b_DoNotCreateCleat1 Then
+        If b_DroppedCleat1 Then
 
             If IsCSection Then
                 Vec3d1.Create(-StrutData.Cleat.Offset, (D_thickness1 + StrutData.CSRotation + StrutData.EndGap) + StrutData.Cleat.Rotation, StrutData.Cleat.CSRotation + (m_RailData.GaugeLine2 / 2) - StrutData.BoltCSRotation)
@@ -748,7 +748,7 @@ Partial Public Class UltraVRatColumn
             CS_Cleat1.setFrom(CS)
             CS_Cleat1.Origin = Arm_End
 
-            If b_DoNotCreateCleat2 Then
+            If b_DroppedCleat2 Then
                 If IsCSection Then
                     Vec3d1.Create(-StrutData.Cleat.Offset, (-(D_thickness2) - StrutData.CSRotation) - StrutData.EndGap - StrutData.Cleat.Rotation, StrutData.Cleat.CSRotation + (m_RailData.GaugeLine2 / 2) - StrutData.BoltCSRotation)
 
