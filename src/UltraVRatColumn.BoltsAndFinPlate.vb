@@ -212,11 +212,11 @@ Partial Public Class UltraVRatColumn
         ltPoint.TransformBy(BasCS.Matrix3d.Inverse)
         Dim ltWidth As Double
         ltWidth = Math.Abs(ltPoint.z)
-        Dim t24Width As Double
+        Dim PlateLength As Double
 
         ' Plate length, e.g. ltWidth 20, Height 100, GaugeLine1 30, GaugeLine2 40, CSRotation 10,
         ' end distance 35 gives 20+(100-30-20-10)+35 = 95.
-        t24Width = (ltWidth _
+        PlateLength = (ltWidth _
             + (m_RailData.Height _
                     - m_RailData.GaugeLine1 _
                     - (m_RailData.GaugeLine2 / 2) _
@@ -226,7 +226,7 @@ Partial Public Class UltraVRatColumn
         ltVector.setFrom(BasCS.ZAxis())
         ltVector.Normalize()
         ' With the numbers above, the origin moves (95-40)/2 = 27.5 along Z.
-        ltVector.Multiply(((t24Width - (2 * ltWidth)) / 2))
+        ltVector.Multiply(((PlateLength - (2 * ltWidth)) / 2))
         ltPoint.Add(ltVector)
         ltCS.Origin() = (ltPoint)
         ' Turns the plate a quarter turn about Y, in the direction set by the hand.
@@ -238,7 +238,7 @@ Partial Public Class UltraVRatColumn
         ' The rail count in the role name gives each rail its own fin plate role.
         m_FinPlateRole = ASBaseLibrary.ConstructionHelpers.ConstructRole(FinPlateRoleName & "#9" & m_RailCount, eClassType.Plate, False)
         Dim finPlate As AstSTEELAUTOMATIONLib.plate
-        finPlate = ASBaseLibrary.CreateASObjects.CreateRectangularPlate((m_FinPlateRole), (VRatColumnPlateWidth), (t24Width), VRatColumnPlateThickness, (ltCS))
+        finPlate = ASBaseLibrary.CreateASObjects.CreateRectangularPlate((m_FinPlateRole), (VRatColumnPlateWidth), (PlateLength), VRatColumnPlateThickness, (ltCS))
         finPlate.Material = (FinPlateMaterial)
         finPlate.Coating = (FinPlateCoating)
         finPlate.Denotation = (FinPlateName)
@@ -256,26 +256,26 @@ Partial Public Class UltraVRatColumn
         ltVector.Normalize()
         ' Bolt row sits the end distance plus half of strutData.Cleat.Rotation short of the plate
         ' length, measured from the column hit point. The same value is passed to the bolt group.
-        ltVector.Multiply((t24Width - VRatColumnPlateEndDistance - (strutData.Cleat.Rotation / 2)))
+        ltVector.Multiply((PlateLength - VRatColumnPlateEndDistance - (strutData.Cleat.Rotation / 2)))
         ltPoint.Add(ltVector)
         ltCS.Origin() = (ltPoint)
         ltBolt = ThisJoint.CreateBoltInfinitMid((m_BoltsRole), (BoltsGrade), (BoltsType), (strutData.Cleat.Rotation), (0), (2), (1), strutData.BoltDiameter, (ltCS))
         ltBolt.AssemblyLocation = (eAssembleLocation.eAssembleFac)
         ltBolt.BoltSet = (BoltsAssembly)
         ltBolt.SetHoleTolerance(2, True)
-        Dim m_vObjects As AstSTEELAUTOMATIONLib.AstObjectsArr
-        m_vObjects = ThisJoint.CreateObjectsArray
-        m_vObjects.Add(strut)
-        m_vObjects.Add(finPlate)
+        Dim BoltObjects As AstSTEELAUTOMATIONLib.AstObjectsArr
+        BoltObjects = ThisJoint.CreateObjectsArray
+        BoltObjects.Add(strut)
+        BoltObjects.Add(finPlate)
         ' The bolt joins the strut and the fin plate only; the column is joined by the weld.
-        ltBolt.Connect(m_vObjects, (eAssembleLocation.eAssembleFac))
+        ltBolt.Connect(BoltObjects, (eAssembleLocation.eAssembleFac))
         m_ResultObjects.Add(ltBolt)
         '----------------------------------------------------------------------------
         Dim ltWeld As AstSTEELAUTOMATIONLib.Weld
-        Dim m_MemberObjs2 As AstSTEELAUTOMATIONLib.AstObjectsArr
-        m_MemberObjs2 = ThisJoint.CreateObjectsArray
-        m_MemberObjs2.Add((finPlate))
-        m_MemberObjs2.Add(m_SupportingColumn)
+        Dim WeldObjects As AstSTEELAUTOMATIONLib.AstObjectsArr
+        WeldObjects = ThisJoint.CreateObjectsArray
+        WeldObjects.Add((finPlate))
+        WeldObjects.Add(m_SupportingColumn)
         ltCS.setFrom(BasCS)
         ltCS.Origin = CRPoint
         ltWeld = ThisJoint.CreateWeld((m_WeldsRole), (UpperWeldType), UpperWeldSize, (CRPoint), (ltCS))
@@ -285,7 +285,7 @@ Partial Public Class UltraVRatColumn
         ltWeld.ChangeSeamType((eWeldSeam.eWeldSeamTraceBegin), (UpperWeldType), (UpperWeldSurfaceShape), (UpperWeldPreparation), FinPlateWeldSize, VRatColumnPlateThickness)
         ltWeld.ChangeSeamType((eWeldSeam.eWeldSeamTraceEnd), (LowerWeldType), (LowerWeldSurfaceShape), (LowerWeldPreparation), FinPlateWeldSize, VRatColumnPlateThickness)
         ltWeld.ChangeWeldInfos(WeldSingleLength, 1, WeldText)
-        ltWeld.Connect(m_MemberObjs2, (eAssembleLocation.eAssembleFac))
+        ltWeld.Connect(WeldObjects, (eAssembleLocation.eAssembleFac))
         m_ResultObjects.Add(ltWeld)
     End Sub
 End Class

@@ -253,21 +253,21 @@ Partial Public Class UltraVRatColumn
 		Dim sSearchString As String
 		odbcTbl.SetCurrent("AstorRules.UK_SPT_CR_Accessories_Stds")
 		Dim sSearchCriteria4 As Integer 'Rail fixing face
-		Dim sSearchCriteria5 As String 'Name/section if at column fixing face
+		Dim sSearchCriteria3 As String 'Name/section if at column fixing face
 		'Code index
 		'1 = Vertical
 		'2 = Fixing ref
 		'3 = Fixing section
 		'4 = Fixing face
 		sSearchCriteria4 = 0
-		sSearchCriteria5 = "None"
+		sSearchCriteria3 = "None"
 		If VRatColumnFixingMethod = "RailCleat" Then
 			If VRatColumnFixingFace = "Narrow" Then
 				sSearchString = "Side_VR"
 				sSearchCriteria4 = 1
 			Else
 				sSearchString = "Side_VR"
-				sSearchCriteria5 = VerticalRailPCRSection
+				sSearchCriteria3 = VerticalRailPCRSection
 				sSearchCriteria4 = 3
 			End If
 		Else
@@ -283,8 +283,8 @@ Partial Public Class UltraVRatColumn
 		' section. The fixing face in column 4 is only searched when column 3 is "None".
 		odbcTbl.AddSearchCriteria(1, m_RailData.StandardKEY)
 		odbcTbl.AddSearchCriteria(2, sSearchString)
-		odbcTbl.AddSearchCriteria(3, sSearchCriteria5)
-		If sSearchCriteria5 = "None" Then
+		odbcTbl.AddSearchCriteria(3, sSearchCriteria3)
+		If sSearchCriteria3 = "None" Then
 			odbcTbl.AddSearchCriteria(4, sSearchCriteria4)
 		End If
 		Dim RowIdx As Object = odbcTbl.Search
