@@ -115,7 +115,7 @@ Partial Public Class UltraVRatColumn
         Dim ltAxis As New ASBaseLibrary.Axis
         Dim ltAxis2 As ASBaseLibrary.Axis
         ltAxis = New ASBaseLibrary.Axis(thisCS.YAxis, refPoint)
-        ltAxis.IntersectWithBeam(thisRail, basept, 0, True, False)
+        ltAxis.IntersectWithBeam(thisRail, basept, eBodyContext.eNormal, True, False)
         Dim vDist As Double
         vDist = refPoint.DistanceTo(basept)
         RefPt.setFrom(refPoint)
@@ -124,7 +124,7 @@ Partial Public Class UltraVRatColumn
         RefVec.Multiply(dist)
         RefPt.Add(RefVec)
         ltAxis2 = New ASBaseLibrary.Axis(thisCS.YAxis, RefPt)
-        ltAxis2.IntersectWithBeam(thisRail, basept, 0, True, False)
+        ltAxis2.IntersectWithBeam(thisRail, basept, eBodyContext.eNormal, True, False)
         zdist = RefPt.DistanceTo(basept)
         If Math.Abs(vDist - zdist) < EPS Then
             CheckRailFlange = True
@@ -162,7 +162,7 @@ Partial Public Class UltraVRatColumn
         ltvec.Multiply(-1)
         ltAxis2.Direction.setFrom(ltvec)
         ltAxis2.Origin.setFrom(refP)
-        If Not ltAxis2.IntersectWithBeam(CRmember, refP, 3) Then
+        If Not ltAxis2.IntersectWithBeam(CRmember, refP, eBodyContext.AS_REAL_BODY_CONTEXT) Then
             Throw New ASBaseLibrary.CancelRuleException
         End If
         refP2.TransformBy((m_SystemCS.Matrix3d.Inverse))
@@ -205,7 +205,7 @@ Partial Public Class UltraVRatColumn
         Dim laxis2 As New ASBaseLibrary.Axis(BasCS.ZAxis, ltPoint), CRPoint As New DSCGEOMCOMLib.Point3d
         ' The Z axis through the plate point must hit the column. Its hit point anchors the bolt
         ' and the weld below.
-        If laxis2.IntersectWithBeam(column, CRPoint, 0, True, False) = False Then
+        If laxis2.IntersectWithBeam(column, CRPoint, eBodyContext.eNormal, True, False) = False Then
             Throw New ASBaseLibrary.CancelRuleException(" Fin plate is not intersecting the supporting column. ")
         End If
         ltPoint.setFrom(CRPoint)

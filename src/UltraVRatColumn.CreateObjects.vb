@@ -139,15 +139,14 @@ Partial Public Class UltraVRatColumn
 			ReDim m_StrutFixingBoltsRight(Math.Max(m_LeftSideRails.Count, m_RightSideRails.Count))
 			'Check for restrictions on rail selections for cold rolled even
 			'though this check will be done through attributes
-			If Left(CStr(m_RailData.StandardKEY), 8) = "Ultra_BM" Then
+			If Left(m_RailData.StandardKEY, 8) = "Ultra_BM" Then
 				IsCSection = True
 			Else
 				IsCSection = False
 				Dim pStrutRail As StraightBeam = m_SideRails(0)
-				Dim sErrorMessage As String = _
+				Throw New CancelRuleException( _
 				DatabaseUtilities.GetGUIString(83039) & " " & _
-				pStrutRail.getProfType().getSectionName() & " " & DatabaseUtilities.GetGUIString(83040)
-				Throw New CancelRuleException(sErrorMessage)
+				pStrutRail.getProfType().getSectionName() & " " & DatabaseUtilities.GetGUIString(83040))
 			End If
 			Me.CreateAllRoles()
 			CreateUltraVRCObjects()

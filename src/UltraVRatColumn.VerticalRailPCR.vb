@@ -126,7 +126,7 @@ Partial Public Class UltraVRatColumn
             Vec3d1.Multiply(-m_RailData.GaugeLine2 / 2)
             Point3d1.Add(Vec3d1)
 
-            D_EndClipThickness_Base = GetRailCleatThickness(m_StrutFixingBolts(CInt(m_RailCount)), Point3d1, b1stRailCleat, b2ndRailCleat, D_BoltCSRotation_On_Base)
+            D_EndClipThickness_Base = GetRailCleatThickness(m_StrutFixingBolts(m_RailCount), Point3d1, b1stRailCleat, b2ndRailCleat, D_BoltCSRotation_On_Base)
 
             If IsEavesHanger = False Then
                 Point3d1.setFrom(Arm_End)
@@ -135,7 +135,7 @@ Partial Public Class UltraVRatColumn
                 Vec3d1.Multiply(-m_RailData.GaugeLine2 / 2)
                 Point3d1.Add(Vec3d1)
 
-                D_EndClipThickness_EndPoint = GetRailCleatThickness(m_StrutFixingBolts(CInt(m_RailCount + 1)), Point3d1, b1stRailCleat, b2ndRailCleat, D_BoltCSRotation_On_Base)
+                D_EndClipThickness_EndPoint = GetRailCleatThickness(m_StrutFixingBolts(m_RailCount + 1), Point3d1, b1stRailCleat, b2ndRailCleat, D_BoltCSRotation_On_Base)
             End If
 
         End If
@@ -528,7 +528,7 @@ Partial Public Class UltraVRatColumn
         Dim ObjArr As AstObjectsArr
         ObjArr = ThisJoint.CreateObjectsArray()
 
-        Dim NoOfBolt_Y As Integer = CInt(StrutData.NumberOfBolts_Y)
+        Dim NoOfBolt_Y As Integer = StrutData.NumberOfBolts_Y
         'compute bolt points
         'Cleat end holes
 
@@ -550,7 +550,7 @@ Partial Public Class UltraVRatColumn
         Dim CleatHoles As Hole
         ' Holes are only made when both left and right fixing bolts exist at this rail index. Two
         ' holes of BoltDiameter + 2 (12 gives 14) sit HolesPitch_X apart in one row.
-        If m_StrutFixingBoltsLeft(CInt(m_RailCount)) IsNot Nothing AndAlso m_StrutFixingBoltsRight(CInt(m_RailCount)) IsNot Nothing Then
+        If m_StrutFixingBoltsLeft(m_RailCount) IsNot Nothing AndAlso m_StrutFixingBoltsRight(m_RailCount) IsNot Nothing Then
 
             RoleNotvisible = ConstructRole("Not_Visible", eClassType.Hole, False)
 
@@ -569,10 +569,10 @@ Partial Public Class UltraVRatColumn
             Point3d1.setFrom(Arm_End)
             Point3d1.Add(Vec3d1)
             CS_Cleat1.Origin = Point3d1
-            NoOfBolt_Y = CInt(StrutData.NumberOfBolts_Y)
+            NoOfBolt_Y = StrutData.NumberOfBolts_Y
             CS_Cleat1.RotateCSAroundX(PI / 2)
 
-            If m_StrutFixingBoltsLeft(CInt(m_RailCount + 1)) IsNot Nothing AndAlso m_StrutFixingBoltsRight(CInt(m_RailCount + 1)) IsNot Nothing Then
+            If m_StrutFixingBoltsLeft(m_RailCount + 1) IsNot Nothing AndAlso m_StrutFixingBoltsRight(m_RailCount + 1) IsNot Nothing Then
                 RoleNotvisible = ConstructRole("Not_Visible", eClassType.Hole, False)
                 CleatHoles = Cleat2.CreateHolePattern(RoleNotvisible, eHoleType.eHoleRound, ePatternArranger.eRectangularArrangement, StrutData.BoltDiameter + 2, eBeamEnd.eUnknown, CS_Cleat1)
                 CleatHoles.SetRectangularArrangerInfo(StrutData.HolesPitch_X, 0, 2, 1)
