@@ -23,19 +23,19 @@ Partial Public Class UltraVRatColumn
                                         Optional ByVal IsEavesHanger As Boolean = False)
 
         Dim SideCS As New CS3d
-        Dim TansVect As New Vector3d
+        Dim TransVect As New Vector3d
         Dim OriginPnt As New Point3d
 
 
         SideCS.setFrom(m_SystemCS)
-        TansVect.setFrom(SideCS.XAxis)
-        TansVect.Normalize()
-        TansVect.Multiply(SettingOut)
+        TransVect.setFrom(SideCS.XAxis)
+        TransVect.Normalize()
+        TransVect.Multiply(SettingOut)
         OriginPnt.setFrom(SideCS.Origin)
-        OriginPnt.Add(TansVect)
+        OriginPnt.Add(TransVect)
         SideCS.Origin = OriginPnt
-        TansVect.Create(0, 0, m_RailData.Height / -2)
-        SideCS.TranslateCS(TansVect)
+        TransVect.Create(0, 0, m_RailData.Height / -2)
+        SideCS.TranslateCS(TransVect)
 
         Dim SL As New Point3d
         Dim ER As New Point3d
@@ -109,13 +109,13 @@ Partial Public Class UltraVRatColumn
         ' Both end points drop by GaugeLine2 / 2, so the eaves case continues from the same
         ' mid-gauge height as the rail-to-rail case. In the example above that is 100 - 30 = 70.
         If IsEavesHanger = True Then
-            TansVect.setFrom(SideCS.ZAxis)
-            TansVect.Normalize()
-            TansVect.Multiply(m_RailData.GaugeLine2 / -2)
+            TransVect.setFrom(SideCS.ZAxis)
+            TransVect.Normalize()
+            TransVect.Multiply(m_RailData.GaugeLine2 / -2)
 
-            SL.Add(TansVect)
+            SL.Add(TransVect)
 
-            ER.Add(TansVect)
+            ER.Add(TransVect)
         End If
 
         Dim IsGapNeeded As Boolean = False
@@ -146,15 +146,15 @@ Partial Public Class UltraVRatColumn
         ' itself differs by GapThickness between the two cases, and the later bolts, notches and
         ' rail start all take their position from SL.
         If IsGapNeeded = False Then
-            TansVect.setFrom(SideCS.YAxis)
-            TansVect.Multiply(GapThickness)
-            SL.Add(TansVect)
+            TransVect.setFrom(SideCS.YAxis)
+            TransVect.Multiply(GapThickness)
+            SL.Add(TransVect)
         End If
 
         If IsOtherGapNeeded = True Then
-            TansVect.setFrom(SideCS.YAxis)
-            TansVect.Multiply(OtherGapThickness)
-            ER.Add(TansVect)
+            TransVect.setFrom(SideCS.YAxis)
+            TransVect.Multiply(OtherGapThickness)
+            ER.Add(TransVect)
         End If
 
         Dim SLCleatThickness As Double
@@ -179,33 +179,33 @@ Partial Public Class UltraVRatColumn
         TopLeft.setFrom(SL)
 
         If IsGapNeeded = True Then
-            TansVect.setFrom(SideCS.YAxis)
-            TansVect.Normalize()
-            TansVect.Multiply(GapThickness)
-            TopLeft.Add(TansVect)
+            TransVect.setFrom(SideCS.YAxis)
+            TransVect.Normalize()
+            TransVect.Multiply(GapThickness)
+            TopLeft.Add(TransVect)
         End If
 
-        TansVect.setFrom(SideCS.XAxis)
-        TansVect.Normalize()
+        TransVect.setFrom(SideCS.XAxis)
+        TransVect.Normalize()
         If VRatColumnChangeHanding = True Then
-            TansVect.Multiply(StrutData.Cleat.Offset)
+            TransVect.Multiply(StrutData.Cleat.Offset)
         Else
-            TansVect.Multiply(-StrutData.Cleat.Offset)
+            TransVect.Multiply(-StrutData.Cleat.Offset)
         End If
-        TopLeft.Add(TansVect)
+        TopLeft.Add(TransVect)
 
-        TansVect.setFrom(SideCS.ZAxis)
-        TansVect.Normalize()
-        TansVect.Multiply(StrutData.Cleat.Lenght - (m_RailData.GaugeLine2 / 2) - StrutData.BoltCSRotation)
-        TopLeft.Add(TansVect)
+        TransVect.setFrom(SideCS.ZAxis)
+        TransVect.Normalize()
+        TransVect.Multiply(StrutData.Cleat.Lenght - (m_RailData.GaugeLine2 / 2) - StrutData.BoltCSRotation)
+        TopLeft.Add(TransVect)
 
         TopRight.setFrom(TopLeft)
 
-        ' TansVect still carries the Z direction just used. After renormalising, TopRight lies one
+        ' TransVect still carries the Z direction just used. After renormalising, TopRight lies one
         ' Cleat.Lenght back from TopLeft along that line.
-        TansVect.Normalize()
-        TansVect.Multiply(StrutData.Cleat.Lenght * -1)
-        TopRight.Add(TansVect)
+        TransVect.Normalize()
+        TransVect.Multiply(StrutData.Cleat.Lenght * -1)
+        TopRight.Add(TransVect)
         Dim CleatsCS As New CS3d
 
         CleatsCS.setFrom(SideCS)
@@ -241,11 +241,11 @@ Partial Public Class UltraVRatColumn
             Else
                 ' Without a gap the standard cleat is pushed along +Y by the thickness from
                 ' GetRailCleatThickness. The dropped cleat in the gap case gets no such shift.
-                TansVect.setFrom(SideCS.YAxis)
-                TansVect.Normalize()
-                TansVect.Multiply(SLCleatThickness)
-                TopLeft.Add(TansVect)
-                TopRight.Add(TansVect)
+                TransVect.setFrom(SideCS.YAxis)
+                TransVect.Normalize()
+                TransVect.Multiply(SLCleatThickness)
+                TopLeft.Add(TransVect)
+                TopRight.Add(TransVect)
                 If VRatColumnChangeHanding = True Then
                     EndCleatBeam = ThisJoint.CreateStraightBeam(StrutData.Cleat.ClassName,
                                                                 StrutData.Cleat.SectionName,
@@ -288,28 +288,28 @@ Partial Public Class UltraVRatColumn
 
                 TopLeft.setFrom(ER)
 
-                TansVect.setFrom(SideCS.XAxis)
-                TansVect.Normalize()
+                TransVect.setFrom(SideCS.XAxis)
+                TransVect.Normalize()
                 If VRatColumnChangeHanding = True Then
-                    TansVect.Multiply(StrutData.Cleat.Offset)
+                    TransVect.Multiply(StrutData.Cleat.Offset)
                 Else
-                    TansVect.Multiply(-StrutData.Cleat.Offset)
+                    TransVect.Multiply(-StrutData.Cleat.Offset)
                 End If
-                TopLeft.Add(TansVect)
+                TopLeft.Add(TransVect)
 
-                TansVect.setFrom(SideCS.ZAxis)
-                TansVect.Normalize()
-                TansVect.Multiply(m_RailData.Height - m_RailData.GaugeLine1 - m_RailData.GaugeLine2 / 2 - StrutData.Cleat.CSRotation + 30)
-                TopLeft.Add(TansVect)
+                TransVect.setFrom(SideCS.ZAxis)
+                TransVect.Normalize()
+                TransVect.Multiply(m_RailData.Height - m_RailData.GaugeLine1 - m_RailData.GaugeLine2 / 2 - StrutData.Cleat.CSRotation + 30)
+                TopLeft.Add(TransVect)
 
                 TopRight.setFrom(TopLeft)
 
-                TansVect.Normalize()
+                TransVect.Normalize()
                 ' The ridge cleat starts 30 above the upper web bolt, and TopRight runs 30 +
                 ' Cleat.Rotation + 30 back from it. That leaves 30 beyond each of the two web
                 ' bolts placed Cleat.Rotation apart. With Cleat.Rotation 50 the cleat is 110 long.
-                TansVect.Multiply(-30 - StrutData.Cleat.Rotation - 30)
-                TopRight.Add(TansVect)
+                TransVect.Multiply(-30 - StrutData.Cleat.Rotation - 30)
+                TopRight.Add(TransVect)
 
                 CleatsCS.setFrom(SideCS)
                 CleatsCS.RotateCSAroundZ(-PI / 2)
@@ -351,11 +351,11 @@ Partial Public Class UltraVRatColumn
 
                 ' The second end mirrors the first along Y, so every offset here is negative.
                 If IsOtherGapNeeded = True Then
-                    TansVect.setFrom(SideCS.YAxis)
-                    TansVect.Normalize()
-                    TansVect.Multiply(-OtherGapThickness)
-                    TopLeft.Add(TansVect)
-                    TopRight.Add(TansVect)
+                    TransVect.setFrom(SideCS.YAxis)
+                    TransVect.Normalize()
+                    TransVect.Multiply(-OtherGapThickness)
+                    TopLeft.Add(TransVect)
+                    TopRight.Add(TransVect)
 
                     If VRatColumnChangeHanding = True Then
                         OtherCleat = ThisJoint.CreateStraightBeam(StrutData.DroppedCleatClassName,
@@ -370,11 +370,11 @@ Partial Public Class UltraVRatColumn
                     End If
                 Else
 
-                    TansVect.setFrom(SideCS.YAxis)
-                    TansVect.Normalize()
-                    TansVect.Multiply(-ERCleatThickness)
-                    TopLeft.Add(TansVect)
-                    TopRight.Add(TansVect)
+                    TransVect.setFrom(SideCS.YAxis)
+                    TransVect.Normalize()
+                    TransVect.Multiply(-ERCleatThickness)
+                    TopLeft.Add(TransVect)
+                    TopRight.Add(TransVect)
                     If VRatColumnChangeHanding = True Then
                         OtherCleat = ThisJoint.CreateStraightBeam(StrutData.Cleat.ClassName,
                                                                   StrutData.Cleat.SectionName,
@@ -430,9 +430,9 @@ Partial Public Class UltraVRatColumn
 
                     CleatsCS.setFrom(SideCS)
                     CleatsCS.Origin = SL
-                    TansVect.Create(If(VRatColumnChangeHanding, 1, -1) * StrutData.Cleat.Offset, GapThickness, _
+                    TransVect.Create(If(VRatColumnChangeHanding, 1, -1) * StrutData.Cleat.Offset, GapThickness, _
                             StrutData.Cleat.Lenght - (m_RailData.GaugeLine2 / 2) - StrutData.BoltCSRotation)
-                    CleatsCS.TranslateCS(TansVect)
+                    CleatsCS.TranslateCS(TransVect)
                     CleatsCS.RotateCSAroundY(PI / 2)
 
                     ' This is a 21 by 15 rectangle in the rotated cleat CS. The second end uses
@@ -464,9 +464,9 @@ Partial Public Class UltraVRatColumn
 
                         CleatsCS.setFrom(SideCS)
                         CleatsCS.Origin = ER
-                        TansVect.Create(If(VRatColumnChangeHanding, 1, -1) * StrutData.Cleat.Offset, -OtherGapThickness, _
+                        TransVect.Create(If(VRatColumnChangeHanding, 1, -1) * StrutData.Cleat.Offset, -OtherGapThickness, _
                                 StrutData.Cleat.Lenght - (m_RailData.GaugeLine2 / 2) - StrutData.BoltCSRotation)
-                        CleatsCS.TranslateCS(TansVect)
+                        CleatsCS.TranslateCS(TransVect)
                         CleatsCS.RotateCSAroundY(PI / 2)
 
                         PCSPnt1.Create(0, 0, 0)
@@ -505,7 +505,7 @@ Partial Public Class UltraVRatColumn
 
                 CleatsCS.RotateCSAroundY(PI / 2)
 
-                EndCleatBeam.getRefAxisWCS(eProfRefAxis.eLeft_InnerToe, OriginPnt, TansVect)
+                EndCleatBeam.getRefAxisWCS(eProfRefAxis.eLeft_InnerToe, OriginPnt, TransVect)
 
                 Dim TL As Point3d
                 Dim OriginPnt3 As Point3d
@@ -515,11 +515,11 @@ Partial Public Class UltraVRatColumn
                 OriginPnt3 = New Point3d
                 RefAxisVect = New Vector3d
                 TL.setFrom(OriginPnt)
-                TL.Add(TansVect)
+                TL.Add(TransVect)
                 OriginPnt3 = GeometryHelpers.RelativePoint(OriginPnt, TL, 0.5)
                 RefAxisVect.setFrom(SideCS.ZAxis)
                 RefAxisVect.Normalize()
-                RefAxisVect.Multiply(TansVect.Length / -2)
+                RefAxisVect.Multiply(TransVect.Length / -2)
                 ' This takes the midpoint of the inner-toe axis and moves it down half the axis
                 ' length. The cleat lies along Z, so the point lands on its lowest end, where the
                 ' triangular corner cut starts.
@@ -559,14 +559,14 @@ Partial Public Class UltraVRatColumn
                     ' at the other end.
                     CleatsCS.RotateCSAroundX(PI)
 
-                    OtherCleat.getRefAxisWCS(eProfRefAxis.eLeft_InnerToe, OriginPnt, TansVect)
+                    OtherCleat.getRefAxisWCS(eProfRefAxis.eLeft_InnerToe, OriginPnt, TransVect)
 
                     TL.setFrom(OriginPnt)
-                    TL.Add(TansVect)
+                    TL.Add(TransVect)
                     OriginPnt3 = GeometryHelpers.RelativePoint(OriginPnt, TL, 0.5)
                     RefAxisVect.setFrom(SideCS.ZAxis)
                     RefAxisVect.Normalize()
-                    RefAxisVect.Multiply(TansVect.Length / -2)
+                    RefAxisVect.Multiply(TransVect.Length / -2)
                     OriginPnt3.Add(RefAxisVect)
 
                     CleatsCS.Origin = OriginPnt3
@@ -612,39 +612,39 @@ Partial Public Class UltraVRatColumn
             RailProfileDepth = 0
         End If
 
-        TansVect.setFrom(SideCS.XAxis)
-        TansVect.Normalize()
+        TransVect.setFrom(SideCS.XAxis)
+        TransVect.Normalize()
 
         ' Sets the rail's X position. Fin plates shift it a fixed 8, and rail cleats shift it by
         ' Cleat.Offset less the cleat depth (Offset 60 with depth 50 gives 10), with the sign set
         ' by handing. A wide rail stays on the setting-out line.
         If VRatColumnFixingMethod = "FinPlate" And IsWide = False Then
             If VRatColumnChangeHanding = True Then
-                TansVect.Multiply(-(8))
+                TransVect.Multiply(-(8))
             Else
-                TansVect.Multiply(8)
+                TransVect.Multiply(8)
             End If
-            TopLeft.Add(TansVect)
-            TopRight.Add(TansVect)
+            TopLeft.Add(TransVect)
+            TopRight.Add(TransVect)
         ElseIf IsWide = False Then
             If VRatColumnChangeHanding = True Then
-                TansVect.Multiply((StrutData.Cleat.Offset - RailProfileDepth))
+                TransVect.Multiply((StrutData.Cleat.Offset - RailProfileDepth))
             Else
-                TansVect.Multiply(-(StrutData.Cleat.Offset - RailProfileDepth))
+                TransVect.Multiply(-(StrutData.Cleat.Offset - RailProfileDepth))
             End If
 
-            TopLeft.Add(TansVect)
-            TopRight.Add(TansVect)
+            TopLeft.Add(TransVect)
+            TopRight.Add(TransVect)
         End If
 
-        TansVect.setFrom(SideCS.ZAxis)
-        TansVect.Normalize()
+        TransVect.setFrom(SideCS.ZAxis)
+        TransVect.Normalize()
         ' This lifts both ends from the mid-gauge height to the rail top. With Height 200,
         ' GaugeLine1 40 and GaugeLine2 60 it adds 130, putting the rail at 200 above the SideCS
         ' origin, which itself sits Height / 2 below the shifted system origin.
-        TansVect.Multiply(m_RailData.Height - m_RailData.GaugeLine1 - m_RailData.GaugeLine2 / 2)
-        TopLeft.Add(TansVect)
-        TopRight.Add(TansVect)
+        TransVect.Multiply(m_RailData.Height - m_RailData.GaugeLine1 - m_RailData.GaugeLine2 / 2)
+        TopLeft.Add(TransVect)
+        TopRight.Add(TransVect)
 
         CleatsCS.setFrom(SideCS)
         CleatsCS.RotateCSAroundZ(PI / 2)
@@ -696,23 +696,23 @@ Partial Public Class UltraVRatColumn
         VerticalR.Assembly = LotOrPhase
         m_ResultObjects.Add(VerticalR)
 
-        TansVect.setFrom(SideCS.YAxis)
-        TansVect.Normalize()
+        TransVect.setFrom(SideCS.YAxis)
+        TransVect.Normalize()
         ' Sets the trim at the first end. With a gap it clears the rail thickness, the end gap and
         ' StrutData.CSRotation. Without one it is the cleat thickness plus EndGap for rail cleats,
         ' or only VRatColumnGap for fin plates. For example, EndGap 10 and a cleat thickness of 6
         ' give 16.
         If VRatColumnFixingMethod = "RailCleat" Then
             If IsGapNeeded = True Then
-                TansVect.Multiply(GapThickness + StrutData.EndGap + StrutData.CSRotation)
+                TransVect.Multiply(GapThickness + StrutData.EndGap + StrutData.CSRotation)
             Else
-                TansVect.Multiply(StrutData.EndGap + SLCleatThickness)
+                TransVect.Multiply(StrutData.EndGap + SLCleatThickness)
             End If
         Else
             If IsGapNeeded = True Then
-                TansVect.Multiply(GapThickness + VRatColumnGap + StrutData.CSRotation)
+                TransVect.Multiply(GapThickness + VRatColumnGap + StrutData.CSRotation)
             Else
-                TansVect.Multiply(VRatColumnGap)
+                TransVect.Multiply(VRatColumnGap)
             End If
         End If
 
@@ -723,7 +723,7 @@ Partial Public Class UltraVRatColumn
         Else
             OriginPnt.setFrom(VerticalR.StartPoint)
         End If
-        OriginPnt.Add(TansVect)
+        OriginPnt.Add(TransVect)
         CleatPlane.CreateFromPointAndNormal(OriginPnt, SideCS.YAxis)
 
         ' NotchPoint and OtherPoint keep the two cut positions for placing the fin plates at the
@@ -740,22 +740,22 @@ Partial Public Class UltraVRatColumn
         m_ResultObjects.Add(PCSShort)
 
 
-        TansVect.setFrom(SideCS.YAxis)
-        TansVect.Normalize()
+        TransVect.setFrom(SideCS.YAxis)
+        TransVect.Normalize()
         If VRatColumnFixingMethod = "RailCleat" Then
             ' At the eaves end the cut is twice EndGap, whatever the cleat or beam thickness.
             If IsEavesHanger = True Then
-                TansVect.Multiply(StrutData.EndGap * -2)
+                TransVect.Multiply(StrutData.EndGap * -2)
             ElseIf IsOtherGapNeeded = True Then
-                TansVect.Multiply((OtherGapThickness + StrutData.EndGap + StrutData.CSRotation) * -1)
+                TransVect.Multiply((OtherGapThickness + StrutData.EndGap + StrutData.CSRotation) * -1)
             Else
-                TansVect.Multiply((StrutData.EndGap + ERCleatThickness) * -1)
+                TransVect.Multiply((StrutData.EndGap + ERCleatThickness) * -1)
             End If
         Else
             If IsOtherGapNeeded = True Then
-                TansVect.Multiply((OtherGapThickness + VRatColumnGap + StrutData.CSRotation) * -1)
+                TransVect.Multiply((OtherGapThickness + VRatColumnGap + StrutData.CSRotation) * -1)
             Else
-                TansVect.Multiply(VRatColumnGap * -1)
+                TransVect.Multiply(VRatColumnGap * -1)
             End If
         End If
 
@@ -764,7 +764,7 @@ Partial Public Class UltraVRatColumn
         Else
             OriginPnt.setFrom(VerticalR.EndPoint)
         End If
-        OriginPnt.Add(TansVect)
+        OriginPnt.Add(TransVect)
         CleatPlane.CreateFromPointAndNormal(OriginPnt, SideCS.YAxis)
 
         OtherPoint = New Point3d
@@ -868,11 +868,11 @@ Partial Public Class UltraVRatColumn
                 CleatsCS.setFrom(SideCS)
                 CleatsCS.Origin = ER
                 If VRatColumnChangeHanding = True Then
-                    TansVect.Create(StrutData.Cleat.Offset, -60, m_RailData.Height - m_RailData.GaugeLine1 - m_RailData.GaugeLine2 / 2 - StrutData.Cleat.CSRotation - StrutData.Cleat.Rotation / 2)
+                    TransVect.Create(StrutData.Cleat.Offset, -60, m_RailData.Height - m_RailData.GaugeLine1 - m_RailData.GaugeLine2 / 2 - StrutData.Cleat.CSRotation - StrutData.Cleat.Rotation / 2)
                 Else
-                    TansVect.Create(-StrutData.Cleat.Offset, -60, m_RailData.Height - m_RailData.GaugeLine1 - m_RailData.GaugeLine2 / 2 - StrutData.Cleat.CSRotation - StrutData.Cleat.Rotation / 2)
+                    TransVect.Create(-StrutData.Cleat.Offset, -60, m_RailData.Height - m_RailData.GaugeLine1 - m_RailData.GaugeLine2 / 2 - StrutData.Cleat.CSRotation - StrutData.Cleat.Rotation / 2)
                 End If
-                CleatsCS.TranslateCS(TansVect)
+                CleatsCS.TranslateCS(TransVect)
                 CleatsCS.RotateCSAroundY(PI / 2)
 
                 WebsEndBolt = ThisJoint.CreateBoltInfinitMid(m_BoltsRole, BoltsGrade, BoltsType, StrutData.Cleat.Rotation, 0, 2, 1, StrutData.BoltDiameter, CleatsCS)
@@ -910,8 +910,8 @@ Partial Public Class UltraVRatColumn
 
                 CleatsCS.setFrom(SideCS)
                 CleatsCS.Origin = ER
-                TansVect.Create(0, 0, m_RailData.Height - m_RailData.GaugeLine1 - m_RailData.GaugeLine2 / 2 - m_EavesBraceData.EavesBeamGaugeLine3)
-                CleatsCS.TranslateCS(TansVect)
+                TransVect.Create(0, 0, m_RailData.Height - m_RailData.GaugeLine1 - m_RailData.GaugeLine2 / 2 - m_EavesBraceData.EavesBeamGaugeLine3)
+                CleatsCS.TranslateCS(TransVect)
                 CleatsCS.RotateCSAroundX(-PI / 2)
 
                 FlangesEndBolt = ThisJoint.CreateBoltInfinitMid(m_BoltsRole, BoltsGrade, BoltsType, 0, 0, 1, 1, StrutData.BoltDiameter, CleatsCS)
@@ -927,11 +927,11 @@ Partial Public Class UltraVRatColumn
                 m_ResultObjects.Add(FlangesEndBolt)
 
                 If VRatColumnChangeHanding = True Then
-                    TansVect.Create(-50, 0, 0)
+                    TransVect.Create(-50, 0, 0)
                 Else
-                    TansVect.Create(50, 0, 0)
+                    TransVect.Create(50, 0, 0)
                 End If
-                CleatsCS.TranslateCS(TansVect)
+                CleatsCS.TranslateCS(TransVect)
                 FlangesSecondBolt = ThisJoint.CreateBoltInfinitMid(m_BoltsRole, BoltsGrade, BoltsType, 0, 0, 1, 1, StrutData.BoltDiameter, CleatsCS)
                 FlangesSecondBolt.AssemblyLocation = eAssembleLocation.eSelected
                 FlangesSecondBolt.BoltSet = BoltsAssembly
@@ -943,16 +943,16 @@ Partial Public Class UltraVRatColumn
                 ' puts the CS midway between the two bolts, so the two holes 50 apart cut from
                 ' there line up with both bolts, 61 lower along Z.
                 If VRatColumnChangeHanding = True Then
-                    TansVect.Create(25, 0, 0)
+                    TransVect.Create(25, 0, 0)
                 Else
-                    TansVect.Create(-25, 0, 0)
+                    TransVect.Create(-25, 0, 0)
                 End If
-                CleatsCS.TranslateCS(TansVect)
-                TansVect.setFrom(SideCS.ZAxis)
-                TansVect.Normalize()
-                TansVect.Multiply(-61)
+                CleatsCS.TranslateCS(TransVect)
+                TransVect.setFrom(SideCS.ZAxis)
+                TransVect.Normalize()
+                TransVect.Multiply(-61)
                 OriginPnt.setFrom(CleatsCS.Origin)
-                OriginPnt.Add(TansVect)
+                OriginPnt.Add(TransVect)
                 CleatsCS.Origin = OriginPnt
 
                 VRBoltCleatHole = OtherCleat.CreateHolePattern(HolesWithinStrutRole, eHoleType.eRound, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eNoExtremity, CleatsCS)
@@ -996,32 +996,32 @@ Partial Public Class UltraVRatColumn
             End If
 
             CleatsCS.setFrom(SideCS)
-            TansVect.setFrom(SideCS.YAxis)
-            TansVect.Normalize()
+            TransVect.setFrom(SideCS.YAxis)
+            TransVect.Normalize()
             ' Uses the same Y offsets as the first cleat plus StrutData.Offset, and the same Z
             ' formula as the eaves web bolts, so rail holes and cleat holes line up.
             If IsGapNeeded = True Then
-                TansVect.Multiply(GapThickness + StrutData.Offset + StrutData.CSRotation)
+                TransVect.Multiply(GapThickness + StrutData.Offset + StrutData.CSRotation)
             Else
-                TansVect.Multiply(SLCleatThickness + StrutData.Offset)
+                TransVect.Multiply(SLCleatThickness + StrutData.Offset)
             End If
 
             OriginPnt.setFrom(SL)
-            OriginPnt.Add(TansVect)
+            OriginPnt.Add(TransVect)
 
-            TansVect.setFrom(SideCS.XAxis)
-            TansVect.Normalize()
+            TransVect.setFrom(SideCS.XAxis)
+            TransVect.Normalize()
             If VRatColumnChangeHanding = True Then
-                TansVect.Multiply(StrutData.Cleat.Offset)
+                TransVect.Multiply(StrutData.Cleat.Offset)
             Else
-                TansVect.Multiply(-StrutData.Cleat.Offset)
+                TransVect.Multiply(-StrutData.Cleat.Offset)
             End If
-            OriginPnt.Add(TansVect)
+            OriginPnt.Add(TransVect)
 
-            TansVect.setFrom(SideCS.ZAxis)
-            TansVect.Normalize()
-            TansVect.Multiply(m_RailData.Height - m_RailData.GaugeLine1 - (m_RailData.GaugeLine2 / 2) - StrutData.Cleat.CSRotation - StrutData.Cleat.Rotation / 2)
-            OriginPnt.Add(TansVect)
+            TransVect.setFrom(SideCS.ZAxis)
+            TransVect.Normalize()
+            TransVect.Multiply(m_RailData.Height - m_RailData.GaugeLine1 - (m_RailData.GaugeLine2 / 2) - StrutData.Cleat.CSRotation - StrutData.Cleat.Rotation / 2)
+            OriginPnt.Add(TransVect)
 
             CleatsCS.Origin = OriginPnt
             CleatsCS.RotateCSAroundY(PI / 2)
@@ -1050,16 +1050,16 @@ Partial Public Class UltraVRatColumn
 
             If IsGapNeeded = True Then
 
-                TansVect.setFrom(SideCS.YAxis)
-                TansVect.Normalize()
+                TransVect.setFrom(SideCS.YAxis)
+                TransVect.Normalize()
 
                 ' Factory cleats get a 2 by 2 pattern centred half a CSRotation back, so holes sit
                 ' at both the plain and the CSRotation-shifted position (with CSRotation 20, at 0
                 ' and -20). A loose dropped cleat gets only the shifted row.
                 If FactoryAssembledVRCleats = True Then
-                    TansVect.Multiply(StrutData.CSRotation / -2)
+                    TransVect.Multiply(StrutData.CSRotation / -2)
                     OriginPnt.setFrom(CleatsCS.Origin)
-                    OriginPnt.Add(TansVect)
+                    OriginPnt.Add(TransVect)
                     CleatsCS.Origin = OriginPnt
 
                     CleatBoltHole = EndCleatBeam.CreateHolePattern(HolesWithinStrutRole, eHoleType.eRound, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eBeginExtremity, CleatsCS)
@@ -1068,9 +1068,9 @@ Partial Public Class UltraVRatColumn
 
                     m_ResultObjects.Add(CleatBoltHole)
                 Else
-                    TansVect.Multiply(-StrutData.CSRotation)
+                    TransVect.Multiply(-StrutData.CSRotation)
                     OriginPnt.setFrom(CleatsCS.Origin)
-                    OriginPnt.Add(TansVect)
+                    OriginPnt.Add(TransVect)
                     CleatsCS.Origin = OriginPnt
 
                     CleatBoltHole = EndCleatBeam.CreateHolePattern(HolesWithinStrutRole, eHoleType.eRound, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eBeginExtremity, CleatsCS)
@@ -1091,28 +1091,28 @@ Partial Public Class UltraVRatColumn
             If IsEavesHanger = False Then
                 OriginPnt.setFrom(ER)
 
-                TansVect.setFrom(SideCS.YAxis)
-                TansVect.Normalize()
+                TransVect.setFrom(SideCS.YAxis)
+                TransVect.Normalize()
                 If IsOtherGapNeeded = True Then
-                    TansVect.Multiply((StrutData.Offset + StrutData.CSRotation + OtherGapThickness) * -1)
+                    TransVect.Multiply((StrutData.Offset + StrutData.CSRotation + OtherGapThickness) * -1)
                 Else
-                    TansVect.Multiply((StrutData.Offset + ERCleatThickness) * -1)
+                    TransVect.Multiply((StrutData.Offset + ERCleatThickness) * -1)
                 End If
-                OriginPnt.Add(TansVect)
+                OriginPnt.Add(TransVect)
 
-                TansVect.setFrom(SideCS.XAxis)
-                TansVect.Normalize()
+                TransVect.setFrom(SideCS.XAxis)
+                TransVect.Normalize()
                 If VRatColumnChangeHanding = True Then
-                    TansVect.Multiply(StrutData.Cleat.Offset)
+                    TransVect.Multiply(StrutData.Cleat.Offset)
                 Else
-                    TansVect.Multiply(-StrutData.Cleat.Offset)
+                    TransVect.Multiply(-StrutData.Cleat.Offset)
                 End If
-                OriginPnt.Add(TansVect)
+                OriginPnt.Add(TransVect)
 
-                TansVect.setFrom(SideCS.ZAxis)
-                TansVect.Normalize()
-                TansVect.Multiply(m_RailData.Height - m_RailData.GaugeLine1 - (m_RailData.GaugeLine2 / 2) - StrutData.Cleat.CSRotation - StrutData.Cleat.Rotation / 2)
-                OriginPnt.Add(TansVect)
+                TransVect.setFrom(SideCS.ZAxis)
+                TransVect.Normalize()
+                TransVect.Multiply(m_RailData.Height - m_RailData.GaugeLine1 - (m_RailData.GaugeLine2 / 2) - StrutData.Cleat.CSRotation - StrutData.Cleat.Rotation / 2)
+                OriginPnt.Add(TransVect)
 
                 CleatsCS.Origin = OriginPnt
 
@@ -1136,19 +1136,19 @@ Partial Public Class UltraVRatColumn
                 ' This mirrors the first end, with +Y shifts because the second cleat faces back
                 ' along Y.
                 If IsOtherGapNeeded = True Then
-                    TansVect.setFrom(SideCS.YAxis)
-                    TansVect.Normalize()
+                    TransVect.setFrom(SideCS.YAxis)
+                    TransVect.Normalize()
                     If FactoryAssembledVRCleats = True Then
-                        TansVect.Multiply(StrutData.CSRotation / 2)
+                        TransVect.Multiply(StrutData.CSRotation / 2)
                         OriginPnt.setFrom(CleatsCS.Origin)
-                        OriginPnt.Add(TansVect)
+                        OriginPnt.Add(TransVect)
                         CleatsCS.Origin = OriginPnt
                         SecondEndCleatHole = OtherCleat.CreateHolePattern(HolesWithinStrutRole, eHoleType.eRound, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eBeginExtremity, CleatsCS)
                         SecondEndCleatHole.SetRectangularArrangerInfo(StrutData.Cleat.Rotation, StrutData.CSRotation, 2, 2)
                     Else
-                        TansVect.Multiply(StrutData.CSRotation)
+                        TransVect.Multiply(StrutData.CSRotation)
                         OriginPnt.setFrom(CleatsCS.Origin)
-                        OriginPnt.Add(TansVect)
+                        OriginPnt.Add(TransVect)
                         CleatsCS.Origin = OriginPnt
                         SecondEndCleatHole = OtherCleat.CreateHolePattern(HolesWithinStrutRole, eHoleType.eRound, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eBeginExtremity, CleatsCS)
                         SecondEndCleatHole.SetRectangularArrangerInfo(StrutData.Cleat.Rotation, 0, 2, 1)
@@ -1166,15 +1166,15 @@ Partial Public Class UltraVRatColumn
             End If
         Else
 
-            TansVect.setFrom(SideCS.YAxis)
-            TansVect.Normalize()
-            TansVect.Multiply(VRatColumnEndDistance)
+            TransVect.setFrom(SideCS.YAxis)
+            TransVect.Normalize()
+            TransVect.Multiply(VRatColumnEndDistance)
             ' Each fin plate sits VRatColumnEndDistance inside its cut. NotchPoint moves along +Y
             ' and OtherPoint moves the same distance along -Y.
-            NotchPoint.Add(TansVect)
+            NotchPoint.Add(TransVect)
 
-            TansVect.Multiply(-1)
-            OtherPoint.Add(TansVect)
+            TransVect.Multiply(-1)
+            OtherPoint.Add(TransVect)
 
             CreateFinPlate(m_SupportingColumn, VerticalR, StrutData, SL, NotchPoint)
             CreateFinPlate(m_SupportingColumn, VerticalR, StrutData, ER, OtherPoint)
