@@ -657,32 +657,32 @@ Public Class UltraRoofApexTie
       Dim CladTp As String = CladdingType
       If RoofWidth > 10000.0 Then CladTp = "NonRestraining"
       ' Get the information for the two types of tie bars. These are sometimes different
-      Dim counter3 As Odbctable = New Odbctable
-      counter3.SetCurrent("AstorRules.UK_SPT_CR_Accessories_Stds")
-      counter3.AddSearchCriteria(1, PurlinData.StandardKEY)
-      counter3.AddSearchCriteria(2, "Roof_Apex_Tie")
-      counter3.AddSearchCriteria(3, CladTp)
+      Dim stdsTable As OdbcTable = New OdbcTable
+      stdsTable.SetCurrent("AstorRules.UK_SPT_CR_Accessories_Stds")
+      stdsTable.AddSearchCriteria(1, PurlinData.StandardKEY)
+      stdsTable.AddSearchCriteria(2, "Roof_Apex_Tie")
+      stdsTable.AddSearchCriteria(3, CladTp)
       ' Slope bands 1, 2 and 3 cover slopes up to 3, 20 and 30. Above 30 no fourth criterion is
       ' added, so the search matches on standard, "Roof_Apex_Tie" and cladding only.
       If RoofSlope1 <= 3.0 Then
-        counter3.AddSearchCriteria(4, 1)
+        stdsTable.AddSearchCriteria(4, 1)
 
       ElseIf RoofSlope1 <= 20.0 Then
-        counter3.AddSearchCriteria(4, 2)
+        stdsTable.AddSearchCriteria(4, 2)
 
       ElseIf RoofSlope1 <= 30.0 Then
-        counter3.AddSearchCriteria(4, 3)
+        stdsTable.AddSearchCriteria(4, 3)
 
       End If
-      counter3.Search()
+      stdsTable.Search()
       ' Initialise a string variable for the purlin strut KEY and section type
       Dim theKey As String = New String("")
       ' Column 5 gives the key for GetEavesBraceData, and column 9 gives the strut type that
       ' chooses the build path per row. A strut type other than APEX_TS, APEX_PT, APEX_TRC or
       ' APEX_AS creates no parts, but the joint is still saved.
-      theKey = counter3.GetAt(5)
+      theKey = stdsTable.GetAt(5)
 
-      Dim strutType As String = counter3.GetAt(9)
+      Dim strutType As String = stdsTable.GetAt(9)
 
       RestraintType = strutType
 
