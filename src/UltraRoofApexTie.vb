@@ -1347,10 +1347,10 @@ Public Class UltraRoofApexTie
   Private Sub CreateApexRestraint(ByVal strutType As String)
     ' Get the required tie bar and strut dimensions
     Dim startMidPoint As Point3d = New Point3d
-    Dim outerCleat1StartPoint As Point3d = New Point3d
+    Dim endMidPoint As Point3d = New Point3d
     ' The tie end points on the inner and outer cleat positions respectively
-    Dim outerCleat2StartPoint As Point3d = New Point3d
-    Dim outerCleat2EndPoint As Point3d = New Point3d
+    Dim tieStartPoint As Point3d = New Point3d
+    Dim tieEndPoint As Point3d = New Point3d
     Dim vecter As Vector3d = New Vector3d
     Dim lePoint3 As Point3d = New Point3d
     Dim thePlane As plane = New plane
@@ -1384,15 +1384,15 @@ Public Class UltraRoofApexTie
 
     ' Get the start and end point of the purlin strut at the unsupported end of the truss. The setting out
     ' length already has the one bay spacing length added to it. 
-    outerCleat1StartPoint.setFrom(SystemCS2.Origin)
+    endMidPoint.setFrom(SystemCS2.Origin)
     vecter.setFrom(SystemCS2.YAxis)
     vecter.Normalize()
     vecter.Multiply(PurlinData.Thickness * -1.0)
-    outerCleat1StartPoint.Add(vecter)
+    endMidPoint.Add(vecter)
     ' Obtain the point at the front and back of the strut that is perpendicular to the purlin
     vecter.setFrom(SystemCS2.XAxis)
     thePlane.CreateFromPointAndNormal(ExistingReferencePoints.Item(m_RowCount), vecter)
-    outerCleat1StartPoint.orthoProject(thePlane)
+    endMidPoint.orthoProject(thePlane)
     ' Obtain the point on the connecting centerline which will have length equal 
     ' to the web length added to half the bearing spread
     vecter.setFrom(SystemCS2.ZAxis)
@@ -1402,17 +1402,17 @@ Public Class UltraRoofApexTie
     Else
       vecter.Multiply(PurlinData.GaugeLine1 + PurlinData.GaugeLine2 - (PurlinData.Height / 2.0))
     End If
-    outerCleat1StartPoint.Add(vecter)
+    endMidPoint.Add(vecter)
 
     ' Get the two strut points at the base of the purlin with a distance calculated perpendicular to the 
     ' plane along the major X axis
-    outerCleat2StartPoint.setFrom(startMidPoint)
+    tieStartPoint.setFrom(startMidPoint)
     vecter.setFrom(SystemCS1.YAxis)
     vecter.Normalize()
     ' startMidPoint was already moved -Thickness along Y, so adding BottomPointOffset + Thickness
     ' leaves a net BottomPointOffset. Example: thickness 2 and offset 60 give -2 + 62 = 60.
     vecter.Multiply((m_ApexStrutData.BottomPointOffset + PurlinData.Thickness))
-    outerCleat2StartPoint.Add(vecter)
+    tieStartPoint.Add(vecter)
 
     ' Define the cleat cs
     Dim cleatCS As CS3d = New CS3d
@@ -1434,7 +1434,7 @@ Public Class UltraRoofApexTie
       vecter.Multiply(-m_ApexStrutData.BottomEndDistance)
       startMidPoint.Add(vecter)
 
-      strutCleat1 = ThisJoint.CreateStraightBeam(m_ApexStrutData.StiffenerClassName, m_ApexStrutData.StiffenerSectionName, m_ApexTieRole, startMidPoint, outerCleat2StartPoint, cleatCS)
+      strutCleat1 = ThisJoint.CreateStraightBeam(m_ApexStrutData.StiffenerClassName, m_ApexStrutData.StiffenerSectionName, m_ApexTieRole, startMidPoint, tieStartPoint, cleatCS)
 
       strutCleat1.Material = ApexTieMaterial
       strutCleat1.Coating = ApexTieCoating
@@ -1451,11 +1451,11 @@ Public Class UltraRoofApexTie
 
     ' Get the two strut points at the base of the purlin with a distance calculated perpendicular to the 
     ' plane along the major X axis
-    outerCleat2EndPoint.setFrom(outerCleat1StartPoint)
+    tieEndPoint.setFrom(endMidPoint)
     vecter.setFrom(SystemCS2.YAxis)
     vecter.Normalize()
     vecter.Multiply((m_ApexStrutData.BottomPointOffset + PurlinData.Thickness))
-    outerCleat2EndPoint.Add(vecter)
+    tieEndPoint.Add(vecter)
 
     ' Define the role for the cleat on the outside face of the web of the standard that is nearest to the apex of the truss
     m_ApexStrutRole = ConstructionHelpers.ConstructRole(ApexStrutCleatModelRoleName & "#2" & CStr(m_RowCount), eClassType.ClassBeam)
@@ -1467,9 +1467,9 @@ Public Class UltraRoofApexTie
       vecter.setFrom(SystemCS2.YAxis)
       vecter.Normalize()
       vecter.Multiply(-m_ApexStrutData.BottomEndDistance)
-      outerCleat1StartPoint.Add(vecter)
+      endMidPoint.Add(vecter)
 
-      strutCleat2 = ThisJoint.CreateStraightBeam(m_ApexStrutData.StiffenerClassName, m_ApexStrutData.StiffenerSectionName, m_ApexStrutRole, outerCleat1StartPoint, outerCleat2EndPoint, cleatCS)
+      strutCleat2 = ThisJoint.CreateStraightBeam(m_ApexStrutData.StiffenerClassName, m_ApexStrutData.StiffenerSectionName, m_ApexStrutRole, endMidPoint, tieEndPoint, cleatCS)
 
       strutCleat2.Material = ApexTieMaterial
       strutCleat2.Coating = ApexTieCoating
@@ -1485,8 +1485,8 @@ Public Class UltraRoofApexTie
     Else
       ' Without the TRC cleats, the tie runs directly between the two purlin-side points, and the
       ' Y-offset points are not used.
-      outerCleat2StartPoint.setFrom(startMidPoint)
-      outerCleat2EndPoint.setFrom(outerCleat1StartPoint)
+      tieStartPoint.setFrom(startMidPoint)
+      tieEndPoint.setFrom(endMidPoint)
 
     End If
 
@@ -1496,10 +1496,10 @@ Public Class UltraRoofApexTie
     Dim strut As StraightBeam
     ' Get the defined section of the apex angle strut
     If strutType = "APEX_TRC" Then
-      strut = ThisJoint.CreateStraightBeam(m_ApexStrutData.StiffenerClassName, m_ApexStrutData.StiffenerSectionName, m_ApexTieRole, outerCleat2StartPoint, outerCleat2EndPoint, cleatCS)
+      strut = ThisJoint.CreateStraightBeam(m_ApexStrutData.StiffenerClassName, m_ApexStrutData.StiffenerSectionName, m_ApexTieRole, tieStartPoint, tieEndPoint, cleatCS)
 
     Else
-      strut = ThisJoint.CreateStraightBeam(m_ApexStrutData.TieClassName, m_ApexStrutData.TieSectionName, m_ApexTieRole, outerCleat2StartPoint, outerCleat2EndPoint, cleatCS)
+      strut = ThisJoint.CreateStraightBeam(m_ApexStrutData.TieClassName, m_ApexStrutData.TieSectionName, m_ApexTieRole, tieStartPoint, tieEndPoint, cleatCS)
 
     End If
     ' Only purlin ties take the SW corner reference axis and a -TieOffset X offset.
@@ -1548,7 +1548,7 @@ Public Class UltraRoofApexTie
 
       ' Weld the cleats to the tie
       Dim lePoint4 As Point3d = New Point3d
-      lePoint4.setFrom(outerCleat2StartPoint)
+      lePoint4.setFrom(tieStartPoint)
 
       Dim objectsArr As AstObjectsArr = ThisJoint.CreateObjectsArray()
       objectsArr.Add(strutCleat1)
@@ -1564,7 +1564,7 @@ Public Class UltraRoofApexTie
 
     Else
       ' For purlin ties do the trimming of the purlin flange directly
-      vecter.setFrom(outerCleat2EndPoint.Subtract(outerCleat2StartPoint))
+      vecter.setFrom(tieEndPoint.Subtract(tieStartPoint))
       vecter.Normalize()
 
       If strutType = "APEX_PT" Then
@@ -1577,7 +1577,7 @@ Public Class UltraRoofApexTie
         ' Eave haunched purlin ties
         vecter.Multiply(PurlinData.Thickness + m_ApexStrutData.BottomEndDistance)
 
-        lePoint3.setFrom(outerCleat2StartPoint)
+        lePoint3.setFrom(tieStartPoint)
         lePoint3.Add(vecter)
         stp.CreateFromPointAndNormal(lePoint3, vecter)
         Dim begShorten As BeamShortening = strut.addBeamShortening(eBeamEnd.BEGIN_PNT, stp)
@@ -1585,7 +1585,7 @@ Public Class UltraRoofApexTie
 
         vecter.Multiply(-1.0)
 
-        lePoint3.setFrom(outerCleat2EndPoint)
+        lePoint3.setFrom(tieEndPoint)
         lePoint3.Add(vecter)
         stp.CreateFromPointAndNormal(lePoint3, vecter)
         Dim endShorten As BeamShortening = strut.addBeamShortening(eBeamEnd.END_PNT, stp)
@@ -1630,7 +1630,7 @@ Public Class UltraRoofApexTie
       vecter.Normalize()
       vecter.Multiply(PurlinData.GaugeLine2 / 2.0)
       If CladdingFixing <> "ScrewFix" Then vecter.Multiply(-1.0)
-      lePoint3.setFrom(outerCleat1StartPoint)
+      lePoint3.setFrom(endMidPoint)
       lePoint3.Add(vecter)
 
       cleatCS.Origin = lePoint3
