@@ -1034,20 +1034,20 @@ Public Class UltraRoofApexTie
     cleatCS.RotateCSAroundX(Math.PI / 2.0)
     m_ApexStrutCleatRole = ConstructionHelpers.ConstructRole(ApexStrutCleatModelRoleName & "#14" & CStr(m_RowCount), eClassType.ClassBeam)
     RoofAntiSagBase1.EnableBeamAttributes(m_ApexStrutCleatRole)
-    Dim strutCleat3 As StraightBeam
+    Dim strutCleat2 As StraightBeam
     If MirrorApexTie Then
-      strutCleat3 = ThisJoint.CreateStraightBeam(m_ApexStrutData.BottomCleatClassName, m_ApexStrutData.BottomCleatSectionName, m_ApexStrutCleatRole, startMidPoint, endMidPoint, cleatCS)
+      strutCleat2 = ThisJoint.CreateStraightBeam(m_ApexStrutData.BottomCleatClassName, m_ApexStrutData.BottomCleatSectionName, m_ApexStrutCleatRole, startMidPoint, endMidPoint, cleatCS)
     Else
-      strutCleat3 = ThisJoint.CreateStraightBeam(m_ApexStrutData.BottomCleatClassName, m_ApexStrutData.BottomCleatSectionName, m_ApexStrutCleatRole, endMidPoint, startMidPoint, cleatCS)
+      strutCleat2 = ThisJoint.CreateStraightBeam(m_ApexStrutData.BottomCleatClassName, m_ApexStrutData.BottomCleatSectionName, m_ApexStrutCleatRole, endMidPoint, startMidPoint, cleatCS)
     End If
-    strutCleat3.refAxis = eProfRefAxis.SECTION_REFAXIS_AUTO
+    strutCleat2.refAxis = eProfRefAxis.SECTION_REFAXIS_AUTO
 
-    strutCleat3.Material = ApexStrutCleatMaterial
-    strutCleat3.Coating = ApexStrutCleatCoating
-    strutCleat3.Denotation = ApexStrutCleatName
-    strutCleat3.Note = ApexStrutCleatOthers
-    If ApexStrutCleatCommodity <> "" Then strutCleat3.ItemNumber = ApexStrutCleatCommodity
-    ResultObjects.Add(strutCleat3)
+    strutCleat2.Material = ApexStrutCleatMaterial
+    strutCleat2.Coating = ApexStrutCleatCoating
+    strutCleat2.Denotation = ApexStrutCleatName
+    strutCleat2.Note = ApexStrutCleatOthers
+    If ApexStrutCleatCommodity <> "" Then strutCleat2.ItemNumber = ApexStrutCleatCommodity
+    ResultObjects.Add(strutCleat2)
 
     ' Apply the holes and bolt to the purlin to secure the cleat. A child bolt set ensures
     ' that the bolt is only generated once
@@ -1072,7 +1072,7 @@ Public Class UltraRoofApexTie
       cleatCS.Origin = lePoint3
       cleatCS.RotateCSAroundX(Math.PI / 2.0)
 
-      Dim strutCleatHole2 As Hole = strutCleat3.CreateHolePattern(ThisJoint.CreateRole("Hole#1"), eHoleType.HTYPE_CHAMBER, ePatternArranger.PATTERN_RECTANGLE, m_ApexStrutData.WebBoltsDiameter + 2.0, eBeamEnd.BEGIN_END, cleatCS)
+      Dim strutCleatHole2 As Hole = strutCleat2.CreateHolePattern(ThisJoint.CreateRole("Hole#1"), eHoleType.HTYPE_CHAMBER, ePatternArranger.PATTERN_RECTANGLE, m_ApexStrutData.WebBoltsDiameter + 2.0, eBeamEnd.BEGIN_END, cleatCS)
 
       strutCleatHole2.SetRectangularArrangerInfo(0.0, PurlinData.GaugeLine2, 1, CInt(m_ApexStrutData.EavesBeamGaugeLines))
 
@@ -1105,7 +1105,7 @@ Public Class UltraRoofApexTie
       bolt2.BoltSet = BoltAssembly
       bolt2.SetHoleTolerance(2.0, True)
       Dim purlinObjects As AstObjectsArr = ThisJoint.CreateObjectsArray()
-      purlinObjects.Add(strutCleat3)
+      purlinObjects.Add(strutCleat2)
       purlinObjects.Add(Purlin2)
       bolt2.Connect(purlinObjects, eAssembleLocation.onWeb)
       ResultObjects.Add(bolt2)
@@ -1148,12 +1148,12 @@ Public Class UltraRoofApexTie
 
     ' Get the reference points for the centre of the cleat that is in the outer position on the 
     ' corresponding side of the truss
-    Dim outerCleat1StartPoint As Point3d = New Point3d
-    Dim outerCleat1EndPoint As Point3d = New Point3d
+    Dim cleat1BoltPoint As Point3d = New Point3d
+    Dim cleat2BoltPoint As Point3d = New Point3d
     ' These points are kept before the end extension, so the slotted holes and bolts sit at the
     ' unextended cleat positions.
-    outerCleat1StartPoint.setFrom(cleat1EndPoint)
-    outerCleat1EndPoint.setFrom(cleat2EndPoint)
+    cleat1BoltPoint.setFrom(cleat1EndPoint)
+    cleat2BoltPoint.setFrom(cleat2EndPoint)
 
     ' Extend the outer most cleat further out
     Dim vecter2 As Vector3d = New Vector3d
@@ -1210,7 +1210,7 @@ Public Class UltraRoofApexTie
     ' Make holes at the cleats for fixing to the struts
     cleatCS.setFrom(SystemCS1)
     cleatCS.RotateCSAroundY(Math.PI / 2.0)
-    cleatCS.Origin = outerCleat1StartPoint
+    cleatCS.Origin = cleat1BoltPoint
     Dim holeRole As Role = ThisJoint.CreateRole("Hole")
     Dim centreHole1 As Hole = strutCleat1.CreateHolePattern(holeRole, eHoleType.HTYPE_SLOTTED, ePatternArranger.PATTERN_CIRCLE, m_ApexStrutData.BottomBoltsDiameter + 2.0, eBeamEnd.BEGIN_PNT, cleatCS)
     centreHole1.SetCircularArrangerInfo(m_ApexStrutData.BottomHolesPitch, 1)
@@ -1228,7 +1228,7 @@ Public Class UltraRoofApexTie
       cleatCS.RotateCSAroundX(Math.PI)
 
     End If
-    lePoint3.setFrom(outerCleat1StartPoint)
+    lePoint3.setFrom(cleat1BoltPoint)
     cleatCS.Origin = lePoint3
     ' Add the bolts to the strut to secure the cleats to the strut
     Dim bolt3 As Bolt = ThisJoint.CreateBoltInfinitMid(m_BoltRole, BoltGrade, BoltType, m_ApexStrutData.BottomHolesPitch, 0.0, 1.0, _
@@ -1268,8 +1268,8 @@ Public Class UltraRoofApexTie
 
     cleatCS.setFrom(SystemCS2)
     cleatCS.RotateCSAroundY(Math.PI / 2.0)
-    cleatCS.Origin = outerCleat1EndPoint
-    Dim centreHole2 As Hole = strutCleat3.CreateHolePattern(holeRole, eHoleType.HTYPE_SLOTTED, ePatternArranger.PATTERN_CIRCLE, m_ApexStrutData.BottomBoltsDiameter + 2.0, eBeamEnd.BEGIN_PNT, cleatCS)
+    cleatCS.Origin = cleat2BoltPoint
+    Dim centreHole2 As Hole = strutCleat2.CreateHolePattern(holeRole, eHoleType.HTYPE_SLOTTED, ePatternArranger.PATTERN_CIRCLE, m_ApexStrutData.BottomBoltsDiameter + 2.0, eBeamEnd.BEGIN_PNT, cleatCS)
     centreHole2.SetCircularArrangerInfo(m_ApexStrutData.BottomHolesPitch, 1)
     centreHole2.SetHoleSlotLength(m_ApexStrutData.BottomHolesPitch * Math.PI * 2.0 / 4.5 + m_ApexStrutData.BottomBoltsDiameter + 2.0)
     ResultObjects.Add(centreHole2)
@@ -1283,7 +1283,7 @@ Public Class UltraRoofApexTie
       cleatCS.RotateCSAroundX(Math.PI)
 
     End If
-    lePoint3.setFrom(outerCleat1EndPoint)
+    lePoint3.setFrom(cleat2BoltPoint)
     cleatCS.Origin = lePoint3
     ' Add the bolts to the strut to secure the cleats to the strut
     Dim bolt5 As Bolt = ThisJoint.CreateBoltInfinitMid(m_BoltRole, BoltGrade, BoltType, m_ApexStrutData.BottomHolesPitch, 0.0, 1.0, _
@@ -1292,7 +1292,7 @@ Public Class UltraRoofApexTie
     bolt5.BoltSet = BoltAssembly
     bolt5.SetHoleTolerance(2.0, True)
     objects = ThisJoint.CreateObjectsArray()
-    objects.Add(strutCleat3)
+    objects.Add(strutCleat2)
     objects.Add(strut)
 
     bolt5.Connect(objects, eAssembleLocation.onWeb)
@@ -1328,7 +1328,7 @@ Public Class UltraRoofApexTie
     weldPoint.setFrom(cleat1EndPoint)
     Dim objectsArr As AstObjectsArr = ThisJoint.CreateObjectsArray()
     objectsArr.Add(strutCleat1)
-    objectsArr.Add(strutCleat3)
+    objectsArr.Add(strutCleat2)
     objectsArr.Add(strut)
     Dim weld1 As Weld = ThisJoint.CreateWeld(m_WeldRole, UpperWeldType, UpperWeldSize, weldPoint, cleatCS)
     weld1.AssemblyLocation = eAssembleLocation.onOtherPart
