@@ -1615,14 +1615,14 @@ Public Class UltraRoofApexTie
       cleatCS.RotateCSAroundX(Math.PI / 2.0)
       ' Create the chamber holes for the bolts
       Dim holeRole As Role = ThisJoint.CreateRole("Hole#1")
-      Dim bpPurlinHole1 As Hole = Purlin1.CreateHolePattern(holeRole, eHoleType.HTYPE_CHAMBER, _
+      Dim purlin1Hole As Hole = Purlin1.CreateHolePattern(holeRole, eHoleType.HTYPE_CHAMBER, _
                                                             ePatternArranger.PATTERN_RECTANGLE, m_ApexStrutData.WebBoltsDiameter + _
                                                             2.0, eBeamEnd.BEGIN_END, cleatCS)
 
       ' Purlin holes here always use 2 rows spaced GaugeLine2 apart.
-      bpPurlinHole1.SetRectangularArrangerInfo(0.0, PurlinData.GaugeLine2, 1, 2)
+      purlin1Hole.SetRectangularArrangerInfo(0.0, PurlinData.GaugeLine2, 1, 2)
 
-      ResultObjects.Add(bpPurlinHole1)
+      ResultObjects.Add(purlin1Hole)
 
       ' Get the bolt end point on the purlin
       cleatCS.setFrom(SystemCS2)
@@ -1637,11 +1637,11 @@ Public Class UltraRoofApexTie
       cleatCS.RotateCSAroundX(Math.PI / 2.0)
 
       ' Create the chamber holes for the bolts
-      Dim pp2Hole1 As Hole = Purlin2.CreateHolePattern(holeRole, eHoleType.HTYPE_CHAMBER, ePatternArranger.PATTERN_RECTANGLE, m_ApexStrutData.WebBoltsDiameter + 2.0, eBeamEnd.BEGIN_END, cleatCS)
+      Dim purlin2Hole As Hole = Purlin2.CreateHolePattern(holeRole, eHoleType.HTYPE_CHAMBER, ePatternArranger.PATTERN_RECTANGLE, m_ApexStrutData.WebBoltsDiameter + 2.0, eBeamEnd.BEGIN_END, cleatCS)
 
-      pp2Hole1.SetRectangularArrangerInfo(0.0, PurlinData.GaugeLine2, 1, 2)
+      purlin2Hole.SetRectangularArrangerInfo(0.0, PurlinData.GaugeLine2, 1, 2)
 
-      ResultObjects.Add(pp2Hole1)
+      ResultObjects.Add(purlin2Hole)
 
     End If
 
