@@ -703,7 +703,7 @@ Public Class UltraRoofApexTie
 
       ' Initialise the setting out before determining the apex restrained tie cleat points
       Dim setOut As Double = 0.0
-      Dim vecter As Vector3d = New Vector3d
+      Dim vector As Vector3d = New Vector3d
       Dim lePoint1 As Point3d = New Point3d
       Dim lePoint2 As Point3d = New Point3d
       Dim thePlane As plane = New plane
@@ -722,22 +722,22 @@ Public Class UltraRoofApexTie
           ' Calculate the Purlin_Strut point at the unsupported side of the purlin
           setOut = setOut + m_SettingOut(counter)
           ' Get the left hand side setting out
-          vecter.setFrom(SystemCS1.XAxis)
+          vector.setFrom(SystemCS1.XAxis)
           ' The point lies on SystemCS1.X at the running total of setting-out distances. The
           ' vector is then normalised again, because it still holds the setOut length before the
           ' TieOffset step. Example: setOut 3500 and TieOffset 20 give 3480, or 3520 when
           ' mirrored.
-          vecter.Normalize()
-          vecter.Multiply(setOut)
+          vector.Normalize()
+          vector.Multiply(setOut)
           apexStrutPoint.setFrom(SystemCS1.Origin)
-          apexStrutPoint.Add(vecter)
+          apexStrutPoint.Add(vector)
           ' Add the points to the tie refence point. Project to the purlin
 
-          vecter.Normalize()
-          vecter.Multiply(m_ApexStrutData.TieOffset * -1.0)
-          If MirrorApexTie Then vecter.Multiply(-1.0)
+          vector.Normalize()
+          vector.Multiply(m_ApexStrutData.TieOffset * -1.0)
+          If MirrorApexTie Then vector.Multiply(-1.0)
 
-          apexStrutPoint.Add(vecter)
+          apexStrutPoint.Add(vector)
           ExistingReferencePoints.Add(apexStrutPoint)
 
         Next counter
@@ -753,10 +753,10 @@ Public Class UltraRoofApexTie
           ' The reference axis taken from an existing item must match the section of its strut
           ' type.
           If strutType = "APEX_AS" Then
-            tiestrut.getRefAxisWCS(eProfRefAxis.SECTION_REFAXIS_RADIUS_BOTTOM, lePoint1, vecter)
+            tiestrut.getRefAxisWCS(eProfRefAxis.SECTION_REFAXIS_RADIUS_BOTTOM, lePoint1, vector)
 
           Else
-            tiestrut.getRefAxisWCS(eProfRefAxis.SECTION_REFAXIS_BOTTOM_OF_PIPE, lePoint1, vecter)
+            tiestrut.getRefAxisWCS(eProfRefAxis.SECTION_REFAXIS_BOTTOM_OF_PIPE, lePoint1, vector)
 
           End If
 
@@ -764,8 +764,8 @@ Public Class UltraRoofApexTie
           lePoint2.orthoProject(thePlane)
           ' Add the points to the joint part from for one tie bar. Use the offset of the secondary type
           ' to set the position of the cleats relative to the purlins.
-          vecter.setFrom(SystemCS1.XAxis)
-          vecter.Normalize()
+          vector.setFrom(SystemCS1.XAxis)
+          vector.Normalize()
           ' Add the points to the tie as the reference points of the cleat points
    
 
@@ -773,13 +773,13 @@ Public Class UltraRoofApexTie
             ' Angle struts step back along X by BottomCleatThickness - 1.5. When mirrored, they
             ' then move a further 2 × (SetoutDistance + BottomCleatThickness) the other way.
             ' Example: thickness 6 gives a step of 4.5.
-            vecter.Multiply((m_ApexStrutData.BottomCleatThickness - 1.5) * -1.0)
-            lePoint2.Add(vecter)
+            vector.Multiply((m_ApexStrutData.BottomCleatThickness - 1.5) * -1.0)
+            lePoint2.Add(vector)
             If MirrorApexTie Then
-              vecter.Normalize()
-              vecter.Multiply(-1.0)
-              vecter.Multiply((m_ApexStrutData.SetoutDistance + m_ApexStrutData.BottomCleatThickness) * 2.0)
-              lePoint2.Add(vecter)
+              vector.Normalize()
+              vector.Multiply(-1.0)
+              vector.Multiply((m_ApexStrutData.SetoutDistance + m_ApexStrutData.BottomCleatThickness) * 2.0)
+              lePoint2.Add(vector)
 
             End If
 
@@ -859,7 +859,7 @@ Public Class UltraRoofApexTie
     ' The strut end points at the inner and outer cleat positions respectively
     Dim cleat1EndPoint As Point3d = New Point3d
     Dim cleat2EndPoint As Point3d = New Point3d
-    Dim vecter As Vector3d = New Vector3d
+    Dim vector As Vector3d = New Vector3d
     Dim lePoint3 As Point3d = New Point3d
     Dim thePlane As plane = New plane
 
@@ -872,34 +872,34 @@ Public Class UltraRoofApexTie
 
     ' Calculate the axis which is located in the plane of the cleat that is perpendicular to the Z axis of 
     ' the cleat
-    vecter.setFrom(SystemCS1.XAxis)
+    vector.setFrom(SystemCS1.XAxis)
     ' A plane through this row's reference point, with normal along the purlin X, sets the origin
     ' at the row's position along the purlin.
-    thePlane.CreateFromPointAndNormal(ExistingReferencePoints.Item(m_RowCount), vecter)
+    thePlane.CreateFromPointAndNormal(ExistingReferencePoints.Item(m_RowCount), vector)
     startMidPoint.orthoProject(thePlane)
 
-    vecter.setFrom(SystemCS1.ZAxis)
-    vecter.Normalize()
+    vector.setFrom(SystemCS1.ZAxis)
+    vector.Normalize()
 
     ' Add the points to the joint in the same way as the Z and Y axis both always point in the opposite
     ' direction
     ' Use the offset of the cleat type to set the position of the cleats relative to the 
     ' purlins.
-    vecter.Multiply(PurlinData.GaugeLine1 + (PurlinData.GaugeLine2 / 2.0) - (PurlinData.Height / 2.0))
+    vector.Multiply(PurlinData.GaugeLine1 + (PurlinData.GaugeLine2 / 2.0) - (PurlinData.Height / 2.0))
     ' The cleat centre moves GaugeLine1 + GaugeLine2/2 - Height/2 along Z, which is midway between
     ' the two gauge lines. Example: Height 200, GaugeLine1 50, GaugeLine2 100 gives 0.
-    startMidPoint.Add(vecter)
+    startMidPoint.Add(vector)
 
     ' Get the lower end of the cleat with a plane that cuts through the midpoint by with a normal
     ' in the Z direction.
     cleat1EndPoint.setFrom(startMidPoint)
-    vecter.setFrom(SystemCS1.ZAxis)
-    vecter.Normalize()
-    vecter.Multiply(m_ApexStrutData.BottomCleatLength / 2.0)
-    startMidPoint.Add(vecter)
+    vector.setFrom(SystemCS1.ZAxis)
+    vector.Normalize()
+    vector.Multiply(m_ApexStrutData.BottomCleatLength / 2.0)
+    startMidPoint.Add(vector)
     endMidPoint.setFrom(startMidPoint)
-    vecter.Multiply(-2.0)
-    endMidPoint.Add(vecter)
+    vector.Multiply(-2.0)
+    endMidPoint.Add(vector)
 
     ' Define the cleat cs
     Dim cleatCS As CS3d = New CS3d
@@ -938,15 +938,15 @@ Public Class UltraRoofApexTie
 
       ' Calculate the axis which is located in the plane of the cleat that is perpendicular to the Z axis of 
       ' the cleat
-      vecter.setFrom(cleatCS.ZAxis)
-      vecter.Normalize()
-      vecter.Multiply(m_ApexStrutData.BottomCleatLength / -2.0)
-      lePoint3.Add(vecter)
+      vector.setFrom(cleatCS.ZAxis)
+      vector.Normalize()
+      vector.Multiply(m_ApexStrutData.BottomCleatLength / -2.0)
+      lePoint3.Add(vector)
 
-      vecter.setFrom(cleatCS.XAxis)
-      vecter.Normalize()
-      vecter.Multiply((m_ApexStrutData.SetoutDistance + m_ApexStrutData.BottomCleatThickness) * mirrorMultiplier)
-      lePoint3.Add(vecter)
+      vector.setFrom(cleatCS.XAxis)
+      vector.Normalize()
+      vector.Multiply((m_ApexStrutData.SetoutDistance + m_ApexStrutData.BottomCleatThickness) * mirrorMultiplier)
+      lePoint3.Add(vector)
 
       cleatCS.Origin = lePoint3
       cleatCS.RotateCSAroundX(Math.PI / 2.0)
@@ -968,15 +968,15 @@ Public Class UltraRoofApexTie
 
       ' Calculate the axis which is located in the plane of the cleat that is perpendicular to the Z axis of 
       ' the cleat
-      vecter.setFrom(cleatCS.ZAxis)
-      vecter.Normalize()
-      vecter.Multiply(m_ApexStrutData.BottomCleatLength / -2.0)
-      lePoint3.Add(vecter)
+      vector.setFrom(cleatCS.ZAxis)
+      vector.Normalize()
+      vector.Multiply(m_ApexStrutData.BottomCleatLength / -2.0)
+      lePoint3.Add(vector)
 
-      vecter.setFrom(cleatCS.XAxis)
-      vecter.Normalize()
-      vecter.Multiply(m_ApexStrutData.TieOffset * mirrorMultiplier)
-      lePoint3.Add(vecter)
+      vector.setFrom(cleatCS.XAxis)
+      vector.Normalize()
+      vector.Multiply(m_ApexStrutData.TieOffset * mirrorMultiplier)
+      lePoint3.Add(vector)
 
       cleatCS.Origin = lePoint3
       cleatCS.RotateCSAroundX(Math.PI / 2.0)
@@ -999,32 +999,32 @@ Public Class UltraRoofApexTie
 
     ' Calculate the axis which is located in the plane of the cleat that is perpendicular to the Z axis of 
     ' the cleat
-    vecter.setFrom(SystemCS2.XAxis)
-    thePlane.CreateFromPointAndNormal(ExistingReferencePoints.Item(m_RowCount), vecter)
+    vector.setFrom(SystemCS2.XAxis)
+    thePlane.CreateFromPointAndNormal(ExistingReferencePoints.Item(m_RowCount), vector)
     endMidPoint.orthoProject(thePlane)
 
-    vecter.setFrom(SystemCS2.ZAxis)
-    vecter.Normalize()
+    vector.setFrom(SystemCS2.ZAxis)
+    vector.Normalize()
 
     ' Add the points to the joint in the same way as the Z and Y axis both always point in the opposite
     ' direction
     ' Use the offset of the cleat type to set the position of the cleats relative to the 
     ' purlins.
-    vecter.Multiply(PurlinData.GaugeLine1 + (PurlinData.GaugeLine2 / 2.0) - (PurlinData.Height / 2.0))
-    endMidPoint.Add(vecter)
+    vector.Multiply(PurlinData.GaugeLine1 + (PurlinData.GaugeLine2 / 2.0) - (PurlinData.Height / 2.0))
+    endMidPoint.Add(vector)
 
     ' Get the lower end of the cleat with a plane that cuts through the midpoint by with a normal
     ' in the Z direction.
     cleat2EndPoint.setFrom(endMidPoint)
     ' Here the end is moved first and startMidPoint is copied from it, which still gives the same
     ' L/2 either side of the centre as on the first slope.
-    vecter.setFrom(SystemCS2.ZAxis)
-    vecter.Normalize()
-    vecter.Multiply(m_ApexStrutData.BottomCleatLength / 2.0)
-    endMidPoint.Add(vecter)
-    vecter.Multiply(-2.0)
+    vector.setFrom(SystemCS2.ZAxis)
+    vector.Normalize()
+    vector.Multiply(m_ApexStrutData.BottomCleatLength / 2.0)
+    endMidPoint.Add(vector)
+    vector.Multiply(-2.0)
     startMidPoint.setFrom(endMidPoint)
-    endMidPoint.Add(vecter)
+    endMidPoint.Add(vector)
 
     ' Rotate the new section around the Z axis
     cleatCS.setFrom(SystemCS2)
@@ -1058,16 +1058,16 @@ Public Class UltraRoofApexTie
 
       ' Calculate the axis which is located in the plane of the cleat that is perpendicular to the Z axis of 
       ' the cleat
-      vecter.setFrom(cleatCS.ZAxis)
-      vecter.Normalize()
-      vecter.Multiply(m_ApexStrutData.BottomCleatLength / -2.0)
-      lePoint3.Add(vecter)
+      vector.setFrom(cleatCS.ZAxis)
+      vector.Normalize()
+      vector.Multiply(m_ApexStrutData.BottomCleatLength / -2.0)
+      lePoint3.Add(vector)
 
-      vecter.setFrom(cleatCS.XAxis)
-      vecter.Normalize()
+      vector.setFrom(cleatCS.XAxis)
+      vector.Normalize()
       ' The X offset on the second slope has the opposite sign to the first slope.
-      vecter.Multiply((m_ApexStrutData.SetoutDistance + m_ApexStrutData.BottomCleatThickness) * -1.0 * mirrorMultiplier)
-      lePoint3.Add(vecter)
+      vector.Multiply((m_ApexStrutData.SetoutDistance + m_ApexStrutData.BottomCleatThickness) * -1.0 * mirrorMultiplier)
+      lePoint3.Add(vector)
 
       cleatCS.Origin = lePoint3
       cleatCS.RotateCSAroundX(Math.PI / 2.0)
@@ -1085,15 +1085,15 @@ Public Class UltraRoofApexTie
 
       ' Calculate the axis which is located in the plane of the cleat that is perpendicular to the Z axis of 
       ' the cleat
-      vecter.setFrom(cleatCS.ZAxis)
-      vecter.Normalize()
-      vecter.Multiply(m_ApexStrutData.BottomCleatLength / -2.0)
-      lePoint3.Add(vecter)
+      vector.setFrom(cleatCS.ZAxis)
+      vector.Normalize()
+      vector.Multiply(m_ApexStrutData.BottomCleatLength / -2.0)
+      lePoint3.Add(vector)
 
-      vecter.setFrom(cleatCS.XAxis)
-      vecter.Normalize()
-      vecter.Multiply(m_ApexStrutData.TieOffset * -1.0 * mirrorMultiplier)
-      lePoint3.Add(vecter)
+      vector.setFrom(cleatCS.XAxis)
+      vector.Normalize()
+      vector.Multiply(m_ApexStrutData.TieOffset * -1.0 * mirrorMultiplier)
+      lePoint3.Add(vector)
 
       cleatCS.Origin = lePoint3
       cleatCS.RotateCSAroundX(Math.PI / 2.0)
@@ -1114,36 +1114,36 @@ Public Class UltraRoofApexTie
     ' Assign the start point of the strut. The tie and purlin rotate from this point as they rotate
     ' around the purlin main axis
     ' with the same arm of distance
-    vecter.setFrom(SystemCS1.ZAxis)
-    vecter.Normalize()
+    vector.setFrom(SystemCS1.ZAxis)
+    vector.Normalize()
     ' Each strut end moves toward the cleat end along its own slope's Z, stopping WebBendDistance
     ' short. Example: length 150 and WebBendDistance 20 give 55.
-    vecter.Multiply((m_ApexStrutData.BottomCleatLength / 2.0) - m_ApexStrutData.WebBendDistance)
-    cleat1EndPoint.Add(vecter)
-    vecter.setFrom(SystemCS2.ZAxis)
-    vecter.Normalize()
-    vecter.Multiply((m_ApexStrutData.BottomCleatLength / 2.0) - m_ApexStrutData.WebBendDistance)
-    cleat2EndPoint.Add(vecter)
+    vector.Multiply((m_ApexStrutData.BottomCleatLength / 2.0) - m_ApexStrutData.WebBendDistance)
+    cleat1EndPoint.Add(vector)
+    vector.setFrom(SystemCS2.ZAxis)
+    vector.Normalize()
+    vector.Multiply((m_ApexStrutData.BottomCleatLength / 2.0) - m_ApexStrutData.WebBendDistance)
+    cleat2EndPoint.Add(vector)
 
     ' Calculate the length of the strut attached to the cleat: Use the big y for this which is x!
     Dim bigY As Double = strutCleat1.getProfType.getGeometricalData(eProfCommonData.PARAM_Big3y)
 
     ' Add the points to the joint part from for one tie bar
-    vecter.setFrom(SystemCS1.XAxis)
-    vecter.Normalize()
-    vecter.Multiply(bigY * mirrorMultiplier)
-    cleat1EndPoint.Add(vecter)
-    cleat2EndPoint.Add(vecter)
+    vector.setFrom(SystemCS1.XAxis)
+    vector.Normalize()
+    vector.Multiply(bigY * mirrorMultiplier)
+    cleat1EndPoint.Add(vector)
+    cleat2EndPoint.Add(vector)
 
     ' Add the points to the tie as the reference points of the cleat points
-    vecter.setFrom(SystemCS1.YAxis)
-    vecter.Normalize()
-    vecter.Multiply(m_ApexStrutData.BottomPointOffset)
-    cleat1EndPoint.Add(vecter)
-    vecter.setFrom(SystemCS2.YAxis)
-    vecter.Normalize()
-    vecter.Multiply(m_ApexStrutData.BottomPointOffset)
-    cleat2EndPoint.Add(vecter)
+    vector.setFrom(SystemCS1.YAxis)
+    vector.Normalize()
+    vector.Multiply(m_ApexStrutData.BottomPointOffset)
+    cleat1EndPoint.Add(vector)
+    vector.setFrom(SystemCS2.YAxis)
+    vector.Normalize()
+    vector.Multiply(m_ApexStrutData.BottomPointOffset)
+    cleat2EndPoint.Add(vector)
 
 
     ' Get the reference points for the centre of the cleat that is in the outer position on the 
@@ -1156,31 +1156,31 @@ Public Class UltraRoofApexTie
     cleat2BoltPoint.setFrom(cleat2EndPoint)
 
     ' Extend the outer most cleat further out
-    Dim vecter2 As Vector3d = New Vector3d
+    Dim vector2 As Vector3d = New Vector3d
     ' Both strut ends are pushed outward along the strut by BottomEndDistance. Example: a span of
     ' 1000 with BottomEndDistance 30 gives a strut of 1060.
-    vecter = cleat2EndPoint.Subtract(cleat1EndPoint)
-    vecter.Normalize()
+    vector = cleat2EndPoint.Subtract(cleat1EndPoint)
+    vector.Normalize()
 
     ' The extra offset of the strut from the edge of the cleat to avoid the projection height
     ' Strut projects are already taken into consideration
-    vecter.Multiply(m_ApexStrutData.BottomEndDistance)
-    cleat2EndPoint.Add(vecter)
+    vector.Multiply(m_ApexStrutData.BottomEndDistance)
+    cleat2EndPoint.Add(vector)
 
     'End Deduction
-    vecter.Multiply(-1.0)
-    cleat1EndPoint.Add(vecter)
+    vector.Multiply(-1.0)
+    cleat1EndPoint.Add(vector)
 
     ' SystemCS1.Z is projected into the plane normal to the strut, so the TieOffset shift is
     ' square to the strut and does not change its length.
-    vecter2.setFrom(SystemCS1.ZAxis)
-    thePlane.CreateFromPointAndNormal(SystemCS1.Origin, vecter)
-    vecter2.Project(thePlane)
+    vector2.setFrom(SystemCS1.ZAxis)
+    thePlane.CreateFromPointAndNormal(SystemCS1.Origin, vector)
+    vector2.Project(thePlane)
     ' Apply the tie bar length adjustment factor
-    vecter2.Normalize()
-    vecter2.Multiply(-m_ApexStrutData.TieOffset)
-    cleat1EndPoint.Add(vecter2)
-    cleat2EndPoint.Add(vecter2)
+    vector2.Normalize()
+    vector2.Multiply(-m_ApexStrutData.TieOffset)
+    cleat1EndPoint.Add(vector2)
+    cleat2EndPoint.Add(vector2)
 
     ' Get the section Coordinate System for the placement of the tie and strut beams
     ' at the appropriate angle
@@ -1243,16 +1243,16 @@ Public Class UltraRoofApexTie
     ResultObjects.Add(bolt3)
 
     ' Second Bolt
-    vecter.setFrom(cleatCS.XAxis)
-    vecter.Normalize()
+    vector.setFrom(cleatCS.XAxis)
+    vector.Normalize()
     ' The offset to the second bolt reverses with mirroring. The second slope uses the opposite
     ' sign to the first.
     If MirrorApexTie Then
-      vecter.Multiply(m_ApexStrutData.BottomHolesPitch)
+      vector.Multiply(m_ApexStrutData.BottomHolesPitch)
     Else
-      vecter.Multiply(m_ApexStrutData.BottomHolesPitch * -1.0)
+      vector.Multiply(m_ApexStrutData.BottomHolesPitch * -1.0)
     End If
-    lePoint3.Add(vecter)
+    lePoint3.Add(vector)
     cleatCS.Origin = lePoint3
     Dim bolt4 As Bolt = ThisJoint.CreateBoltInfinitMid(m_BoltRole, BoltGrade, BoltType, m_ApexStrutData.BottomHolesPitch, 0.0, 1.0, _
                                                        1.0, m_ApexStrutData.BottomBoltsDiameter, cleatCS)
@@ -1300,14 +1300,14 @@ Public Class UltraRoofApexTie
 
     ' Second bolt
     ' Add the bolts to the strut to secure the cleats to the strut
-    vecter.setFrom(cleatCS.XAxis)
-    vecter.Normalize()
+    vector.setFrom(cleatCS.XAxis)
+    vector.Normalize()
     If MirrorApexTie Then
-      vecter.Multiply(m_ApexStrutData.BottomHolesPitch * -1.0)
+      vector.Multiply(m_ApexStrutData.BottomHolesPitch * -1.0)
     Else
-      vecter.Multiply(m_ApexStrutData.BottomHolesPitch)
+      vector.Multiply(m_ApexStrutData.BottomHolesPitch)
     End If
-    lePoint3.Add(vecter)
+    lePoint3.Add(vector)
     cleatCS.Origin = lePoint3
     Dim bolt6 As Bolt = ThisJoint.CreateBoltInfinitMid(m_BoltRole, BoltGrade, BoltType, m_ApexStrutData.BottomHolesPitch, 0.0, 1.0, _
                                                        1.0, m_ApexStrutData.BottomBoltsDiameter, cleatCS)
@@ -1351,68 +1351,68 @@ Public Class UltraRoofApexTie
     ' The tie end points on the inner and outer cleat positions respectively
     Dim tieStartPoint As Point3d = New Point3d
     Dim tieEndPoint As Point3d = New Point3d
-    Dim vecter As Vector3d = New Vector3d
+    Dim vector As Vector3d = New Vector3d
     Dim lePoint3 As Point3d = New Point3d
     Dim thePlane As plane = New plane
 
     ' Get the start point of the purlin strut at the peak of the roof truss. The setting out length already has
     ' the one bay spacing length added to it. 
     startMidPoint.setFrom(SystemCS1.Origin)
-    vecter.setFrom(SystemCS1.YAxis)
-    vecter.Normalize()
-    vecter.Multiply(PurlinData.Thickness * -1.0)
-    startMidPoint.Add(vecter)
+    vector.setFrom(SystemCS1.YAxis)
+    vector.Normalize()
+    vector.Multiply(PurlinData.Thickness * -1.0)
+    startMidPoint.Add(vector)
     ' Obtain the point at the front and back of the strut that is perpendicular to the purlin
-    vecter.setFrom(SystemCS1.XAxis)
-    thePlane.CreateFromPointAndNormal(ExistingReferencePoints.Item(m_RowCount), vecter)
+    vector.setFrom(SystemCS1.XAxis)
+    thePlane.CreateFromPointAndNormal(ExistingReferencePoints.Item(m_RowCount), vector)
     startMidPoint.orthoProject(thePlane)
     ' Obtain the point on the connecting centerline which will have length equal 
     ' to the web length added to half the bearing spread
     ' Get the midpoints on the centreline of the planes. All beams will be drawn between
     ' these points
-    vecter.setFrom(SystemCS1.ZAxis)
-    vecter.Normalize()
+    vector.setFrom(SystemCS1.ZAxis)
+    vector.Normalize()
     ' Only the exact value "ScrewFix" puts the tie on GaugeLine1. Every other value, including
     ' "HookBolts" and an empty string, uses GaugeLine1 + GaugeLine2. Example: Height 200,
     ' GaugeLine1 50, GaugeLine2 100 gives -50 for ScrewFix and +50 otherwise.
     If CladdingFixing = "ScrewFix" Then
-      vecter.Multiply(PurlinData.GaugeLine1 - (PurlinData.Height / 2.0))
+      vector.Multiply(PurlinData.GaugeLine1 - (PurlinData.Height / 2.0))
     Else
-      vecter.Multiply(PurlinData.GaugeLine1 + PurlinData.GaugeLine2 - (PurlinData.Height / 2.0))
+      vector.Multiply(PurlinData.GaugeLine1 + PurlinData.GaugeLine2 - (PurlinData.Height / 2.0))
     End If
-    startMidPoint.Add(vecter)
+    startMidPoint.Add(vector)
 
     ' Get the start and end point of the purlin strut at the unsupported end of the truss. The setting out
     ' length already has the one bay spacing length added to it. 
     endMidPoint.setFrom(SystemCS2.Origin)
-    vecter.setFrom(SystemCS2.YAxis)
-    vecter.Normalize()
-    vecter.Multiply(PurlinData.Thickness * -1.0)
-    endMidPoint.Add(vecter)
+    vector.setFrom(SystemCS2.YAxis)
+    vector.Normalize()
+    vector.Multiply(PurlinData.Thickness * -1.0)
+    endMidPoint.Add(vector)
     ' Obtain the point at the front and back of the strut that is perpendicular to the purlin
-    vecter.setFrom(SystemCS2.XAxis)
-    thePlane.CreateFromPointAndNormal(ExistingReferencePoints.Item(m_RowCount), vecter)
+    vector.setFrom(SystemCS2.XAxis)
+    thePlane.CreateFromPointAndNormal(ExistingReferencePoints.Item(m_RowCount), vector)
     endMidPoint.orthoProject(thePlane)
     ' Obtain the point on the connecting centerline which will have length equal 
     ' to the web length added to half the bearing spread
-    vecter.setFrom(SystemCS2.ZAxis)
-    vecter.Normalize()
+    vector.setFrom(SystemCS2.ZAxis)
+    vector.Normalize()
     If CladdingFixing = "ScrewFix" Then
-      vecter.Multiply(PurlinData.GaugeLine1 - (PurlinData.Height / 2.0))
+      vector.Multiply(PurlinData.GaugeLine1 - (PurlinData.Height / 2.0))
     Else
-      vecter.Multiply(PurlinData.GaugeLine1 + PurlinData.GaugeLine2 - (PurlinData.Height / 2.0))
+      vector.Multiply(PurlinData.GaugeLine1 + PurlinData.GaugeLine2 - (PurlinData.Height / 2.0))
     End If
-    endMidPoint.Add(vecter)
+    endMidPoint.Add(vector)
 
     ' Get the two strut points at the base of the purlin with a distance calculated perpendicular to the 
     ' plane along the major X axis
     tieStartPoint.setFrom(startMidPoint)
-    vecter.setFrom(SystemCS1.YAxis)
-    vecter.Normalize()
+    vector.setFrom(SystemCS1.YAxis)
+    vector.Normalize()
     ' startMidPoint was already moved -Thickness along Y, so adding BottomPointOffset + Thickness
     ' leaves a net BottomPointOffset. Example: thickness 2 and offset 60 give -2 + 62 = 60.
-    vecter.Multiply((m_ApexStrutData.BottomPointOffset + PurlinData.Thickness))
-    tieStartPoint.Add(vecter)
+    vector.Multiply((m_ApexStrutData.BottomPointOffset + PurlinData.Thickness))
+    tieStartPoint.Add(vector)
 
     ' Define the cleat cs
     Dim cleatCS As CS3d = New CS3d
@@ -1429,10 +1429,10 @@ Public Class UltraRoofApexTie
     ' drawn. The point keeps that shift, so the purlin hole positions found from startMidPoint
     ' further down move with it.
     If strutType = "APEX_TRC" Then
-      vecter.setFrom(SystemCS1.YAxis)
-      vecter.Normalize()
-      vecter.Multiply(-m_ApexStrutData.BottomEndDistance)
-      startMidPoint.Add(vecter)
+      vector.setFrom(SystemCS1.YAxis)
+      vector.Normalize()
+      vector.Multiply(-m_ApexStrutData.BottomEndDistance)
+      startMidPoint.Add(vector)
 
       strutCleat1 = ThisJoint.CreateStraightBeam(m_ApexStrutData.StiffenerClassName, m_ApexStrutData.StiffenerSectionName, m_ApexTieRole, startMidPoint, tieStartPoint, cleatCS)
 
@@ -1452,10 +1452,10 @@ Public Class UltraRoofApexTie
     ' Get the two strut points at the base of the purlin with a distance calculated perpendicular to the 
     ' plane along the major X axis
     tieEndPoint.setFrom(endMidPoint)
-    vecter.setFrom(SystemCS2.YAxis)
-    vecter.Normalize()
-    vecter.Multiply((m_ApexStrutData.BottomPointOffset + PurlinData.Thickness))
-    tieEndPoint.Add(vecter)
+    vector.setFrom(SystemCS2.YAxis)
+    vector.Normalize()
+    vector.Multiply((m_ApexStrutData.BottomPointOffset + PurlinData.Thickness))
+    tieEndPoint.Add(vector)
 
     ' Define the role for the cleat on the outside face of the web of the standard that is nearest to the apex of the truss
     m_ApexStrutRole = ConstructionHelpers.ConstructRole(ApexStrutCleatModelRoleName & "#2" & CStr(m_RowCount), eClassType.ClassBeam)
@@ -1464,10 +1464,10 @@ Public Class UltraRoofApexTie
 
     If strutType = "APEX_TRC" Then
       ' Make a PRC and create a shortening for it
-      vecter.setFrom(SystemCS2.YAxis)
-      vecter.Normalize()
-      vecter.Multiply(-m_ApexStrutData.BottomEndDistance)
-      endMidPoint.Add(vecter)
+      vector.setFrom(SystemCS2.YAxis)
+      vector.Normalize()
+      vector.Multiply(-m_ApexStrutData.BottomEndDistance)
+      endMidPoint.Add(vector)
 
       strutCleat2 = ThisJoint.CreateStraightBeam(m_ApexStrutData.StiffenerClassName, m_ApexStrutData.StiffenerSectionName, m_ApexStrutRole, endMidPoint, tieEndPoint, cleatCS)
 
@@ -1564,30 +1564,30 @@ Public Class UltraRoofApexTie
 
     Else
       ' For purlin ties do the trimming of the purlin flange directly
-      vecter.setFrom(tieEndPoint.Subtract(tieStartPoint))
-      vecter.Normalize()
+      vector.setFrom(tieEndPoint.Subtract(tieStartPoint))
+      vector.Normalize()
 
       If strutType = "APEX_PT" Then
-        vecter.Multiply(PurlinData.Thickness - m_ApexStrutData.BottomEndDistance)
+        vector.Multiply(PurlinData.Thickness - m_ApexStrutData.BottomEndDistance)
         ' The begin end is notched in SystemCS1 with -Thickness, and the end in SystemCS2 with
         ' +Thickness.
         UltraRoofAntiSag.CreatePurlinTieNotch(strut, eBeamEnd.BEGIN_PNT, SystemCS1, ResultObjects, -PurlinData.Thickness)
         UltraRoofAntiSag.CreatePurlinTieNotch(strut, eBeamEnd.END_PNT, SystemCS2, ResultObjects, PurlinData.Thickness)
       Else
         ' Eave haunched purlin ties
-        vecter.Multiply(PurlinData.Thickness + m_ApexStrutData.BottomEndDistance)
+        vector.Multiply(PurlinData.Thickness + m_ApexStrutData.BottomEndDistance)
 
         lePoint3.setFrom(tieStartPoint)
-        lePoint3.Add(vecter)
-        stp.CreateFromPointAndNormal(lePoint3, vecter)
+        lePoint3.Add(vector)
+        stp.CreateFromPointAndNormal(lePoint3, vector)
         Dim begShorten As BeamShortening = strut.addBeamShortening(eBeamEnd.BEGIN_PNT, stp)
         ResultObjects.Add(begShorten)
 
-        vecter.Multiply(-1.0)
+        vector.Multiply(-1.0)
 
         lePoint3.setFrom(tieEndPoint)
-        lePoint3.Add(vecter)
-        stp.CreateFromPointAndNormal(lePoint3, vecter)
+        lePoint3.Add(vector)
+        stp.CreateFromPointAndNormal(lePoint3, vector)
         Dim endShorten As BeamShortening = strut.addBeamShortening(eBeamEnd.END_PNT, stp)
         ResultObjects.Add(endShorten)
 
@@ -1604,12 +1604,12 @@ Public Class UltraRoofApexTie
       ' whichever fixing is used. The ScrewFix start offset is raised by GaugeLine2/2, and the
       ' other start offset is lowered by the same amount. Example: Height 200, GaugeLine1 50,
       ' GaugeLine2 100 gives -50 + 50 and 50 - 50, both 0.
-      vecter.setFrom(cleatCS.ZAxis)
-      vecter.Normalize()
-      vecter.Multiply(PurlinData.GaugeLine2 / 2.0)
-      If CladdingFixing <> "ScrewFix" Then vecter.Multiply(-1.0)
+      vector.setFrom(cleatCS.ZAxis)
+      vector.Normalize()
+      vector.Multiply(PurlinData.GaugeLine2 / 2.0)
+      If CladdingFixing <> "ScrewFix" Then vector.Multiply(-1.0)
       lePoint3.setFrom(startMidPoint)
-      lePoint3.Add(vecter)
+      lePoint3.Add(vector)
 
       cleatCS.Origin = lePoint3
       cleatCS.RotateCSAroundX(Math.PI / 2.0)
@@ -1626,12 +1626,12 @@ Public Class UltraRoofApexTie
 
       ' Get the bolt end point on the purlin
       cleatCS.setFrom(SystemCS2)
-      vecter.setFrom(cleatCS.ZAxis)
-      vecter.Normalize()
-      vecter.Multiply(PurlinData.GaugeLine2 / 2.0)
-      If CladdingFixing <> "ScrewFix" Then vecter.Multiply(-1.0)
+      vector.setFrom(cleatCS.ZAxis)
+      vector.Normalize()
+      vector.Multiply(PurlinData.GaugeLine2 / 2.0)
+      If CladdingFixing <> "ScrewFix" Then vector.Multiply(-1.0)
       lePoint3.setFrom(endMidPoint)
-      lePoint3.Add(vecter)
+      lePoint3.Add(vector)
 
       cleatCS.Origin = lePoint3
       cleatCS.RotateCSAroundX(Math.PI / 2.0)
