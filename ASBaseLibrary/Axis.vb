@@ -15,7 +15,7 @@ Partial Public Class Axis
     End Sub
 
     ' Writes the hit of the line with the beam's body nearest to Origin into pt; False when the line misses.
-    Public Function IntersectWithBeam(beam As StraightBeam, ByRef pt As Point3d, Optional ctx As eBodyContext = 0,
+    Public Function IntersectWithBeam(beam As StraightBeam, ByRef pt As Point3d, Optional ctx As eBodyContext = eBodyContext.kNormal,
                                       Optional b1 As Boolean = True, Optional b2 As Boolean = False) As Boolean
         Dim hit As Point3d = Nothing
         If Not beam.IntersectWithLine(Origin, Direction, hit) Then Return False
